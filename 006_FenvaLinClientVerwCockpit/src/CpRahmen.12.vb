@@ -1,0 +1,7 @@
+Imports FenvaLin.Server.BackgroundCalc
+
+Partial Public Class CpRahmen
+    Inherits Form
+    Implements ICockpit
+
+End Class
