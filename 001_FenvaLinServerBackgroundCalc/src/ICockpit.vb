@@ -26,4 +26,6 @@ Public Interface ICockpit
 
  Sub Completed(ByVal cancelled As Boolean)
 
+ Sub Zeitraffer_ValueChanged_exec(ByVal SelectGr As Integer)
+
 End Interface

@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On 
 
 Imports System.Data
-Imports System.Data.OleDb
+Imports OleDb
 
 ''' <summary>
 ''' One stage record plus the open reader that the list methods share. Errors are shown in a message
@@ -171,7 +171,7 @@ Public Class Etappe
         End Set
     End Property
 
-    Public Sub Abschließen(ByVal mitFinalize As Boolean)
+    Public Sub Abschließen(Optional ByVal mitFinalize As Boolean = False)
         ' Closes any reader left open by a select so that the connection can run the next command.
         If Not rst Is Nothing Then
             rst.Close()
@@ -245,10 +245,12 @@ Public Class Etappe
                 _Beschr = rst.GetString(rst.GetOrdinal("Beschreibung"))
                 _SOId = rst.GetInt32(rst.GetOrdinal("StartOrtId"))
                 _ZOId = rst.GetInt32(rst.GetOrdinal("ZielOrtId"))
-                ' The map coordinates are read for every type, but the remaining columns are read
-                ' only for riding stages.
+                ' The map coordinates, the status and the length are read for every type, but the
+                ' remaining columns are read only for riding stages.
                 _KarteLg0 = rst.GetInt32(rst.GetOrdinal("KarteLg0"))
                 _KarteBr50 = rst.GetInt32(rst.GetOrdinal("KarteBr50"))
+                _Status = rst.GetString(rst.GetOrdinal("Status"))
+                _IstLg = rst.GetInt32(rst.GetOrdinal("IstLg"))
                 If _Typ <> "ruh" And _Typ <> "tra" Then
                     Try
                         _Coeff = rst.GetString(rst.GetOrdinal("Coeff"))
@@ -256,9 +258,7 @@ Public Class Etappe
                         ' do nothing 
                     End Try
                     _HDiff = rst.GetInt16(rst.GetOrdinal("HöheDiff"))
-                    _IstLg = rst.GetInt32(rst.GetOrdinal("IstLg"))
                     _Fahrzeit = rst.GetDateTime(rst.GetOrdinal("Fahrzeit")).TimeOfDay
-                    _Status = rst.GetString(rst.GetOrdinal("Status"))
                     _PlanLg = rst.GetInt32(rst.GetOrdinal("PlanLg"))
                     _KalkLg = rst.GetInt32(rst.GetOrdinal("KalkLg"))
                     _Abstand = rst.GetInt32(rst.GetOrdinal("Abstand"))

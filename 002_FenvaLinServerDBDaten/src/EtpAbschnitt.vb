@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On 
 Imports System.Data
-Imports System.Data.OleDb
+Imports OleDb
 Imports System.Windows.Forms
 Imports Microsoft.VisualBasic
 

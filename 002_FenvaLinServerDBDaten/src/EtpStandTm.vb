@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 
 ''' <summary>
 ''' Holds one team's standing for one day of a simulation, keyed by SimId, TeamId and EFlfdTag. One

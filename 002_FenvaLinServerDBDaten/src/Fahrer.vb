@@ -1,5 +1,5 @@
 Imports System.Data
-Imports System.Data.OleDb
+Imports OleDb
 Imports System.Windows.Forms
 
 ''' <summary>
@@ -231,7 +231,7 @@ Public Class Fahrer
     ''' Closes the reader that SelAllById or SelAllByNameSortName left open. If no reader was ever
     ''' opened, it does nothing to the reader.
     ''' </summary>
-    Sub Abschließen(ByVal mitFinalize As Boolean)
+    Sub Abschließen(Optional ByVal mitFinalize As Boolean = False)
         If Not rst Is Nothing Then rst.Close()
         If mitFinalize Then
             Me.Finalize()

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 
 ''' <summary>
 ''' Holds one row of table Ort. The Sel methods open a reader that stays open in rst, and
@@ -150,7 +150,7 @@ Public Class Ort
     ''' Closes the reader left open by the last Sel method. It is harmless when no reader was ever
     ''' opened.
     ''' </summary>
-    Public Sub Abschließen(ByVal mitFinalize As Boolean)
+    Public Sub Abschließen(Optional ByVal mitFinalize As Boolean = False)
         If Not rst Is Nothing Then rst.Close()
         If mitFinalize Then Me.Finalize()
     End Sub

@@ -1,16 +1,16 @@
-Imports System.Data.OleDb
+Imports OleDb
 
 ''' <summary>
 ''' Das ist die Klasse 'Simulation' mit allen Methoden zur Verarbeitung der Daten aus der Tabelle 'Simulation'
 ''' </summary>
 Public Class Simulation
 	'zur besseren Koordination der Anweisungen
-	Private conn As System.Data.OleDb.OleDbConnection
+	Private conn As OleDb.OleDbConnection
 	''' <summary>
 	''' Set by updName, updWetter and updPrämien, which open and commit their own transaction.
 	''' Methods with a trans parameter use that parameter, which hides this field.
 	''' </summary>
-	Private trans As System.Data.OleDb.OleDbTransaction
+	Private trans As OleDb.OleDbTransaction
 	Private dbBenutzer As New Benutzer
 	Private sql As String
 	Private cmd As OleDb.OleDbCommand
@@ -305,7 +305,7 @@ Public Class Simulation
 				"FROM Simulation INNER JOIN (Spieler INNER JOIN Benutzer ON Spieler.BenutzerId = Benutzer.BenutzerId) ON Simulation.SimId = Spieler.SimId " & _
 				"WHERE Simulation.SimId = " & simId & _
 				" ORDER BY Benutzer.Name"
-			cmd = New System.Data.OleDb.OleDbCommand(sql, conn)
+			cmd = New OleDb.OleDbCommand(sql, conn)
 			rst = cmd.ExecuteReader
 		Catch ex As Exception
 			MsgBox(ex.ToString)
@@ -340,7 +340,7 @@ Public Class Simulation
 			sql = "SELECT SimName, SimTourJahr, Wolken, Regenstärke, RegenQuote, Windstärke, WIndrichtung, Temperatur " & _
 				"FROM Simulation " & _
 				"WHERE Simulation.SimId = " & simId
-			cmd = New System.Data.OleDb.OleDbCommand(sql, conn)
+			cmd = New OleDb.OleDbCommand(sql, conn)
 			rst = cmd.ExecuteReader
 			' Only the first row is read, so SimId is expected to match at most one
 			' simulation. With no row, the fields are reset to empty and 0.
@@ -388,7 +388,7 @@ Public Class Simulation
 			sql = "SELECT SimName, SimTourJahr, VersionSW, VersionBW, VersionPrm, VersionAnzFhr " & _
 				"FROM Simulation " & _
 				"WHERE Simulation.SimId = " & simId
-			cmd = New System.Data.OleDb.OleDbCommand(sql, conn)
+			cmd = New OleDb.OleDbCommand(sql, conn)
 			rst = cmd.ExecuteReader
 			rstFound = rst.Read
 			If rstFound = True Then
@@ -421,7 +421,7 @@ Public Class Simulation
 			sql = "SELECT Simulation.*,Benutzer.Name " & _
 				"FROM Simulation INNER JOIN Benutzer ON Simulation.SimLeiter = Benutzer.BenutzerId " & _
 				"WHERE Simulation.SimId = " & simId
-			cmd = New System.Data.OleDb.OleDbCommand(sql, conn)
+			cmd = New OleDb.OleDbCommand(sql, conn)
 			rst = cmd.ExecuteReader
 		Catch ex As Exception
 			MsgBox(ex.ToString)
@@ -439,10 +439,10 @@ Public Class Simulation
 			' that same transaction is found here before it is committed. OleDb also refuses
 			' to run a command without that transaction while one is pending on the
 			' connection.
-			cmd = New System.Data.OleDb.OleDbCommand(sql, conn, trans)
+			cmd = New OleDb.OleDbCommand(sql, conn, trans)
 			' Nothing becomes an empty string, because a parameter whose Value is Nothing
 			' makes the command fail. The query then matches only an empty name.
-			cmd.Parameters.Add("@simName", System.Data.OleDb.OleDbType.Char).Value = If(simName, String.Empty)
+			cmd.Parameters.Add("@simName", OleDb.OleDbType.Char).Value = If(simName, String.Empty)
 			rst = cmd.ExecuteReader
 		Catch ex As Exception
 			MsgBox(ex.ToString)
@@ -517,10 +517,10 @@ Public Class Simulation
 		conn = conDB
 		Try
 			sql = "SELECT SimName, SimId FROM Simulation WHERE SimName LIKE ? ORDER BY SimName"
-			cmd = New System.Data.OleDb.OleDbCommand(sql, conn)
+			cmd = New OleDb.OleDbCommand(sql, conn)
 			' Prefix match: "Tour" finds every name starting with "Tour", ordered by name. A %
 			' or _ in the input also acts as a wildcard.
-			cmd.Parameters.Add("@simName", System.Data.OleDb.OleDbType.Char).Value = simName & "%"
+			cmd.Parameters.Add("@simName", OleDb.OleDbType.Char).Value = simName & "%"
 			rst = cmd.ExecuteReader
 		Catch ex As Exception
 			MsgBox(ex.ToString)
@@ -551,7 +551,7 @@ Public Class Simulation
 		Try
 			sql = "SELECT SimTourJahr, SimName, StatusStrecke, StatusSpieler, StatusUmwelt, StatusTeam, StatusSim " & _
 				"FROM Simulation WHERE SimId = " & simId
-			cmd = New System.Data.OleDb.OleDbCommand(sql, conn)
+			cmd = New OleDb.OleDbCommand(sql, conn)
 			rst = cmd.ExecuteReader
 			rstFound = rst.Read
 			If rstFound = True Then
@@ -583,7 +583,7 @@ Public Class Simulation
 			' True if any simulation uses tour year tj. The reader stays open on that row
 			' until Abschließen.
 			sql = "SELECT SimId FROM Simulation WHERE SimTourJahr = " & tj
-			cmd = New System.Data.OleDb.OleDbCommand(sql, conn)
+			cmd = New OleDb.OleDbCommand(sql, conn)
 			rst = cmd.ExecuteReader
 			rstFound = rst.Read
 		Catch ex As Exception
@@ -600,17 +600,17 @@ Public Class Simulation
 		sql = "INSERT INTO Simulation (SimName, SimTourJahr, SimTeamJahr, SimLeiter, Aktion, VersionSW, VersionBW, " & _
 			"VersionPrm, VersionAnzFhr) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?)"
 		Try
-			cmd = New System.Data.OleDb.OleDbCommand(sql, conn, trans)
+			cmd = New OleDb.OleDbCommand(sql, conn, trans)
 			cmd.Parameters.Clear()
-			cmd.Parameters.Add("@simName", System.Data.OleDb.OleDbType.Char).Value = _SimName
-			cmd.Parameters.Add("@simJahr", System.Data.OleDb.OleDbType.Integer).Value = _TourJahr
-			cmd.Parameters.Add("@simTmJahr", System.Data.OleDb.OleDbType.Integer).Value = _TeamJahr
-			cmd.Parameters.Add("@simLtr", System.Data.OleDb.OleDbType.Integer).Value = _LeiterId
-			cmd.Parameters.Add("@simAkt", System.Data.OleDb.OleDbType.Char).Value = "angelegt"
-			cmd.Parameters.Add("@simVSW", System.Data.OleDb.OleDbType.SmallInt).Value = _VersionSW
-			cmd.Parameters.Add("@simVBW", System.Data.OleDb.OleDbType.SmallInt).Value = _VersionBW
-			cmd.Parameters.Add("@simVPrm", System.Data.OleDb.OleDbType.SmallInt).Value = _VersionPrm
-			cmd.Parameters.Add("@simVAnzFhr", System.Data.OleDb.OleDbType.SmallInt).Value = _VersionAnzFhr
+			cmd.Parameters.Add("@simName", OleDb.OleDbType.Char).Value = _SimName
+			cmd.Parameters.Add("@simJahr", OleDb.OleDbType.Integer).Value = _TourJahr
+			cmd.Parameters.Add("@simTmJahr", OleDb.OleDbType.Integer).Value = _TeamJahr
+			cmd.Parameters.Add("@simLtr", OleDb.OleDbType.Integer).Value = _LeiterId
+			cmd.Parameters.Add("@simAkt", OleDb.OleDbType.Char).Value = "angelegt"
+			cmd.Parameters.Add("@simVSW", OleDb.OleDbType.SmallInt).Value = _VersionSW
+			cmd.Parameters.Add("@simVBW", OleDb.OleDbType.SmallInt).Value = _VersionBW
+			cmd.Parameters.Add("@simVPrm", OleDb.OleDbType.SmallInt).Value = _VersionPrm
+			cmd.Parameters.Add("@simVAnzFhr", OleDb.OleDbType.SmallInt).Value = _VersionAnzFhr
 			cmd.ExecuteNonQuery()
 			rstFound = True
 		Catch ex As Exception
@@ -633,8 +633,8 @@ Public Class Simulation
 			"WHERE SimId = " & simId
 		Try
 			trans = conn.BeginTransaction
-			cmd = New System.Data.OleDb.OleDbCommand(sql, conn, trans)
-			cmd.Parameters.Add("@simName", System.Data.OleDb.OleDbType.Char).Value = If(_SimName, String.Empty)
+			cmd = New OleDb.OleDbCommand(sql, conn, trans)
+			cmd.Parameters.Add("@simName", OleDb.OleDbType.Char).Value = If(_SimName, String.Empty)
 			cmd.ExecuteNonQuery()
 			rstFound = True
 			'Commit nur bei gültiger Transaktion
@@ -659,9 +659,9 @@ Public Class Simulation
 		sql = "UPDATE Simulation SET StatusSpieler = ?, SimLastAktivD = '" & jetzt.ToShortDateString & "', SimLastAktivT = '" & jetzt.ToShortTimeString & "', Aktion = ? " & _
 			"WHERE SimId = " & simId
 		Try
-			cmd = New System.Data.OleDb.OleDbCommand(sql, conn, trans)
-			cmd.Parameters.Add("@statSplr", System.Data.OleDb.OleDbType.Char).Value = If(_StatSplr, String.Empty)
-			cmd.Parameters.Add("@aktion", System.Data.OleDb.OleDbType.Char).Value = If(aktion, String.Empty)
+			cmd = New OleDb.OleDbCommand(sql, conn, trans)
+			cmd.Parameters.Add("@statSplr", OleDb.OleDbType.Char).Value = If(_StatSplr, String.Empty)
+			cmd.Parameters.Add("@aktion", OleDb.OleDbType.Char).Value = If(aktion, String.Empty)
 			cmd.ExecuteNonQuery()
 			rstFound = True
 			' _Aktion takes the new value only after the update has succeeded.
@@ -680,9 +680,9 @@ Public Class Simulation
 		sql = "UPDATE Simulation SET StatusTeam = ?, SimLastAktivD = '" & jetzt.ToShortDateString & "', SimLastAktivT = '" & jetzt.ToShortTimeString & "', Aktion = ? " & _
 			"WHERE SimId = " & simId
 		Try
-			cmd = New System.Data.OleDb.OleDbCommand(sql, conn, trans)
-			cmd.Parameters.Add("@statTeam", System.Data.OleDb.OleDbType.Char).Value = If(_StatTeam, String.Empty)
-			cmd.Parameters.Add("@aktion", System.Data.OleDb.OleDbType.Char).Value = If(aktion, String.Empty)
+			cmd = New OleDb.OleDbCommand(sql, conn, trans)
+			cmd.Parameters.Add("@statTeam", OleDb.OleDbType.Char).Value = If(_StatTeam, String.Empty)
+			cmd.Parameters.Add("@aktion", OleDb.OleDbType.Char).Value = If(aktion, String.Empty)
 			cmd.ExecuteNonQuery()
 			rstFound = True
 			_Aktion = aktion
@@ -700,9 +700,9 @@ Public Class Simulation
 		sql = "UPDATE Simulation SET StatusSim = ?, SimLastAktivD = '" & jetzt.ToShortDateString & "', SimLastAktivT = '" & jetzt.ToShortTimeString & "', Aktion = ? " & _
 			"WHERE SimId = " & simId
 		Try
-			cmd = New System.Data.OleDb.OleDbCommand(sql, conn, trans)
-			cmd.Parameters.Add("@statSim", System.Data.OleDb.OleDbType.Char).Value = If(_StatSim, String.Empty)
-			cmd.Parameters.Add("@aktion", System.Data.OleDb.OleDbType.Char).Value = If(aktion, String.Empty)
+			cmd = New OleDb.OleDbCommand(sql, conn, trans)
+			cmd.Parameters.Add("@statSim", OleDb.OleDbType.Char).Value = If(_StatSim, String.Empty)
+			cmd.Parameters.Add("@aktion", OleDb.OleDbType.Char).Value = If(aktion, String.Empty)
 			cmd.ExecuteNonQuery()
 			rstFound = True
 			_Aktion = aktion
@@ -727,8 +727,8 @@ Public Class Simulation
 			' Opens its own transaction, so no other transaction may be pending on the
 			' connection when this is called.
 			trans = conn.BeginTransaction
-			cmd = New System.Data.OleDb.OleDbCommand(sql, conDB, trans)
-			cmd.Parameters.Add("@statUmw", System.Data.OleDb.OleDbType.Char).Value = If(_StatUmw, String.Empty)
+			cmd = New OleDb.OleDbCommand(sql, conDB, trans)
+			cmd.Parameters.Add("@statUmw", OleDb.OleDbType.Char).Value = If(_StatUmw, String.Empty)
 			cmd.ExecuteNonQuery()
 			rstFound = True
 			'Commit nur bei gültiger Transaktion
@@ -752,7 +752,7 @@ Public Class Simulation
 			"WHERE SimId = " & simId
 		Try
 			trans = conn.BeginTransaction
-			cmd = New System.Data.OleDb.OleDbCommand(sql, conDB, trans)
+			cmd = New OleDb.OleDbCommand(sql, conDB, trans)
 			cmd.ExecuteNonQuery()
 			rstFound = True
 			'Commit nur bei gültiger Transaktion
@@ -778,7 +778,7 @@ Public Class Simulation
 			"Windstärke = '" & _Wind & "', Windrichtung = '" & _WRicht & "', Aktion = 'Sicherung Etappenende' " & _
 			"WHERE SimId = " & simId
 		Try
-			cmd = New System.Data.OleDb.OleDbCommand(sql, conDB, trans)
+			cmd = New OleDb.OleDbCommand(sql, conDB, trans)
 			cmd.ExecuteNonQuery()
 			rstFound = True
 		Catch ex As Exception
@@ -794,7 +794,7 @@ Public Class Simulation
 		' here.
 		sql = "DELETE FROM Simulation WHERE SimId = " & simId
 		Try
-			cmd = New System.Data.OleDb.OleDbCommand(sql, conn, trans)
+			cmd = New OleDb.OleDbCommand(sql, conn, trans)
 			cmd.ExecuteNonQuery()
 			rstFound = True
 		Catch ex As Exception

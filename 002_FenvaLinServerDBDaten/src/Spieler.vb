@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 ''' <summary>
 ''' Data access for one row of the Spieler table. Each select copies its result into the private
 ''' fields, which the properties then expose. One command and one reader are reused for every

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 ''' <summary>
 ''' Data access for road sections. Each section belongs to a stage part (StrEAId) and runs from
 ''' a start point to a target point. The current row is held in the private fields.

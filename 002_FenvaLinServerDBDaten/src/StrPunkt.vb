@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 
 ''' <summary>
 ''' Holds one point's values plus a reader that stays open between calls: a Sel method opens it

@@ -1,5 +1,5 @@
 #Region "Imports"
-Imports System.Data.OleDb
+Imports OleDb
 
 #End Region
 
@@ -169,7 +169,7 @@ Public Class Team
     ''' Closes the reader left open by SelAllByTmId, SelNamenByTmId, SelAllByJahr,
     ''' SelNamenByNamSortNam or SelJahreSortJahr, or by a ReadNext loop that was stopped early.
     ''' </summary>
-    Public Sub Abschließen(ByVal mitFinalize As Boolean)
+    Public Sub Abschließen(Optional ByVal mitFinalize As Boolean = False)
         If Not (rst Is Nothing) Then
             rst.Close()
         End If

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 
 ''' <summary>
 ''' Holds one Tour row in its fields and at most one open reader. Each sel method replaces the

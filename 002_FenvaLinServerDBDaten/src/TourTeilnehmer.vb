@@ -186,7 +186,7 @@ Public Class TourTeilnehmer
     ''' Closes the reader left open by SelAllByJahrSortStNr or SelAllByTmIdSortStNr, so call it once
     ''' the read loop ends. With mitFinalize = True it also calls Finalize on this object.
     ''' </summary>
-    Public Sub Abschließen(ByVal mitFinalize As Boolean)
+    Public Sub Abschließen(Optional ByVal mitFinalize As Boolean = False)
         ' ====== Gibt es einen noch nicht geschlossenen Recordset,
         '        wird er geschlossen.                            ======
         If Not rst Is Nothing Then rst.Close()
@@ -204,7 +204,7 @@ Public Class TourTeilnehmer
         Try
             sql = "SELECT * FROM TourTeilnehmer WHERE Jahr = ? ORDER BY StartNr"
             cmd = New OleDb.OleDbCommand(sql, conn)
-            cmd.Parameters.Add("@jahr", Data.OleDb.OleDbType.SmallInt).Value = jahr
+            cmd.Parameters.Add("@jahr", OleDb.OleDbType.SmallInt).Value = jahr
             rst = cmd.ExecuteReader()
 
         Catch expl As System.Exception
@@ -223,8 +223,8 @@ Public Class TourTeilnehmer
             sql = "SELECT * FROM TourTeilnehmer WHERE FahrerId = ?" & _
                     " AND Jahr = ?"
             cmd = New OleDb.OleDbCommand(sql, conn, trans)
-            cmd.Parameters.Add("@fhrid", Data.OleDb.OleDbType.Integer).Value = fhrId
-            cmd.Parameters.Add("@jahr", Data.OleDb.OleDbType.SmallInt).Value = jahr
+            cmd.Parameters.Add("@fhrid", OleDb.OleDbType.Integer).Value = fhrId
+            cmd.Parameters.Add("@jahr", OleDb.OleDbType.SmallInt).Value = jahr
             rst = cmd.ExecuteReader()
             ' Only the first matching row is read; any further row for the same rider and year is
             ' not looked at.
@@ -289,8 +289,8 @@ Public Class TourTeilnehmer
             sql = "SELECT TTid, JForm FROM TourTeilnehmer WHERE FahrerId = ?" & _
                     " AND Jahr = ?"
             cmd = New OleDb.OleDbCommand(sql, conn, trans)
-            cmd.Parameters.Add("@fhrid", Data.OleDb.OleDbType.Integer).Value = fhrId
-            cmd.Parameters.Add("@jahr", Data.OleDb.OleDbType.SmallInt).Value = jahr
+            cmd.Parameters.Add("@fhrid", OleDb.OleDbType.Integer).Value = fhrId
+            cmd.Parameters.Add("@jahr", OleDb.OleDbType.SmallInt).Value = jahr
             rst = cmd.ExecuteReader()
             rstFound = rst.Read()
 
@@ -319,7 +319,7 @@ Public Class TourTeilnehmer
         Try
             sql = "SELECT * FROM TourTeilnehmer WHERE TeamId = ?"
             cmd = New OleDb.OleDbCommand(sql, conn, trans)
-            cmd.Parameters.Add("@tmid", Data.OleDb.OleDbType.Integer).Value = tmId
+            cmd.Parameters.Add("@tmid", OleDb.OleDbType.Integer).Value = tmId
             rst = cmd.ExecuteReader()
         Catch expl As System.Exception
             MsgBox(expl.ToString)
@@ -422,21 +422,21 @@ Public Class TourTeilnehmer
             ' OleDb binds the ? placeholders by position and ignores parameter names, so the Add
             ' order must follow the column list exactly, with RoAusr before RoTempo.
             cmd.Parameters.Clear()
-            cmd.Parameters.Add("@tmid", Data.OleDb.OleDbType.Integer).Value = _TeamId
-            cmd.Parameters.Add("@fhrid", Data.OleDb.OleDbType.Integer).Value = _FahrerId
-            cmd.Parameters.Add("@jahr", Data.OleDb.OleDbType.SmallInt).Value = _Jahr
-            cmd.Parameters.Add("@jahr", Data.OleDb.OleDbType.SmallInt).Value = _StartNr
-            cmd.Parameters.Add("@rochf", Data.OleDb.OleDbType.Boolean).Value = _RoChf
-            cmd.Parameters.Add("@roadj", Data.OleDb.OleDbType.Boolean).Value = _RoAdj
-            cmd.Parameters.Add("@rospr", Data.OleDb.OleDbType.Boolean).Value = _RoSpr
-            cmd.Parameters.Add("@rosprh", Data.OleDb.OleDbType.Boolean).Value = _RoSpH
-            cmd.Parameters.Add("@roberg", Data.OleDb.OleDbType.Boolean).Value = _RoKlt
-            cmd.Parameters.Add("@roausr", Data.OleDb.OleDbType.Boolean).Value = _RoAus
-            cmd.Parameters.Add("@rotmp", Data.OleDb.OleDbType.Boolean).Value = _RoTmp
-            cmd.Parameters.Add("@roverf", Data.OleDb.OleDbType.Boolean).Value = _RoVrf
-            cmd.Parameters.Add("@zf", Data.OleDb.OleDbType.Boolean).Value = _RoZtf
-            cmd.Parameters.Add("@gew", Data.OleDb.OleDbType.SmallInt).Value = _GewAkt
-            cmd.Parameters.Add("@jForm", Data.OleDb.OleDbType.Single).Value = _JForm
+            cmd.Parameters.Add("@tmid", OleDb.OleDbType.Integer).Value = _TeamId
+            cmd.Parameters.Add("@fhrid", OleDb.OleDbType.Integer).Value = _FahrerId
+            cmd.Parameters.Add("@jahr", OleDb.OleDbType.SmallInt).Value = _Jahr
+            cmd.Parameters.Add("@jahr", OleDb.OleDbType.SmallInt).Value = _StartNr
+            cmd.Parameters.Add("@rochf", OleDb.OleDbType.Boolean).Value = _RoChf
+            cmd.Parameters.Add("@roadj", OleDb.OleDbType.Boolean).Value = _RoAdj
+            cmd.Parameters.Add("@rospr", OleDb.OleDbType.Boolean).Value = _RoSpr
+            cmd.Parameters.Add("@rosprh", OleDb.OleDbType.Boolean).Value = _RoSpH
+            cmd.Parameters.Add("@roberg", OleDb.OleDbType.Boolean).Value = _RoKlt
+            cmd.Parameters.Add("@roausr", OleDb.OleDbType.Boolean).Value = _RoAus
+            cmd.Parameters.Add("@rotmp", OleDb.OleDbType.Boolean).Value = _RoTmp
+            cmd.Parameters.Add("@roverf", OleDb.OleDbType.Boolean).Value = _RoVrf
+            cmd.Parameters.Add("@zf", OleDb.OleDbType.Boolean).Value = _RoZtf
+            cmd.Parameters.Add("@gew", OleDb.OleDbType.SmallInt).Value = _GewAkt
+            cmd.Parameters.Add("@jForm", OleDb.OleDbType.Single).Value = _JForm
             cmd.ExecuteNonQuery()
             rstFound = True
         Catch expl As System.Exception
@@ -455,8 +455,8 @@ Public Class TourTeilnehmer
         sql = "UPDATE TourTeilnehmer SET StartNr = ? WHERE TTId = ?"
         Try
             cmd = New OleDb.OleDbCommand(sql, conDB, trans)
-            cmd.Parameters.Add("@stnr", Data.OleDb.OleDbType.SmallInt).Value = startNr
-            cmd.Parameters.Add("@ttid", Data.OleDb.OleDbType.Integer).Value = ttId
+            cmd.Parameters.Add("@stnr", OleDb.OleDbType.SmallInt).Value = startNr
+            cmd.Parameters.Add("@ttid", OleDb.OleDbType.Integer).Value = ttId
             cmd.ExecuteNonQuery()
             rstFound = True
         Catch expl As System.Exception
@@ -476,9 +476,9 @@ Public Class TourTeilnehmer
             " WHERE TTId = ?"
         Try
             cmd = New OleDb.OleDbCommand(sql, conDB, trans)
-            cmd.Parameters.Add("@rochf", Data.OleDb.OleDbType.Boolean).Value = rChef
-            cmd.Parameters.Add("@roadj", Data.OleDb.OleDbType.Boolean).Value = rAdj
-            cmd.Parameters.Add("@ttid", Data.OleDb.OleDbType.Integer).Value = ttId
+            cmd.Parameters.Add("@rochf", OleDb.OleDbType.Boolean).Value = rChef
+            cmd.Parameters.Add("@roadj", OleDb.OleDbType.Boolean).Value = rAdj
+            cmd.Parameters.Add("@ttid", OleDb.OleDbType.Integer).Value = ttId
             cmd.ExecuteNonQuery()
             rstFound = True
         Catch expl As System.Exception
@@ -505,15 +505,15 @@ Public Class TourTeilnehmer
             " WHERE TTId = ?"
         Try
             cmd = New OleDb.OleDbCommand(sql, conDB, trans)
-            cmd.Parameters.Add("@rochf", Data.OleDb.OleDbType.Boolean).Value = _RoChf
-            cmd.Parameters.Add("@rospr", Data.OleDb.OleDbType.Boolean).Value = _RoSpr
-            cmd.Parameters.Add("@rosprh", Data.OleDb.OleDbType.Boolean).Value = _RoSpH
-            cmd.Parameters.Add("@roberg", Data.OleDb.OleDbType.Boolean).Value = _RoKlt
-            cmd.Parameters.Add("@roausr", Data.OleDb.OleDbType.Boolean).Value = _RoAus
-            cmd.Parameters.Add("@roverf", Data.OleDb.OleDbType.Boolean).Value = _RoVrf
-            cmd.Parameters.Add("@rotmp", Data.OleDb.OleDbType.Boolean).Value = _RoTmp
-            cmd.Parameters.Add("@zf", Data.OleDb.OleDbType.Boolean).Value = _RoZtf
-            cmd.Parameters.Add("@ttid", Data.OleDb.OleDbType.Integer).Value = _TTId
+            cmd.Parameters.Add("@rochf", OleDb.OleDbType.Boolean).Value = _RoChf
+            cmd.Parameters.Add("@rospr", OleDb.OleDbType.Boolean).Value = _RoSpr
+            cmd.Parameters.Add("@rosprh", OleDb.OleDbType.Boolean).Value = _RoSpH
+            cmd.Parameters.Add("@roberg", OleDb.OleDbType.Boolean).Value = _RoKlt
+            cmd.Parameters.Add("@roausr", OleDb.OleDbType.Boolean).Value = _RoAus
+            cmd.Parameters.Add("@roverf", OleDb.OleDbType.Boolean).Value = _RoVrf
+            cmd.Parameters.Add("@rotmp", OleDb.OleDbType.Boolean).Value = _RoTmp
+            cmd.Parameters.Add("@zf", OleDb.OleDbType.Boolean).Value = _RoZtf
+            cmd.Parameters.Add("@ttid", OleDb.OleDbType.Integer).Value = _TTId
             cmd.ExecuteNonQuery()
             rstFound = True
         Catch expl As System.Exception
@@ -533,9 +533,9 @@ Public Class TourTeilnehmer
             " AND Jahr = ?"
         Try
             cmd = New OleDb.OleDbCommand(sql, conDB, trans)
-            cmd.Parameters.Add("@jForm", Data.OleDb.OleDbType.Single).Value = _JForm
-            cmd.Parameters.Add("@fhrid", Data.OleDb.OleDbType.Integer).Value = _FahrerId
-            cmd.Parameters.Add("@jahr", Data.OleDb.OleDbType.SmallInt).Value = CInt(_Jahr)
+            cmd.Parameters.Add("@jForm", OleDb.OleDbType.Single).Value = _JForm
+            cmd.Parameters.Add("@fhrid", OleDb.OleDbType.Integer).Value = _FahrerId
+            cmd.Parameters.Add("@jahr", OleDb.OleDbType.SmallInt).Value = CInt(_Jahr)
             cmd.ExecuteNonQuery()
             rstFound = True
         Catch expl As System.Exception
@@ -553,7 +553,7 @@ Public Class TourTeilnehmer
         sql = "DELETE FROM TourTeilnehmer WHERE TTId = ?"
         Try
             cmd = New OleDb.OleDbCommand(sql, conn, trans)
-            cmd.Parameters.Add("@ttid", Data.OleDb.OleDbType.Integer).Value = TTId
+            cmd.Parameters.Add("@ttid", OleDb.OleDbType.Integer).Value = TTId
             cmd.ExecuteNonQuery()
             rstFound = True
         Catch expl As System.Exception

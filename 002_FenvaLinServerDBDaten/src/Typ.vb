@@ -22,7 +22,7 @@ Public Class Typ
     ''' Closes the reader left open by a select, so call it once reading is done and before rst is
     ''' reused. With mitFinalize = True it also calls Finalize on this object.
     ''' </summary>
-    Public Sub Abschließen(ByVal mitFinalize As Boolean)
+    Public Sub Abschließen(Optional ByVal mitFinalize As Boolean = False)
         ' ====== Gibt es einen noch nicht geschlossenen Recordset,
         '        wird er geschlossen.                            ======
         If Not rst Is Nothing Then rst.Close()
@@ -106,8 +106,8 @@ Public Class Typ
                 "AND Klasse = ? " & _
                 "ORDER BY Ausprägung"
             cmd = New OleDb.OleDbCommand(sql, conn)
-            cmd.Parameters.Add("@obj", Data.OleDb.OleDbType.VarWChar).Value = If(obj, String.Empty)
-            cmd.Parameters.Add("@kls", Data.OleDb.OleDbType.VarWChar).Value = If(kls, String.Empty)
+            cmd.Parameters.Add("@obj", OleDb.OleDbType.VarWChar).Value = If(obj, String.Empty)
+            cmd.Parameters.Add("@kls", OleDb.OleDbType.VarWChar).Value = If(kls, String.Empty)
             rst = cmd.ExecuteReader()
         Catch expl As System.Exception
             MsgBox(expl.ToString)
@@ -123,8 +123,8 @@ Public Class Typ
             ' When the connection has a pending transaction, OleDb only runs commands enlisted in
             ' it, which is why this overload takes trans.
             cmd = New OleDb.OleDbCommand(sql, conn, trans)
-            cmd.Parameters.Add("@obj", Data.OleDb.OleDbType.VarWChar).Value = If(obj, String.Empty)
-            cmd.Parameters.Add("@kls", Data.OleDb.OleDbType.VarWChar).Value = If(kls, String.Empty)
+            cmd.Parameters.Add("@obj", OleDb.OleDbType.VarWChar).Value = If(obj, String.Empty)
+            cmd.Parameters.Add("@kls", OleDb.OleDbType.VarWChar).Value = If(kls, String.Empty)
             rst = cmd.ExecuteReader()
         Catch expl As System.Exception
             MsgBox(expl.ToString)
@@ -166,9 +166,9 @@ Public Class Typ
                 "AND Klasse = ? " & _
                 "AND Ausprägung = ?"
             cmd = New OleDb.OleDbCommand(sql, conn, trans)
-            cmd.Parameters.Add("@obj", Data.OleDb.OleDbType.VarWChar).Value = If(obj, String.Empty)
-            cmd.Parameters.Add("@kls", Data.OleDb.OleDbType.VarWChar).Value = If(kls, String.Empty)
-            cmd.Parameters.Add("@apr", Data.OleDb.OleDbType.VarWChar).Value = If(apr, String.Empty)
+            cmd.Parameters.Add("@obj", OleDb.OleDbType.VarWChar).Value = If(obj, String.Empty)
+            cmd.Parameters.Add("@kls", OleDb.OleDbType.VarWChar).Value = If(kls, String.Empty)
+            cmd.Parameters.Add("@apr", OleDb.OleDbType.VarWChar).Value = If(apr, String.Empty)
             rst = cmd.ExecuteReader()
             rstFound = rst.Read()
             If rstFound Then

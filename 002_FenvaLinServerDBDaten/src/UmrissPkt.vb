@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 
 ''' <summary>
 ''' One outline point of the map, held as a row of table Karte. Each Sel method fills the fields

@@ -1,7 +1,7 @@
 Imports FenvaLin.Client.VerwCockpit
 Imports FenvaLin.Server.Simulator
 Imports FenvaLin.Server.DB_Daten
-Imports System.Data.OleDb
+Imports OleDb
 Imports System.Windows.Forms
 Imports System.Math
 

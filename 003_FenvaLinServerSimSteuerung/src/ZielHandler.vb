@@ -1,6 +1,6 @@
 Imports FenvaLin.Server.Simulator
 Imports FenvaLin.Server.DB_Daten
-Imports System.Data.OleDb
+Imports OleDb
 
 ''' <summary>
 ''' Closes one stage: stores results, standings, prizes, dropouts, injuries and start priorities in
@@ -265,7 +265,7 @@ Public Class ZielHandler
                             smSim.SmFehler("Prämie agressivster Fahrer nicht korrekt berücksichtigt", True)
                         End If
                     Else
-                        If Not (smSim.EtpTypZf) Then
+                        If Not (smSim.EtpTypZf) And arote > 0 Then
                             smTT = CType(smSim.TTObjKeyStNr(arote), SimTT)
                             If Not (smTT.addPrämie(trans, smSim.VersionPrm, "AggrFhr", 1)) Then
                                 smSim.SmFehler("Prämie agressivster Fahrer nicht korrekt berücksichtigt", True)

@@ -22,7 +22,7 @@ Partial Public Class SimGeschw
         ' handled as a unit with a shared pace, lead changes and a road side. Every other stage
         ' type uses a fixed formula from load and role.
         Try
-            smEtp = smSim.Etappe
+            smEtp = smSim.smEtappe
             vorabst = smStand.Abstand
             'Geschw.-Berechnung für Zeitfahren
             If smSim.EtpTyp = "fzt" Then

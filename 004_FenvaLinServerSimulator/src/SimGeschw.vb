@@ -340,8 +340,8 @@ Partial Public Class SimGeschw
                                         teamBonus = 18000
                                     End If
                                     smTTtemp = smSim.TTObjKeyStNr(smStandTemp.StartNr)
-                                    If smSim.TTObjStNr(smStandTemp.StartNr) Is Nothing _
-                                            Or smStandTemp.KmStand > smSim.TTObjStNr(smStandTemp.StartNr) + teamBonus Then
+                                    If smSim.AuftrFrmdStNrGetKm(smStandTemp.StartNr) Is Nothing _
+                                            Or smStandTemp.KmStand > smSim.AuftrFrmdStNrGetKm(smStandTemp.StartNr) + teamBonus Then
                                         smSim.AuftragMsgBox = True
                                         smSim.AuftragMsgTmId = smTT.TeamId
                                         smSim.AuftragMsgText = "Für " & smTT.FhrName & " überwachter Fahrer mit Startnummer " _

@@ -328,7 +328,7 @@ Public Class SimLeistung
                                     ' The alert is held back until 5000 past this rider's last
                                     ' alert and while more than 15000 of the stage remain.
                                     If smstand.KmStand - 5000.0F > smsim.AuftrFlGetKm(smstand.StartNr) Then
-                                        If smTT.Item(0) = 0 And smTT.VVBring = 0 Then
+                                        If smTT.VVEmpf(0) = 0 And smTT.VVBring = 0 Then
                                             If smEtp.IstLg - smstand.KmStand > 15000.0F Then
                                                 smsim.AuftragMsgBox = True
                                                 smsim.AuftragMsgTmId = CInt(smTT.TeamId)
@@ -384,7 +384,7 @@ Public Class SimLeistung
                             Else
                                 If smsim.MitAuftrag And smTeam.TeamAktiv Then
                                     If smstand.KmStand - 5000.0F > smsim.AuftrVVGetKm(smstand.StartNr) Then
-                                        If smTT.Item(0) = 0 And smTT.VVBring = 0 Then
+                                        If smTT.VVEmpf(0) = 0 And smTT.VVBring = 0 Then
                                             If smEtp.IstLg - smstand.KmStand > 15000.0F Then
                                                 smsim.AuftragMsgBox = True
                                                 smsim.AuftragMsgTmId = CInt(smTT.TeamId)

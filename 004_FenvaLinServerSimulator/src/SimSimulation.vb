@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 
 ''' <summary>
 ''' Holds the state of one simulated stage: settings, ordered lookup lists for sections, teams,

@@ -531,9 +531,9 @@ Public Class SimTaktik
                                             If _slAnzTmFhr.Contains(TmId) = True Then
                                                 Anz = _slAnzTmFhr.Item(TmId)
                                                 _slAnzTmFhr.Remove(TmId)
-                                                _slAnzTmFhr.Add(TmId, Anz + smGrpTemp.Item(TmId))
+                                                _slAnzTmFhr.Add(TmId, Anz + smGrpTemp.TeamAnzKeyId(TmId))
                                             Else
-                                                _slAnzTmFhr.Add(TmId, smGrpTemp.Item(TmId))
+                                                _slAnzTmFhr.Add(TmId, smGrpTemp.TeamAnzKeyId(TmId))
                                             End If
                                             ' A team with more than one rider ahead is what raises
                                             ' a message, or, for teams the player does not manage,

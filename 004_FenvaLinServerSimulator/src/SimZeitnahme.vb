@@ -1,6 +1,6 @@
 Option Explicit On
 
-Imports System.Data.OleDb
+Imports OleDb
 Imports FenvaLin.Server.DB_Daten
 
 ''' <summary>
@@ -82,7 +82,7 @@ Public Class SimZeitnahme
       If smSim.GrpListObjByNr.Count > 1 Then
         If smStand.Gruppe = smSim.GrpListObjByNr.Count Then
           If smStand.Position > smSim.StandListObjByPos.Count * 0.9 Then
-            smZZtemp = CType(smEtAbZZ.Item(0), SimZwischenZeit)
+            smZZtemp = CType(smEtAbZZ.EtAbZZIdxZt(0), SimZwischenZeit)
             ' Rückstand is measured against entry 0, the lowest key, and includes the tie-break
             ' ticks.
             smStand.Rückstand = ZwZeit.Subtract(smZZtemp.GefZeit)
@@ -131,7 +131,7 @@ Public Class SimZeitnahme
 
     smEtAbZZ.addTTZZ(ZwZeit, smZZ)
 
-    smZZtemp = CType(smEtAbZZ.Item(0), SimZwischenZeit)
+    smZZtemp = CType(smEtAbZZ.EtAbZZIdxZt(0), SimZwischenZeit)
     ' Rueckstand is kept in seconds, relative to entry 0.
     smTeam.Rueckstand = CSng(ZwZeit.Subtract(smZZtemp.GefZeit).TotalSeconds)
 
@@ -193,12 +193,12 @@ Public Class SimZeitnahme
     End If
 
     If SturzVoll Then
-      If Not smEtAbZZ.Item(SturzTnPos - 1) Is Nothing Then
+      If Not smEtAbZZ.EtAbZZIdxZt(SturzTnPos - 1) Is Nothing Then
         ' The entry index is position minus one; ticks divided by 10000 give milliseconds.
-        SiegZeit = CType(Int(CType(smEtAbZZ.Item(SturzTnPos - 1), SimZwischenZeit).GefZeit.Ticks / 10000), Long)
+        SiegZeit = CType(Int(CType(smEtAbZZ.EtAbZZIdxZt(SturzTnPos - 1), SimZwischenZeit).GefZeit.Ticks / 10000), Long)
       Else
         If smSturz.Position > 1 Then
-          SiegZeit = CType(Int(CType(smEtAbZZ.Item(SturzTnPos - 2), SimZwischenZeit).GefZeit.Ticks / 10000), Long)
+          SiegZeit = CType(Int(CType(smEtAbZZ.EtAbZZIdxZt(SturzTnPos - 2), SimZwischenZeit).GefZeit.Ticks / 10000), Long)
         End If
       End If
       If SiegZeit < ZwZeit.TotalMilliseconds Then
@@ -223,7 +223,7 @@ Public Class SimZeitnahme
     smZZ = New SimZwischenZeit(_maxLenDisplay, smFunk.FührNull(3, smTT.StartNr) & " " & smTT.FhrName, ZwZeit)
     smEtAbZZ.addTTZZ(ZwZeit, smZZ)
 
-    smZZtemp = CType(smEtAbZZ.Item(0), SimZwischenZeit)
+    smZZtemp = CType(smEtAbZZ.EtAbZZIdxZt(0), SimZwischenZeit)
     smStand.Rückstand = ZwZeit.Subtract(smZZtemp.GefZeit)
 
     smStand.StAbZZnahme = False
@@ -251,7 +251,7 @@ Public Class SimZeitnahme
     smZZ = New SimZwischenZeit(_maxLenDisplay, smTeam.TStartNr.Substring(0, 3) & " " & smTeam.TeamName, ZwZeit)
     smEtAbZZ.addTTZZ(ZwZeit, smZZ)
 
-    smZZtemp = CType(smEtAbZZ.Item(0), SimZwischenZeit)
+    smZZtemp = CType(smEtAbZZ.EtAbZZIdxZt(0), SimZwischenZeit)
     smTeam.Rueckstand = CSng(ZwZeit.Subtract(smZZtemp.GefZeit).TotalSeconds)
 
     smStand.StAbZZnahme = False
@@ -326,7 +326,7 @@ Public Class SimZeitnahme
 
   Public Sub ZeitLimitPrep(ByVal KmStand As Integer, ByVal smEtAbZZ As SimEtAbZZ)
 
-    smZZ = CType(smEtAbZZ.Item(0), SimZwischenZeit)
+    smZZ = CType(smEtAbZZ.EtAbZZIdxZt(0), SimZwischenZeit)
     _TimeSekFirst = smZZ.GefZeit.TotalSeconds
     ' Speed of the leader; the factor 3.6 turns metres per second into km/h, and minus 0.5 makes
     ' the conversion mostly truncate, e.g. 40.7 becomes 40.

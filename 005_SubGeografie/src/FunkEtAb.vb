@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 Imports FenvaLin.Server.DB_Daten
 Imports FenvaLin.Server.Simulator
 
@@ -15,8 +15,8 @@ Public Class FunkEtAb
     Dim dbOrt As New Ort
     Dim fuStrAb As New FunkStrAb
     Dim smFunk As New SmFunktionen
-    Dim conn As System.Data.OleDb.OleDbConnection
-    Dim trans As System.Data.OleDb.OleDbTransaction
+    Dim conn As OleDb.OleDbConnection
+    Dim trans As OleDb.OleDbTransaction
     Dim _DBOK As Boolean
     ''' <summary>
     ''' _firstEtAb, _vorEAmSprW and _StatModEA2 are only ever set to True in this class, so later
@@ -84,8 +84,8 @@ Public Class FunkEtAb
         End Get
     End Property
 
-    Public Function getMaxHöheOrt(ByVal conn As System.Data.OleDb.OleDbConnection, _
-            ByVal trans As System.Data.OleDb.OleDbTransaction, _
+    Public Function getMaxHöheOrt(ByVal conn As OleDb.OleDbConnection, _
+            ByVal trans As OleDb.OleDbTransaction, _
             ByVal dbEtAb As EtpAbschnitt, ByVal etpId As Long) As Integer
         Dim ort As Integer
         Dim höhe As Integer
@@ -117,8 +117,8 @@ Public Class FunkEtAb
     ''' its combined length. Example: with a pair of 4000 and 6000, setting the first to 4500 makes
     ''' the second 5500. Section 1 has no opposite section.
     ''' </summary>
-    Public Function synchroPlanLg(ByVal conn As System.Data.OleDb.OleDbConnection, _
-      ByVal trans As System.Data.OleDb.OleDbTransaction, _
+    Public Function synchroPlanLg(ByVal conn As OleDb.OleDbConnection, _
+      ByVal trans As OleDb.OleDbTransaction, _
       ByVal etabId As Long, ByVal lngNeu As Long) As Boolean
 
         Dim dbEtAb As New EtpAbschnitt
@@ -289,8 +289,8 @@ Public Class FunkEtAb
     ''' planned lengths in km order. Example: kmSt 4500 with following lengths 2000 and 3000 gives
     ''' 6500 and 9500. The function never assigns a result, so it always returns False.
     ''' </summary>
-    Public Function setKmStNextEA(ByVal conn As System.Data.OleDb.OleDbConnection, _
-         ByVal trans As System.Data.OleDb.OleDbTransaction, _
+    Public Function setKmStNextEA(ByVal conn As OleDb.OleDbConnection, _
+         ByVal trans As OleDb.OleDbTransaction, _
          ByVal dbEtAb As EtpAbschnitt, _
          ByVal etpId As Long, ByVal eaId As Long, ByVal kmSt As Long) As Boolean
 
@@ -321,8 +321,8 @@ Public Class FunkEtAb
     ''' 1000 and extents 500 + 500 give 10000. PlanLg 9000 (9900) fails, PlanLg 9100 (10010) passes.
     ''' Overwrites the shared fields _SOId, _ZOId, _PlanLg, _KalkLg and _NeutrLg.
     ''' </summary>
-    Public Function checkMinPlanLg(ByVal conn As System.Data.OleDb.OleDbConnection, _
-       ByVal trans As System.Data.OleDb.OleDbTransaction, _
+    Public Function checkMinPlanLg(ByVal conn As OleDb.OleDbConnection, _
+       ByVal trans As OleDb.OleDbTransaction, _
        ByVal dbEtAb As EtpAbschnitt, ByVal etabId As Long, ByVal EA1 As Boolean) As Boolean
 
         Dim strLg As Long
@@ -369,8 +369,8 @@ Public Class FunkEtAb
     ''' mit berücksichtigt und letztlich die Wegstrecke durch eventuell
     ''' vorhandene Hindernisse (Berge) ermittelt 
     ''' </summary>
-    Public Function KalkLänge(ByVal conn As System.Data.OleDb.OleDbConnection, _
-          ByVal trans As System.Data.OleDb.OleDbTransaction, _
+    Public Function KalkLänge(ByVal conn As OleDb.OleDbConnection, _
+          ByVal trans As OleDb.OleDbTransaction, _
           ByVal SOid As Long, ByVal ZOid As Long, ByVal kurven As Integer _
           ) As Single
 
@@ -406,8 +406,8 @@ Public Class FunkEtAb
     ''' über Parameter
     ''' </summary>
 
-    Public Function EtAb2Einfügen(ByVal conn As System.Data.OleDb.OleDbConnection, _
-         ByVal trans As System.Data.OleDb.OleDbTransaction, _
+    Public Function EtAb2Einfügen(ByVal conn As OleDb.OleDbConnection, _
+         ByVal trans As OleDb.OleDbTransaction, _
          ByVal eaId As Long, ByVal neuOrtId As Long) As Boolean
 
         ' Splits section eaId at neuOrtId into sections 2n and 2n+1 and shares out the planned
@@ -539,8 +539,8 @@ ProzEnde:
     ''' ebenfalls gelöscht.
     ''' Löschen ist von der Wirkung her nahezu identisch mit EAUebernahmen
     ''' </summary>
-    Public Function EtAb2Löschen(ByVal conn As System.Data.OleDb.OleDbConnection, _
-            ByVal trans As System.Data.OleDb.OleDbTransaction, _
+    Public Function EtAb2Löschen(ByVal conn As OleDb.OleDbConnection, _
+            ByVal trans As OleDb.OleDbTransaction, _
             ByVal dbEtAb As EtpAbschnitt, ByVal eaId As Long) As Boolean
         ' Recurses into child 2n first. It then deletes the section and its pair sibling with
         ' their road sections, clears references to eaId, and sets the parent back to "neu".
@@ -633,8 +633,8 @@ ProzEnde:
     'ermittelt zweierlei:
     '   - Abstand für nachfolgenden Abschnitt vorgeben (Zielort)
     '   - ob Abstand zwischen letzter Einfahrt und Zielort akzeptabel
-    Public Function checkVorEtAb_Mod(ByVal conn As System.Data.OleDb.OleDbConnection, _
-       ByVal trans As System.Data.OleDb.OleDbTransaction, _
+    Public Function checkVorEtAb_Mod(ByVal conn As OleDb.OleDbConnection, _
+       ByVal trans As OleDb.OleDbTransaction, _
        ByVal dbEtAb As EtpAbschnitt, ByVal etAbId As Long) As Boolean
 
         Dim vorFound As Boolean
@@ -677,8 +677,8 @@ ProzEnde:
     ''' dbEtAbRef.PlanHoehenW, dbEtAbRef.PlanBreite,
     ''' dbEtAbRef.PlanBelag und dbEtAbRef.PlanUmgebung nach dbEtAb
     ''' </summary>
-    Public Function copyEtAb_Mod(ByVal conn As System.Data.OleDb.OleDbConnection, _
-       ByVal trans As System.Data.OleDb.OleDbTransaction, _
+    Public Function copyEtAb_Mod(ByVal conn As OleDb.OleDbConnection, _
+       ByVal trans As OleDb.OleDbTransaction, _
       ByVal dbEtAb As EtpAbschnitt, _
       ByVal eaId As Long, ByVal eaIdRef As Long, ByVal kmStandVor As Long, _
           ByVal reverse As Boolean) As Boolean

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 Imports FenvaLin.Server.DB_Daten
 
 Public Class FunkEtappe
@@ -17,8 +17,8 @@ Public Class FunkEtappe
     ''' ob nicht schon ein Simulationslauf stattgfunden hat. Wenn  schon, 
     ''' dann kann die Etappe nicht mehr gelöscht werden
     ''' </summary>
-    Public Function LöschEtp_EtAb(ByVal conn As System.Data.OleDb.OleDbConnection, _
-       ByVal trans As System.Data.OleDb.OleDbTransaction, _
+    Public Function LöschEtp_EtAb(ByVal conn As OleDb.OleDbConnection, _
+       ByVal trans As OleDb.OleDbTransaction, _
        ByVal etpId As Long) As Boolean
 
         Dim bereitLöschenEtAb As Boolean = True     'zum Start einer EtAbDel-Runde

@@ -1,6 +1,6 @@
 Imports FenvaLin
 Imports FenvaLin.Server
-Imports System.Data.OleDb
+Imports OleDb
 Imports System.Collections.SortedList '17-09-19
 
 Public Class FunkOrt

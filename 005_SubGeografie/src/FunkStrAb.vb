@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 Imports FenvaLin.Server.Simulator
 Imports FenvaLin.Server.DB_Daten
 

@@ -1212,7 +1212,7 @@ Public Class Karte
                     If Not fürTour Then
                         ' Bitmap.FromFile throws if the file is missing under PFAD. The Catch then
                         ' stops drawing the rest of the stage.
-                        grafik.DrawImage(Bitmap.FromFile(PFAD & "\Controls\KrtStartFlag.BMP"), vx1, vy1 - 28)
+                        grafik.DrawImage(Bitmap.FromFile(PFAD & "/Controls/KrtStartFlag.BMP"), vx1, vy1 - 28)
                     Else
                         v1x = vx1
                         v1y = vy1
@@ -1228,7 +1228,7 @@ Public Class Karte
                 If i = _slEtAb.Count - 1 Then
                     _slOrte.Add(smEtAb.KmStand, DBOrt.OrtId)
                     If Not fürTour Then
-                        grafik.DrawImage(Bitmap.FromFile(PFAD & "\Controls\KrtZielFlag.BMP"), vx2, vy2 - 28)
+                        grafik.DrawImage(Bitmap.FromFile(PFAD & "/Controls/KrtZielFlag.BMP"), vx2, vy2 - 28)
                     Else
                         v2x = vx2
                         v2y = vy2
@@ -1257,31 +1257,31 @@ Public Class Karte
                     ' must then hold at least three characters for Substring.
                     If DBEtAb.PBKategorie.Substring(0, 1) = "b" Then
                         If DBEtAb.PBKategorie.Substring(2, 1) = "h" Then
-                            grafik.DrawImage(Bitmap.FromFile(PFAD & "\Controls\KrtBrgHC.BMP"), vx2, vy2 - 28)
+                            grafik.DrawImage(Bitmap.FromFile(PFAD & "/Controls/KrtBrgHC.BMP"), vx2, vy2 - 28)
                         ElseIf DBEtAb.PBKategorie.Substring(2, 1) = "1" Then
-                            grafik.DrawImage(Bitmap.FromFile(PFAD & "\Controls\KrtBrgK1.BMP"), vx2, vy2 - 24)
+                            grafik.DrawImage(Bitmap.FromFile(PFAD & "/Controls/KrtBrgK1.BMP"), vx2, vy2 - 24)
                         ElseIf DBEtAb.PBKategorie.Substring(2, 1) = "2" Then
-                            grafik.DrawImage(Bitmap.FromFile(PFAD & "\Controls\KrtBrgK2.BMP"), vx2, vy2 - 20)
+                            grafik.DrawImage(Bitmap.FromFile(PFAD & "/Controls/KrtBrgK2.BMP"), vx2, vy2 - 20)
                         ElseIf DBEtAb.PBKategorie.Substring(2, 1) = "3" Then
-                            grafik.DrawImage(Bitmap.FromFile(PFAD & "\Controls\KrtBrgK3.BMP"), vx2, vy2 - 16)
+                            grafik.DrawImage(Bitmap.FromFile(PFAD & "/Controls/KrtBrgK3.BMP"), vx2, vy2 - 16)
                         ElseIf DBEtAb.PBKategorie.Substring(2, 1) = "4" Then
-                            grafik.DrawImage(Bitmap.FromFile(PFAD & "\Controls\KrtBrgK4.BMP"), vx2, vy2 - 13)
+                            grafik.DrawImage(Bitmap.FromFile(PFAD & "/Controls/KrtBrgK4.BMP"), vx2, vy2 - 13)
                         End If
                     End If
                     ' String comparison: an empty or blank category is not greater than a space,
                     ' so no icon is drawn.
                     If DBEtAb.PSKategorie > " " And i < _slEtAb.Count - 1 Then 'Except Etappe-Ziel 
-                        grafik.DrawImage(Bitmap.FromFile(PFAD & "\Controls\KrtZwSprint.BMP"), vx2, vy2 - 28)
+                        grafik.DrawImage(Bitmap.FromFile(PFAD & "/Controls/KrtZwSprint.BMP"), vx2, vy2 - 28)
                     End If
                     If DBEtAb.PSKategorie = "bon" Then
-                        grafik.DrawImage(Bitmap.FromFile(PFAD & "\Controls\KrtZwBonus.PNG"), vx2, vy2 - 26)
+                        grafik.DrawImage(Bitmap.FromFile(PFAD & "/Controls/KrtZwBonus.PNG"), vx2, vy2 - 26)
                     End If
                     If DBEtAb.VerpflAufnahme > " " Then
-                        grafik.DrawImage(Bitmap.FromFile(PFAD & "\Controls\KrtVerpflAufn.BMP"), vx2, vy2 - 26)
+                        grafik.DrawImage(Bitmap.FromFile(PFAD & "/Controls/KrtVerpflAufn.BMP"), vx2, vy2 - 26)
                     End If
 
                     If DBEtAb.ZwZeitNr > " " Then
-                        grafik.DrawImage(Bitmap.FromFile(PFAD & "\Controls\KrtZwZeit.BMP"), vx2, vy2 - 26)
+                        grafik.DrawImage(Bitmap.FromFile(PFAD & "/Controls/KrtZwZeit.BMP"), vx2, vy2 - 26)
                     End If
                 End If
                 DBEtAb.Abschließen(False)
@@ -1306,6 +1306,117 @@ Public Class Karte
 
     End Sub
 
+    ''' <summary>
+    ''' Draws the first anzahl places of _slOrte as circles of their extent, with their names.
+    ''' anzahl may exceed the places held. Returns the greatest height drawn.
+    ''' </summary>
+    Private Function DisplayOrte(ByVal anzahl As Int32, ByVal hervorheben As Boolean) As Int32
+        Dim i As Int32
+        Dim vx, vy, radius As Single
+        Dim maxHöhe As Int32
+        Dim fontO As New Font("Arial", 8)
+        Dim pinial As New SolidBrush(Color.Black)
+
+        Try
+            If hervorheben Then
+                fontO = New Font("Arial", 10, FontStyle.Bold)
+            End If
+
+            For i = 1 To smFunk.MinWert(anzahl, smFunk.MinWert(_slOrte.Count, _arrOrtKreisCnt))
+                DBOrt.SelAllById(conn, trans, _slOrte.GetByIndex(i - 1))
+                vx = (DBOrt.AbstandLgGr0 - _PosKarteLinks) * _Maßstab
+                vy = (_PosKarteOben - DBOrt.AbstandBrGr50) * _Maßstab
+                ' The circle shows the extent, at least 3 px.
+                radius = smFunk.MaxWert(3, DBOrt.Ausdehnung * _Maßstab)
+
+                If hervorheben Then
+                    _arrOrtKreis(i - 1) = New Pen(Color.Red, Dicke * 2)
+                Else
+                    _arrOrtKreis(i - 1) = New Pen(Color.Black, 2)
+                End If
+                grafik.DrawEllipse(_arrOrtKreis(i - 1), vx - radius, vy - radius, radius * 2, radius * 2)
+                grafik.DrawString(DBOrt.Name, fontO, pinial, vx + radius, vy)
+
+                maxHöhe = smFunk.MaxWert(maxHöhe, DBOrt.Höhe)
+                DBOrt.Abschließen(False)
+            Next
+
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+        End Try
+
+        Return maxHöhe
+
+    End Function
+
+    ''' <summary>
+    ''' Mode A: the surrounding places, the stage's sections as lines between their places, and
+    ''' section etAbId along its road sections coloured by gradient. Everything is read through
+    ''' trans, so a section still being built shows.
+    ''' </summary>
+    Private Sub DisplayEtAb(ByVal etAbId As Int64)
+        Dim i As Int32
+        Dim vx1, vy1, vx2, vy2 As Single
+        Dim sime As SimEtAb
+        Dim höhe1 As Int32
+        Dim linie As New Pen(Color.Blue, 1)
+        Dim strecke As Pen
+
+        Try
+            DisplayOrte(_AnzOrteUmg, False)
+
+            For i = 0 To _slEtAb.Count - 1
+                sime = CType(_slEtAb.GetByIndex(i), SimEtAb)
+                DBOrt.SelAllById(conn, trans, sime.SOId)
+                vx1 = (DBOrt.AbstandLgGr0 - _PosKarteLinks) * _Maßstab
+                vy1 = (_PosKarteOben - DBOrt.AbstandBrGr50) * _Maßstab
+                DBOrt.Abschließen(False)
+                DBOrt.SelAllById(conn, trans, sime.ZOId)
+                vx2 = (DBOrt.AbstandLgGr0 - _PosKarteLinks) * _Maßstab
+                vy2 = (_PosKarteOben - DBOrt.AbstandBrGr50) * _Maßstab
+                DBOrt.Abschließen(False)
+
+                grafik.DrawLine(linie, vx1, vy1, vx2, vy2)
+            Next
+
+            ' The road sections of the section, keyed by km stand, with their length and points.
+            _slStrAb.Clear()
+            _slStrSPu.Clear()
+            _slStrZPu.Clear()
+            DBStrAb.SelByEtAbIdSAIdSortKmSt(conn, trans, etAbId, 0, False)
+            While DBStrAb.ReadNextAll
+                _slStrAb.Add(DBStrAb.KmStand, DBStrAb.IstLg)
+                _slStrSPu.Add(DBStrAb.KmStand, DBStrAb.StartPuId)
+                _slStrZPu.Add(DBStrAb.KmStand, DBStrAb.ZielPuId)
+            End While
+            DBStrAb.Abschließen(False)
+
+            For i = 0 To _slStrAb.Count - 1
+                DBStrPkt.SelAllById(conn, trans, _slStrSPu.GetByIndex(i))
+                vx1 = (DBStrPkt.AbstandLgGr0 - _PosKarteLinks) * _Maßstab
+                vy1 = (_PosKarteOben - DBStrPkt.AbstandBrGr50) * _Maßstab
+                höhe1 = DBStrPkt.Höhe
+                DBStrPkt.Abschließen(False)
+                DBStrPkt.SelAllById(conn, trans, _slStrZPu.GetByIndex(i))
+                vx2 = (DBStrPkt.AbstandLgGr0 - _PosKarteLinks) * _Maßstab
+                vy2 = (_PosKarteOben - DBStrPkt.AbstandBrGr50) * _Maßstab
+                DBStrPkt.Abschließen(False)
+
+                ' Coloured by the gradient in percent, as the stage lines in DisplayEtappe.
+                strecke = New Pen(Color.Blue, Dicke)
+                If _slStrAb.GetByIndex(i) > 0 Then
+                    strecke.Color = fuProfil.calcFarbeNeigung((DBStrPkt.Höhe - höhe1) * 100 / _slStrAb.GetByIndex(i))
+                End If
+
+                grafik.DrawLine(strecke, vx1, vy1, vx2, vy2)
+            Next
+
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+        End Try
+
+    End Sub
+
     Private Sub DisplayProfil(ByVal smEtAb As SimEtAb, ByVal strLg As Int32, ByVal etp As Boolean)
 
         cpProf.PrepProfil()
@@ -1318,6 +1429,42 @@ Public Class Karte
                 FillProfEtAb(smEtAb.EtAbId)
             End If
         End If
+
+    End Sub
+
+    ''' <summary>
+    ''' The height profile of section etAbId from the road sections DisplayEtAb read, x in km from
+    ''' the section start. SetSkalierung must have run for Profil.
+    ''' </summary>
+    Private Sub FillProfEtAb(ByVal etAbId As Int64)
+        Dim i As Int32
+        Dim kmStart As Int32
+        Dim slProfil As New SortedList
+        Dim sime As SimEtAb
+
+        Try
+            If _slStrAb.Count > 0 Then
+                kmStart = _slStrAb.GetKey(0) - _slStrAb.GetByIndex(0)
+            End If
+
+            For i = 0 To _slStrAb.Count - 1
+                sime = New SimEtAb(conn, etAbId)
+                sime.KmStand = _slStrAb.GetKey(i) - kmStart
+                sime.IstLg = _slStrAb.GetByIndex(i)
+                DBStrPkt.SelAllById(conn, trans, _slStrSPu.GetByIndex(i))
+                sime.SOHöhe = DBStrPkt.Höhe
+                DBStrPkt.Abschließen(False)
+                DBStrPkt.SelAllById(conn, trans, _slStrZPu.GetByIndex(i))
+                sime.ZOHöhe = DBStrPkt.Höhe
+                DBStrPkt.Abschließen(False)
+                slProfil.Add(sime.KmStand, sime)
+            Next
+
+            cpProf.FillProfEtp(Profil, slProfil)
+
+        Catch ex As Exception
+            MsgBox(ex.ToString)
+        End Try
 
     End Sub
 

@@ -86,15 +86,15 @@ Public Class PicProfil
                 arrFahrer(i).BackColor = Color.White
                 Select Case i
                     Case 0
-                        arrFahrer(i).image = Image.FromFile(smSim.PFAD & "\Controls\ProfilGE.JPG")
+                        arrFahrer(i).image = Image.FromFile(smSim.PFAD & "/Controls/ProfilGE.JPG")
                     Case 1
-                        arrFahrer(i).image = Image.FromFile(smSim.PFAD & "\Controls\ProfilGR.JPG")
+                        arrFahrer(i).image = Image.FromFile(smSim.PFAD & "/Controls/ProfilGR.JPG")
                     Case 2
-                        arrFahrer(i).image = Image.FromFile(smSim.PFAD & "\Controls\ProfilRO.JPG")
+                        arrFahrer(i).image = Image.FromFile(smSim.PFAD & "/Controls/ProfilRO.JPG")
                     Case 3
-                        arrFahrer(i).image = Image.FromFile(smSim.PFAD & "\Controls\ProfilWE.JPG")
+                        arrFahrer(i).image = Image.FromFile(smSim.PFAD & "/Controls/ProfilWE.JPG")
                     Case Is > 3
-                        arrFahrer(i).image = Image.FromFile(smSim.PFAD & "\Controls\ProfilSW.JPG")
+                        arrFahrer(i).image = Image.FromFile(smSim.PFAD & "/Controls/ProfilSW.JPG")
                 End Select
             Next
         Catch ex As Exception
@@ -571,11 +571,11 @@ Public Class PicProfil
             ' Flag images resolve against the current working directory, while the rider
             ' markers load from smSim.PFAD.
             If i = 0 Then
-                grafik.DrawImage(Image.FromFile(wd & "\Controls\KrtStartFlag.BMP"), x1, y1 - 30)
+                grafik.DrawImage(Image.FromFile(wd & "/Controls/KrtStartFlag.BMP"), x1, y1 - 30)
             Else
                 ' The finish flag is drawn only when i is the last index of slEtAb.
                 If i = slEtAb.Count - 1 Then
-                    grafik.DrawImage(Image.FromFile(wd & "\Controls\KrtZielFlag.BMP"), x2, y2 - 30)
+                    grafik.DrawImage(Image.FromFile(wd & "/Controls/KrtZielFlag.BMP"), x2, y2 - 30)
                 End If
             End If
         Catch ex As Exception

@@ -73,7 +73,7 @@ Public Class CpHeliSicht
         Dim Fcnt As Integer
 
         ' This line is outside the Try, so a missing image reaches the caller.
-        cpR.Engpass.Image = Image.FromFile(smSim.PFAD & "\Controls\engpass.JPG")
+        cpR.Engpass.Image = Image.FromFile(smSim.PFAD & "/Controls/engpass.JPG")
 
         arrPkwNeutr(1) = New PictureBox
         arrPkwNeutr(2) = New PictureBox
@@ -92,8 +92,8 @@ Public Class CpHeliSicht
             cpR.ActiveLanePanel.Controls.Add(CType(arrFahrBahn(1), Control))
             arrFahrBahn(0).Location = New Point(0, 0)
 
-            arrPkwNeutr(1).Image = Image.FromFile(smSim.PFAD & "\Controls\Pkwob.jpg")
-            arrPkwNeutr(2).Image = Image.FromFile(smSim.PFAD & "\Controls\PkwobG.jpg")
+            arrPkwNeutr(1).Image = Image.FromFile(smSim.PFAD & "/Controls/Pkwob.jpg")
+            arrPkwNeutr(2).Image = Image.FromFile(smSim.PFAD & "/Controls/PkwobG.jpg")
             cpR.ActiveLanePanel.Controls.Add(CType(arrPkwNeutr(1), Control))
             cpR.ActiveLanePanel.Controls.Add(CType(arrPkwNeutr(2), Control))
 
@@ -124,27 +124,27 @@ Public Class CpHeliSicht
                     ' Jersey holders get their jersey image, and for every stage type except
                     ' "apr" a premium is added each time prepHeli runs.
                     If Cbr = smSim.StartNrGE Then
-                        arrFahrer(Cbr).image = System.Drawing.Image.FromFile(smSim.PFAD & "\Controls\trkGelb" & _TeamSuffix)
-                        arrFahrerG(Cbr).image = Image.FromFile(smSim.PFAD & "\Controls\trkGelb" & _TeamSuffixG)
+                        arrFahrer(Cbr).image = System.Drawing.Image.FromFile(smSim.PFAD & "/Controls/trkGelb" & _TeamSuffix)
+                        arrFahrerG(Cbr).image = Image.FromFile(smSim.PFAD & "/Controls/trkGelb" & _TeamSuffixG)
                         If smSim.EtpTyp <> "apr" Then smTT.addPrämie(smSim.VersionPrm, "TrkGelb", 1)
                     ElseIf Cbr = smSim.StartNrGR Then
-                        arrFahrer(Cbr).image = Image.FromFile(smSim.PFAD & "\Controls\trkGrün" & _TeamSuffix)
-                        arrFahrerG(Cbr).image = Image.FromFile(smSim.PFAD & "\Controls\trkGrün" & _TeamSuffixG)
+                        arrFahrer(Cbr).image = Image.FromFile(smSim.PFAD & "/Controls/trkGrün" & _TeamSuffix)
+                        arrFahrerG(Cbr).image = Image.FromFile(smSim.PFAD & "/Controls/trkGrün" & _TeamSuffixG)
                         If smSim.EtpTyp <> "apr" Then smTT.addPrämie(smSim.VersionPrm, "TrkGrün", 1)
                     ElseIf Cbr = smSim.StartNrRO Then
-                        arrFahrer(Cbr).image = Image.FromFile(smSim.PFAD & "\Controls\trkRot" & _TeamSuffix)
-                        arrFahrerG(Cbr).image = Image.FromFile(smSim.PFAD & "\Controls\trkRot" & _TeamSuffixG)
+                        arrFahrer(Cbr).image = Image.FromFile(smSim.PFAD & "/Controls/trkRot" & _TeamSuffix)
+                        arrFahrerG(Cbr).image = Image.FromFile(smSim.PFAD & "/Controls/trkRot" & _TeamSuffixG)
                         If smSim.EtpTyp <> "apr" Then smTT.addPrämie(smSim.VersionPrm, "TrkRot", 1)
                     ElseIf Cbr = smSim.StartNrWE Then
-                        arrFahrer(Cbr).image = Image.FromFile(smSim.PFAD & "\Controls\trkWeiss" & _TeamSuffix)
-                        arrFahrerG(Cbr).image = Image.FromFile(smSim.PFAD & "\Controls\trkWeiss" & _TeamSuffixG)
+                        arrFahrer(Cbr).image = Image.FromFile(smSim.PFAD & "/Controls/trkWeiss" & _TeamSuffix)
+                        arrFahrerG(Cbr).image = Image.FromFile(smSim.PFAD & "/Controls/trkWeiss" & _TeamSuffixG)
                         If smSim.EtpTyp <> "apr" Then smTT.addPrämie(smSim.VersionPrm, "TrkWeiss", 1)
                     Else
                         ' File name depends on the team abbreviation. If the file is missing,
                         ' FromFile throws, and the Catch skips all later riders and the
                         ' position labels.
-                        arrFahrer(Cbr).image = Image.FromFile(smSim.PFAD & "\Controls\trk" & smTeam.TeamAbk & _TeamSuffix)
-                        arrFahrerG(Cbr).image = Image.FromFile(smSim.PFAD & "\Controls\trk" & smTeam.TeamAbk & _TeamSuffixG)
+                        arrFahrer(Cbr).image = Image.FromFile(smSim.PFAD & "/Controls/trk" & smTeam.TeamAbk & _TeamSuffix)
+                        arrFahrerG(Cbr).image = Image.FromFile(smSim.PFAD & "/Controls/trk" & smTeam.TeamAbk & _TeamSuffixG)
                     End If
 
                     ' A red start number makes the icon 2 px taller with a red background.
@@ -439,7 +439,7 @@ Public Class CpHeliSicht
                                     gCprFb.DrawLine(Me.FbBegrenzRe, cpR.gpHeliFb.Location.X + 25 + strMas, cpR.gpHeliFb.Location.Y - 32, cpR.gpHeliFb.Location.X + 25 + strMas, cpR.gpHeliFb.Location.Y - 32 + cpR.gpHeli.Size.Height)
                                     smEtAb = cpR.smEtAb
                                     If smEtAb.Wind = 0 Then
-                                        cpR.WindRi.Image = System.Drawing.Image.FromFile(smSim.PFAD & "\Controls\wind_0.jpg")
+                                        cpR.WindRi.Image = System.Drawing.Image.FromFile(smSim.PFAD & "/Controls/wind_0.jpg")
                                     Else
                                         ' FaWiRichtung from -180 to 180 maps to 0..8, for
                                         ' example 90 gives 270/45 = 6. Both 0 and 8 load
@@ -447,7 +447,7 @@ Public Class CpHeliSicht
                                         ' may not be there, and FromFile then throws.
                                         cnt = ((smStand.FaWiRichtung + 180) / 45)
                                         If cnt = 0 Then cnt = 8
-                                        cpR.WindRi.Image = System.Drawing.Image.FromFile(smSim.PFAD & "\Controls\wind_" & cnt & ".jpg")
+                                        cpR.WindRi.Image = System.Drawing.Image.FromFile(smSim.PFAD & "/Controls/wind_" & cnt & ".jpg")
                                     End If
 
                                     'Sprint-Takt anpassen?

@@ -537,7 +537,7 @@ Partial Public Class CpRahmen
             ' The icon path is relative to the current directory, and Image.FromFile throws if
             ' the file is missing. The group box is expanded only when it is at its minimum
             ' height.
-            BtnProfil.Image = Image.FromFile(CurDir() + "\Controls\ARW03UP.ICO")
+            BtnProfil.Image = Image.FromFile(CurDir() + "/Controls/ARW03UP.ICO")
             gpProfil.Height = cpProf.SetPicHöhe(_ProfHMax)
             ' The picture stays 34 pixels shorter than its group box.
             Profil.Height = gpProfil.Height - 34
@@ -566,7 +566,7 @@ Partial Public Class CpRahmen
     Private Sub ProfilEtp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnProfEtp.Click
 
         If gpProfil.Height = _GrBoxHMin Then
-            BtnProfil.Image = Image.FromFile(CurDir() + "\Controls\ARW03UP.ICO")
+            BtnProfil.Image = Image.FromFile(CurDir() + "/Controls/ARW03UP.ICO")
             gpProfil.Height = cpProf.SetPicHöhe(_ProfHMax)
             Profil.Height = gpProfil.Height - 34
             toolTipp.SetToolTip(BtnProfil, TippZu)
@@ -591,7 +591,7 @@ Partial Public Class CpRahmen
     End Sub
 
 
-    Private Sub Fahrbahn_Click(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles FahrbahnAkt.MouseDown
+    Private Sub Fahrbahn_Click(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ActiveLanePanel.MouseDown
         Dim i, res As Integer
 
         ' At scale 2 the mouse coordinates are halved before the rider search. Under Option

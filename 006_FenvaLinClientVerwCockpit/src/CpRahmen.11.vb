@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 
 Imports FenvaLin.Server.Simulator
 Imports FenvaLin.Server.BackgroundCalc
@@ -86,7 +86,7 @@ Partial Public Class CpRahmen
     ''' <summary>
     ''' HMin and HMax values are heights in pixels.
     ''' </summary>
-    Private _GrBoxHMin As Integer = 32
+    Friend _GrBoxHMin As Integer = 32
     Private _TmHMax As Integer = 102
     Private _EtpHMax As Integer = 236
     Private _EtAbHMax As Integer = 248
@@ -116,7 +116,7 @@ Partial Public Class CpRahmen
     Private _SelectGrAlt As Integer = 1
     Private _changeTT As Boolean = True
 
-    Private toolTipp As ToolTip = New ToolTip
+    Friend toolTipp As ToolTip = New ToolTip
     Private TippAuf As String = "Aufklappen durch Click"
     Private TippZu As String = "Zuklappen durch Click"
     Private TippSperr As String = "keine Anzeige sinnvoll"
@@ -152,7 +152,7 @@ Partial Public Class CpRahmen
     ''' </summary>
     Private lastRefrZZ As Array = Array.CreateInstance(GetType(Boolean), 512)
 
-    Public Sub New(ByVal conDB As System.Data.OleDb.OleDbConnection, ByVal ctlIH As Object, ByVal ctlSH As Object, ByVal ctlZH As Object)
+    Public Sub New(ByVal conDB As OleDb.OleDbConnection, ByVal ctlIH As Object, ByVal ctlSH As Object, ByVal ctlZH As Object)
 
         'Hinweis: Der folgende Aufruf ist für den Windows Form-Designer erforderlich.
         InitializeComponent()

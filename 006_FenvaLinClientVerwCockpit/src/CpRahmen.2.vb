@@ -271,15 +271,17 @@ Partial Public Class CpRahmen
         Try
             mActive = False
             BtnCancel.Enabled = True
-            ' The first branch enables BtnWeiter, so the end-of-stage branch below runs only when
-            ' BtnPause was enabled and BtnWeiter was still disabled.
-            If BtnPause.Enabled = False Then    ' nach dem Start-Schritt
+            ' cancelled is True when the calculation reached the end of the stage, False after a
+            ' pause or a single step.
+            If Not cancelled Then    ' nach Pause oder Schritt
                 BtnWeiter.Enabled = True
                 BtnSchritt.Enabled = True
             End If
-            If BtnWeiter.Enabled = False Then       ' Ende
+            If cancelled Then       ' Ende
                 BtnSave.Enabled = True
                 BtnPause.Enabled = False
+                BtnWeiter.Enabled = False
+                BtnSchritt.Enabled = False
                 If _EtpTypZf Then
                     fillFahrerZf(0)
                 Else

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 Imports System.Data.SqlClient
 Imports FenvaLin.Server
 Imports FenvaLin.Server.BackgroundCalc
@@ -126,7 +126,6 @@ Partial Public Class CpRahmen
     Dim cnt As Integer
 
     ' Notifications and constraint checks are suspended while the rows are added in bulk.
-    _dsTableTm.BeginLoadData()
 
     ' Rows are appended without clearing, so each call adds one row per team.
     For cnt = 0 To smSim.TeamListObjByAbk.Count - 1
@@ -261,13 +260,13 @@ Partial Public Class CpRahmen
     ' is hidden. Any successful load restores the full height and resets the counter.
     Try
       Me.EABild.Image = _
-        Image.FromFile(CurDir() & "\Bilder\Tour" & smSim.SimJahr.ToString & "\Etappe" & smSim.SimEtpNr.ToString & "\" & _
+        Image.FromFile(CurDir() & "/Bilder/Tour" & smSim.SimJahr.ToString & "/Etappe" & smSim.SimEtpNr.ToString & "/" & _
         "ea" & smEtAb.EtAbId.ToString & ".JPG")
       StageStartGroup.Height = _EtAbHMax
       _CntBildFehl = 0
     Catch ex As Exception
       If _CntBildFehl < 3 Then
-        Me.EABild.Image = Image.FromFile(CurDir() & "\Bilder\Fahrerfeld.JPG")
+        Me.EABild.Image = Image.FromFile(CurDir() & "/Bilder/Fahrerfeld.JPG")
       Else
         StageStartGroup.Height = _EtAbHMax - EABild.Height - 4
       End If
@@ -395,7 +394,6 @@ Partial Public Class CpRahmen
             ' The table is rebuilt completely on each call.
             _dsTableGr.Clear()
 
-            _dsTableGr.BeginLoadData()
 
             For grCnt = 1 To smSim.GrpListObjByNr.Count
                 If grCnt = 1 Then
@@ -468,7 +466,6 @@ Partial Public Class CpRahmen
 
     Try
       If gpFahrer.Height > _GrBoxHMin Then
-        _dsTableFa.BeginLoadData()
         _dsTableFa.Clear()
         ' A team filter takes precedence: grp is set to 0, so only the team decides which rows are
         ' shown.

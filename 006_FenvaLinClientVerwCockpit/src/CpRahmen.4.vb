@@ -20,7 +20,6 @@ Partial Public Class CpRahmen
             If gpFahrer.Height > _GrBoxHMin Then
 
                 'Datebank leeren
-                _dsTableFa.BeginLoadData()
                 _dsTableFa.Clear()
 
                 'Felder füllen
@@ -577,7 +576,6 @@ Partial Public Class CpRahmen
 
             _dsTableSt.Clear()
 
-            _dsTableSt.BeginLoadData()
             Dim idx As Integer
             'Ablauf wie bei TT ein Objekt
             For idx = smSim.SturzListObjByZt.Count - 1 To 0 Step -1
@@ -641,7 +639,6 @@ Partial Public Class CpRahmen
             'Feld leeren
             _dsTablePa.Clear()
 
-            _dsTablePa.BeginLoadData()
             Dim idx As Integer
             'Ablauf wie bei TT ein Objekt
             For idx = smSim.PanneListObjByZt.Count - 1 To 0 Step -1
@@ -695,7 +692,6 @@ Partial Public Class CpRahmen
                 'Feld leeren
                 _dsTableVL.Clear()
 
-                _dsTableVL.BeginLoadData()
 
 
                 Dim idx As Integer
@@ -752,7 +748,6 @@ Partial Public Class CpRahmen
                 'Feld leeren
                 _dsTableAuss.Clear()
 
-                _dsTableAuss.BeginLoadData()
 
                 Dim idx As Integer
                 Dim zeit As Long

@@ -111,7 +111,6 @@ Partial Public Class CpRahmen
                                 For i = 0 To smEtAbZZ.EtAbZZListeZt.Count - 1
                                     If i = 0 Then
                                         dsTableZZ.Clear()
-                                        dsTableZZ.BeginLoadData()
                                     End If
 
                                     smZZ = smEtAbZZ.EtAbZZIdxZt(i)
@@ -221,7 +220,6 @@ Partial Public Class CpRahmen
             ' lastCountSpr.
             smEtAbSW = smSim.EtAbSWObjIdxKm(idxSprNr - 1)
 
-            _dsTableSpr.BeginLoadData()
 
             If smEtAbSW.EtAbSWListePkt.Count > 0 Then
                 pCount = smEtAbSW.EtAbSWListePkt.Count
@@ -291,7 +289,6 @@ Partial Public Class CpRahmen
         End If
 
         If Not smEtAbBW Is Nothing Then
-            _dsTableBrg.BeginLoadData()
 
             If smEtAbBW.EtAbBWListePkt.Count > 0 Then
                 pCount = smEtAbBW.EtAbBWListePkt.Count
@@ -336,7 +333,6 @@ Partial Public Class CpRahmen
     Private Sub fillEzTm()
 
         _dsTableEzTm.Clear()
-        _dsTableEzTm.BeginLoadData()
 
         Dim i, secs, msecs, tm, h, s As Integer
 
@@ -429,7 +425,6 @@ Partial Public Class CpRahmen
             Next
 
             _dsTableAFhr.Clear()
-            _dsTableAFhr.BeginLoadData()
 
             For xi = 0 To sl.Count - 1
                 smTt1 = sl.GetByIndex(xi)
@@ -460,9 +455,7 @@ Partial Public Class CpRahmen
         Dim fullTeam As Boolean
 
         _dsTableGes.Clear()
-        _dsTableGes.BeginLoadData()
         _dsTableGesNaw.Clear()
-        _dsTableGesNaw.BeginLoadData()
 
         For i = 0 To smSim.GesStListObjByZt.Count - 1
             smTT = smSim.GesStObjIdxZt(i)
@@ -612,7 +605,6 @@ Partial Public Class CpRahmen
         Dim smTeam1 As Server.Simulator.SimSimTeam
 
         _dsTableGesTm.Clear()
-        _dsTableGesTm.BeginLoadData()
 
         For i = 0 To smSim.GesStTmListObjByZt.Count - 1
             smTeam1 = smSim.GesStTmObjIdxZt(i)
@@ -666,7 +658,6 @@ Partial Public Class CpRahmen
         Dim i As Integer
 
         _dsTableGesSpr.Clear()
-        _dsTableGesSpr.BeginLoadData()
 
         For i = 0 To smSim.GesStSprListObjByPkt.Count - 1
             smTT = smSim.GesStSprObjIdxPkt(i)
@@ -697,7 +688,6 @@ Partial Public Class CpRahmen
         Dim i As Integer
 
         _dsTableGesBrg.Clear()
-        _dsTableGesBrg.BeginLoadData()
 
         For i = 0 To smSim.GesStBrgListObjByPkt.Count - 1
             smTT = smSim.GesStBrgObjIdxPkt(i)
@@ -734,7 +724,6 @@ Partial Public Class CpRahmen
 
         Try
 
-            _dsTableGesNaw.BeginLoadData()
 
             For i = 0 To smSim.GesStListObjByZt.Count - 1
                 smTT = smSim.GesStObjIdxZt(i)

@@ -5,7 +5,7 @@ Option Explicit On
 
 Imports System.Math
 
-Imports System.Data.OleDb
+Imports OleDb
 
 Imports FenvaLin.Client
 Imports FenvaLin.Client.Deklarationen
@@ -44,7 +44,7 @@ Partial Public Class CpRahmen
 
 		' The loop variable is only an index over every entry of TTListObjByStNr.
 		For uhrzeit = 0 To smSim.TTListObjByStNr.Count - 1
-			smSimTt = smSim.TTObjIdxStNr(uhrzeit)
+			smSimTt = CType(smSim.TTObjIdxStNr(uhrzeit), SimTT)
 			' The SortedList key is negative points minus start number / 100000, so sorting
 			' ascending puts the most points first. Example: 42 points and start number 7 give
 			' -42.00007; start number 123 with the same points gives -42.00123 and ranks
@@ -54,11 +54,8 @@ Partial Public Class CpRahmen
 			If smSimTt.DnaDns < "aaa" And smSimTt.PunkteAggrSum > 0 Then lstObj.Add(Math.Round(-smSimTt.PunkteAggrSum - smSimTt.StartNr / 100000, 5), smSimTt)
 		Next uhrzeit
 
-		' Clear comes before BeginLoadData, so old rows are gone before the batch load.
-		' BeginLoadData suspends notifications, index upkeep and constraints until
-		' EndLoadData.
+		' Clear removes the old rows before the new ones are added.
 		_dsTableGesAFhr.Clear()
-		_dsTableGesAFhr.BeginLoadData()
 		For idx = 0 To lstObj.Count - 1
 			smSimTt = DirectCast(lstObj.GetByIndex(idx), SimTT)
 			' dsRow is a class field reused for every row. Each NewRow must be added before
@@ -67,7 +64,7 @@ Partial Public Class CpRahmen
 			' Rank is 1-based and follows the SortedList order, so tied points still get
 			' distinct ranks.
 			dsRow("Rang") = idx + 1
-			dsRow("StNr") = FührNull(3, smSimTt.StartNr) & " " & VornameKürzen(smSimTt.FhrName, 21)
+			dsRow("StNr") = smFunk.FührNull(3, smSimTt.StartNr) & " " & smFunk.VornameKürzen(smSimTt.FhrName, 21)
 			' This reverses the key. Example: -(-42.00007) = 42.00007, and Int truncates it to
 			' 42.
 			dsRow("Pkt") = Int(-CDbl(lstObj.GetKey(idx)))
@@ -332,7 +329,8 @@ Partial Public Class CpRahmen
 		_dsTableStyleGr.BackColor = Color.LightYellow
 		_dsTableStyleGr.AlternatingBackColor = Color.LightYellow
 
-		Gruppen.TableStyles.Add(_dsTableStyleGr)
+		If Not Gruppen.TableStyles.Contains(_dsTableStyleGr) Then Gruppen.TableStyles.Add(_dsTableStyleGr)
+		Gruppen.DataSource = Nothing : Gruppen.DataSource = _dsTableGr
 
 	End Sub
 

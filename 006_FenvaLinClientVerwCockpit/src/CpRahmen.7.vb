@@ -489,7 +489,7 @@ Partial Public Class CpRahmen
             ' Icons load from CurDir(), which is the process's current working directory, not the
             ' program folder. If the working directory changes or the file is missing, FromFile
             ' throws.
-            BtnTm.Image = System.Drawing.Image.FromFile(CurDir() & "\Controls\ARW03DN.ICO")
+            BtnTm.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03DN.ICO")
             gpTeams.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnTm, TippAuf)
             ' Closing the team panel refills the rider list: by team id for EtpTypZf stages,
@@ -500,7 +500,7 @@ Partial Public Class CpRahmen
                 fillFahrer(_SelectTm, _SelectGr)
             End If
         Else
-            BtnTm.Image = System.Drawing.Image.FromFile(CurDir() & "\Controls\ARW03UP.ICO")
+            BtnTm.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03UP.ICO")
             gpTeams.Height = _TmHMax
             toolTipp.SetToolTip(BtnTm, TippZu)
         End If
@@ -531,11 +531,11 @@ Partial Public Class CpRahmen
     End Sub
     Private Sub BtnEtpClick_exec()
         If gpEtappe.Height > _GrBoxHMin Then
-            BtnEtp.Image = System.Drawing.Image.FromFile(CurDir() & "\Controls\ARW03DN.ICO")
+            BtnEtp.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03DN.ICO")
             gpEtappe.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnEtp, TippAuf)
         Else
-            BtnEtp.Image = System.Drawing.Image.FromFile(CurDir() & "\Controls\ARW03UP.ICO")
+            BtnEtp.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03UP.ICO")
             gpEtappe.Height = _EtpHMax
             toolTipp.SetToolTip(BtnEtp, TippZu)
         End If
@@ -556,16 +556,16 @@ Partial Public Class CpRahmen
 
     Private Sub BtnEtAbClick_exec()
         If StageStartGroup.Height > _GrBoxHMin Then
-            BtnEtAb.Image = System.Drawing.Image.FromFile(CurDir() & "\Controls\ARW03DN.ICO")
+            BtnEtAb.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03DN.ICO")
             StageStartGroup.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnEtAb, TippAuf)
         Else
-            BtnEtAb.Image = System.Drawing.Image.FromFile(CurDir() & "\Controls\ARW03UP.ICO")
+            BtnEtAb.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03UP.ICO")
             StageStartGroup.Height = _EtAbHMax
             ' When opening, the fixed field picture is shown while BtnStart is enabled; otherwise
             ' dispEABild sets the image.
             If BtnStart.Enabled Then
-                EABild.Image = System.Drawing.Image.FromFile(CurDir() & "\Bilder\Fahrerfeld.JPG")
+                EABild.Image = System.Drawing.Image.FromFile(CurDir() & "/Bilder/Fahrerfeld.JPG")
             Else
                 dispEABild()
             End If
@@ -588,12 +588,12 @@ Partial Public Class CpRahmen
 
     Private Sub BtnWetterClick_exec()
         If gpWetter.Height > _GrBoxHMin Then
-            BtnWetter.Image = System.Drawing.Image.FromFile(CurDir() & "\Controls\ARW03DN.ICO")
+            BtnWetter.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03DN.ICO")
             gpWetter.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnWetter, TippAuf)
 
         Else
-            BtnWetter.Image = System.Drawing.Image.FromFile(CurDir() & "\Controls\ARW03UP.ICO")
+            BtnWetter.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03UP.ICO")
             gpWetter.Height = _UmwHMax
             toolTipp.SetToolTip(BtnWetter, TippZu)
         End If
@@ -613,12 +613,12 @@ Partial Public Class CpRahmen
 
     Private Sub BtnStraßeClick_exec()
         If gpStraße.Height > _GrBoxHMin Then
-            BtnStraße.Image = System.Drawing.Image.FromFile(CurDir() & "\Controls\ARW03DN.ICO")
+            BtnStraße.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03DN.ICO")
             gpStraße.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnStraße, TippAuf)
 
         Else
-            BtnStraße.Image = System.Drawing.Image.FromFile(CurDir() & "\Controls\ARW03UP.ICO")
+            BtnStraße.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03UP.ICO")
             gpStraße.Height = _StrHMax
             toolTipp.SetToolTip(BtnStraße, TippZu)
         End If
@@ -637,12 +637,12 @@ Partial Public Class CpRahmen
     End Sub
     Private Sub BtnSprPktClick_exec()
         If SprintPointsBox.Height > _GrBoxHMin Then
-            BtnSP.Image = System.Drawing.Image.FromFile(CurDir() & "\Controls\ARW03DN.ICO")
+            BtnSP.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03DN.ICO")
             SprintPointsBox.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnSP, TippAuf)
 
         Else
-            BtnSP.Image = System.Drawing.Image.FromFile(CurDir() & "\Controls\ARW03UP.ICO")
+            BtnSP.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03UP.ICO")
             SprintPointsBox.Height = _SP_BPHMax
             toolTipp.SetToolTip(BtnSP, TippZu)
         End If
@@ -667,12 +667,12 @@ Partial Public Class CpRahmen
     ''' </summary>
     Private Sub BtnBrgPktClick_exec()
         If MountainPointsBox.Height > _GrBoxHMin Then
-            BtnBP.Image = System.Drawing.Image.FromFile(CurDir() & "\Controls\ARW03DN.ICO")
+            BtnBP.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03DN.ICO")
             MountainPointsBox.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnBP, TippAuf)
 
         Else
-            BtnBP.Image = System.Drawing.Image.FromFile(CurDir() & "\Controls\ARW03UP.ICO")
+            BtnBP.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03UP.ICO")
             MountainPointsBox.Height = _SP_BPHMax
             toolTipp.SetToolTip(BtnBP, TippZu)
         End If
@@ -684,7 +684,7 @@ Partial Public Class CpRahmen
     End Sub
     Private Sub BtnGrClick_exec()
         If gpGruppen.Height > _GrBoxHMin Then
-            BtnGrp.Image = System.Drawing.Image.FromFile(CurDir() & "\Controls\ARW03DN.ICO")
+            BtnGrp.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03DN.ICO")
             gpGruppen.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnGrp, TippAuf)
         Else
@@ -692,10 +692,10 @@ Partial Public Class CpRahmen
             ' lock icon and TippSperr. The height does not change, so every later click takes this
             ' same path until the stage type changes.
             If smSim.EtpTypZf Then
-                BtnGrp.Image = System.Drawing.Image.FromFile(CurDir() & "\Controls\MISC20.ICO")
+                BtnGrp.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/MISC20.ICO")
                 toolTipp.SetToolTip(BtnGrp, TippSperr)
             Else
-                BtnGrp.Image = System.Drawing.Image.FromFile(CurDir() & "\Controls\ARW03UP.ICO")
+                BtnGrp.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03UP.ICO")
                 gpGruppen.Height = _GrHMax
                 toolTipp.SetToolTip(BtnGrp, TippZu)
             End If
@@ -719,7 +719,7 @@ Partial Public Class CpRahmen
         locateTT()
     End Sub
 
-    Private Sub BtnFa_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnFhr.Click
+    Private Sub BtnFa_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DriverButton.Click
         BtnFhr_exec()
 
     End Sub

@@ -17,12 +17,12 @@ Partial Public Class CpRahmen
         If gpFahrer.Height > _GrBoxHMin Then
             ' Icons are loaded from Controls under the current working directory, not the program
             ' folder. A missing file makes Image.FromFile throw.
-            DriverButton.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            DriverButton.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpFahrer.Height = _GrBoxHMin
             toolTipp.SetToolTip(DriverButton, TippAuf)
         Else
             toolTipp.SetToolTip(DriverButton, TippZu)
-            DriverButton.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03UP.ICO")
+            DriverButton.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             gpFahrer.Height = _FhrHMax
             ' On expand the rider list is refilled for the current team and group, with the Zf
             ' variant taking only the team.
@@ -64,7 +64,7 @@ Partial Public Class CpRahmen
             If smSpieler.TeamId = smTT.TeamId _
             Or Not smSim.Auslieferung Then
                 toolTipp.SetToolTip(BtnTT, TippZu)
-                BtnTT.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03UP.ICO")
+                BtnTT.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
                 SubjectGroup.Height = _TTHMax
                 locatePa()
                 BtnTT.Enabled = True
@@ -110,7 +110,7 @@ Partial Public Class CpRahmen
 
         If SubjectGroup.Height > _TTHMin Then         'TT ist ausgefahren
 
-            BtnTT.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            BtnTT.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             SubjectGroup.Height = _TTHMin
             toolTipp.SetToolTip(BtnTT, TippAuf)
             ' StartNr is reset before fillTT so the grid is rebuilt without a selected rider.
@@ -147,12 +147,12 @@ Partial Public Class CpRahmen
         ' Expanded means exactly _PaHMax; any other height is treated as collapsed and is set to
         ' the maximum.
         If gpPanne.Height = _PaHMax Then
-            BtnPanne.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            BtnPanne.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpPanne.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnPanne, TippAuf)
         Else
             toolTipp.SetToolTip(BtnPanne, TippZu)
-            BtnPanne.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03UP.ICO")
+            BtnPanne.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             gpPanne.Height = _PaHMax
             gpPanne.Show()
             gpPanne.Focus()
@@ -176,12 +176,12 @@ Partial Public Class CpRahmen
 
     Private Sub BtnSturzClick_exec()
         If gpSturz.Height = _StHMax Then
-            BtnSturz.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            BtnSturz.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpSturz.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnSturz, TippAuf)
         Else
             toolTipp.SetToolTip(BtnSturz, TippZu)
-            BtnSturz.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03UP.ICO")
+            BtnSturz.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             gpSturz.Height = _StHMax
             gpSturz.Focus()
         End If
@@ -203,12 +203,12 @@ Partial Public Class CpRahmen
 
     Private Sub BtnVerlClick_exec()
         If gpVerletzung.Height = _VlHMax Then
-            BtnVerletzung.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            BtnVerletzung.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpVerletzung.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnVerletzung, TippAuf)
         Else
             toolTipp.SetToolTip(BtnVerletzung, TippZu)
-            BtnVerletzung.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03UP.ICO")
+            BtnVerletzung.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             gpVerletzung.Height = _VlHMax
             gpVerletzung.Focus()
         End If
@@ -233,12 +233,12 @@ Partial Public Class CpRahmen
 
     Private Sub BtnAussClick_exec()
         If gpAusgeschieden.Height = _AussHMax Then
-            BtnAuss.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            BtnAuss.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpAusgeschieden.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnAuss, TippAuf)
         Else
             toolTipp.SetToolTip(BtnAuss, TippZu)
-            BtnAuss.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03UP.ICO")
+            BtnAuss.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             gpAusgeschieden.Height = _VlHMax
             gpAusgeschieden.Focus()
         End If
@@ -259,7 +259,7 @@ Partial Public Class CpRahmen
 
     Private Sub BtnProfil_exec()
         If gpProfil.Height > _GrBoxHMin Then
-            BtnProfil.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            BtnProfil.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpProfil.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnProfil, TippAuf)
             BtnProfEtp.Enabled = True
@@ -269,7 +269,7 @@ Partial Public Class CpRahmen
                 BtnProfEtAb.Enabled = True
             End If
         Else
-            BtnProfil.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03UP.ICO")
+            BtnProfil.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             ' cpProf.SetPicHöhe decides the real expanded height; the picture is kept 34 pixels
             ' shorter than its group box.
             gpProfil.Height = cpProf.SetPicHöhe(_ProfHMax)
@@ -320,12 +320,12 @@ Partial Public Class CpRahmen
 
     Private Sub BtnZZ_exec()
         If ZwZtGroup.Height > _GrBoxHMin Then
-            BtnZZ.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            BtnZZ.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             ZwZtGroup.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnZZ, TippAuf)
 
         Else
-            BtnZZ.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03UP.ICO")
+            BtnZZ.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             ZwZtGroup.Height = _ZZ1_3HMax
             toolTipp.SetToolTip(BtnZZ, TippZu)
         End If
@@ -348,11 +348,11 @@ Partial Public Class CpRahmen
 
     Private Sub BtnSpr_exec()
         If SprGroup.Height > _GrBoxHMin Then
-            BtnSpr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            BtnSpr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             SprGroup.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnSpr, TippAuf)
         Else
-            BtnSpr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03UP.ICO")
+            BtnSpr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             SprGroup.Height = _SPHMax
             toolTipp.SetToolTip(BtnSpr, TippZu)
         End If
@@ -373,11 +373,11 @@ Partial Public Class CpRahmen
 
     Private Sub BtnBrg1_exec()
         If gpBrg.Height > _GrBoxHMin Then
-            BtnBrg.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            BtnBrg.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpBrg.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnBrg, TippAuf)
         Else
-            BtnBrg.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03UP.ICO")
+            BtnBrg.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             gpBrg.Height = _BPHMax
             toolTipp.SetToolTip(BtnBrg, TippZu)
         End If
@@ -399,7 +399,7 @@ Partial Public Class CpRahmen
 
     Private Sub BtnEZtTm_exec()
         If gpEndZtTm.Height <= _GrBoxHMin Then
-            BtnEZtTm.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03UP.ICO")
+            BtnEZtTm.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             gpEndZtTm.Height = _EndStTmHMax
             ' The inner grid is kept 12 pixels shorter than its group box so it fits inside the
             ' frame.
@@ -407,7 +407,7 @@ Partial Public Class CpRahmen
             toolTipp.SetToolTip(BtnEZtTm, TippZu)
             gpEndZtTm.Focus()
         Else
-            BtnEZtTm.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            BtnEZtTm.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpEndZtTm.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnEZtTm, TippAuf)
         End If
@@ -429,7 +429,7 @@ Partial Public Class CpRahmen
 
     Private Sub BtnAggrFhr_exec()
         If gpAggrFhr.Height <= _GrBoxHMin Then
-            BtnAggrFhr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03UP.ICO")
+            BtnAggrFhr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             gpAggrFhr.Height = _AggrFhrHMax
             TTaggrFhr.Height = gpAggrFhr.Height - 12
             ' Standings are filled only on expand; a collapsed panel is not refreshed.
@@ -437,7 +437,7 @@ Partial Public Class CpRahmen
             toolTipp.SetToolTip(BtnAggrFhr, TippZu)
             gpAggrFhr.Focus()
         Else
-            BtnAggrFhr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            BtnAggrFhr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpAggrFhr.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnAggrFhr, TippAuf)
         End If
@@ -471,13 +471,13 @@ Partial Public Class CpRahmen
                 BtnHeliSpurGroß.Enabled = True
                 _HeliSpurMaßstab = 1
             End If
-            BtnHeli.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03UP.ICO")
+            BtnHeli.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             gpHeli.Height = DesktopBounds.Height - 56 - gpHeli.Location.Y
             gpHeliFb.Height = gpHeli.Height - 32
             toolTipp.SetToolTip(BtnHeli, TippZu)
             cpHeli.openHeliSpuren()
             cpHeli.fillHeliSpuren(smSim, Me, _SelectTm, _SelectGr)
-            BtnHeliStr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            BtnHeliStr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             ' The time-lapse value is passed through MinWert with 3.0. CInt rounds the Single
             ' result to nearest, halves to even.
             Zeitraffer.Value = CInt(smFunk.MinWert(CSng(Zeitraffer.Value), 3.0F))
@@ -485,14 +485,14 @@ Partial Public Class CpRahmen
             _SelectTm = 0
 
         Else
-            BtnHeli.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            BtnHeli.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpHeli.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnHeli, TippAuf)
             ' Closing the helicopter panel also collapses its control panel. The control button
             ' then shows misc20 instead of an arrow, since the controls cannot open without the
             ' tracks.
             If gpHeliStr.Height <> _GrBoxHMin Then BtnHeliStr_exec()
-            BtnHeliStr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\misc20.ICO")
+            BtnHeliStr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/MISC20.ICO")
             toolTipp.SetToolTip(BtnHeliStr, TippStrAuf)
         End If
         ' Layout is resumed only for this repaint. gpHeli is left suspended again when the method
@@ -524,13 +524,13 @@ Partial Public Class CpRahmen
     Private Sub BtnGesEz_exec()
         If gpGesStEz.Height <= _GrBoxHMin Then
 
-            BtnGesStEz.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03UP.ICO")
+            BtnGesStEz.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             gpGesStEz.Height = _GesStHMax
             OverviewSingleGrid.Height = _GesStHMax - 12
             toolTipp.SetToolTip(BtnGesStEz, TippZu)
             gpGesStEz.Focus()
         Else
-            BtnGesStEz.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            BtnGesStEz.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpGesStEz.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnGesStEz, TippAuf)
         End If
@@ -554,13 +554,13 @@ Partial Public Class CpRahmen
     Private Sub BtnGesSpr_exec()
         If gpGesStSpr.Height <= _GrBoxHMin Then
 
-            BtnStSpr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03UP.ICO")
+            BtnStSpr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             gpGesStSpr.Height = _GesStSprHMax
             OverviewSpeedGrid.Height = _GesStSprHMax - 12
             toolTipp.SetToolTip(BtnStSpr, TippZu)
             gpGesStSpr.Focus()
         Else
-            BtnStSpr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            BtnStSpr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpGesStSpr.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnStSpr, TippAuf)
         End If
@@ -584,13 +584,13 @@ Partial Public Class CpRahmen
 
     Private Sub BtnGesBrg_exec()
         If gpGesStBrg.Height <= _GrBoxHMin Then
-            BtnStBrg.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03UP.ICO")
+            BtnStBrg.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             gpGesStBrg.Height = _GesStSprHMax
             OverviewBearingGrid.Height = _GesStSprHMax - 12
             toolTipp.SetToolTip(BtnStBrg, TippZu)
             gpGesStBrg.Focus()
         Else
-            BtnStBrg.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            BtnStBrg.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpGesStBrg.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnStBrg, TippAuf)
         End If
@@ -613,13 +613,13 @@ Partial Public Class CpRahmen
 
     Private Sub BtnGesNaw_exec()
         If gpGesStNaw.Height <= _GrBoxHMin Then
-            BtnStNaw.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03UP.ICO")
+            BtnStNaw.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             gpGesStNaw.Height = _GesStSprHMax
             OverviewNavigationGrid.Height = _GesStSprHMax - 12
             toolTipp.SetToolTip(BtnStNaw, TippZu)
             gpGesStNaw.Focus()
         Else
-            BtnStNaw.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            BtnStNaw.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpGesStNaw.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnStNaw, TippAuf)
         End If
@@ -642,13 +642,13 @@ Partial Public Class CpRahmen
 
     Private Sub BtnGesTm_exec()
         If gpGesStTm.Height <= _GrBoxHMin Then
-            BtnGesStEzTm.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03UP.ICO")
+            BtnGesStEzTm.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             gpGesStTm.Height = _GesStSprHMax
             OverviewTimeGrid.Height = _GesStSprHMax - 12
             toolTipp.SetToolTip(BtnGesStEzTm, TippZu)
             gpGesStTm.Focus()
         Else
-            BtnGesStEzTm.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            BtnGesStEzTm.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpGesStTm.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnGesStEzTm, TippAuf)
         End If
@@ -672,13 +672,13 @@ Partial Public Class CpRahmen
     Private Sub BtnGesAggrFhr_exec()
 
         If gpGesAggrFhr.Height <= _GrBoxHMin Then
-            BtnGesAggrFhr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03UP.ICO")
+            BtnGesAggrFhr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             gpGesAggrFhr.Height = _GesStSprHMax
             TTEzTm.Height = _GesStSprHMax - 12
             toolTipp.SetToolTip(BtnGesAggrFhr, TippZu)
             gpGesAggrFhr.Focus()
         Else
-            BtnGesAggrFhr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            BtnGesAggrFhr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpGesAggrFhr.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnGesAggrFhr, TippAuf)
         End If
@@ -704,14 +704,14 @@ Partial Public Class CpRahmen
             ' The controls open only while the helicopter panel is expanded; otherwise the click
             ' does nothing.
             If gpHeli.Height > _GrBoxHMin Then
-                BtnHeliStr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03UP.ICO")
+                BtnHeliStr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
                 gpHeliStr.Height = _HeliStrHMax
                 toolTipp.SetToolTip(BtnHeliStr, TippZu)
                 gpHeliStr.Focus()
             End If
 
         Else
-            BtnHeliStr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "\Controls\ARW03DN.ICO")
+            BtnHeliStr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpHeliStr.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnHeliStr, TippAuf)
         End If

@@ -482,6 +482,19 @@ Partial Public Class CpRahmen
     Private Sub BtnEnde_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnEnde.Click
         Me.DialogResult = DialogResult.OK
     End Sub
+    Private Sub BtnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnSave.Click
+        BtnSave.Enabled = False
+        ' Die Zielankunft ist die letzte Zwischenzeit.
+        ctZielHdl.Fortschreiben(conn, smSim, smSim.EtAbZZListObjByKm.Count)
+        fillGesamtStand("")
+        fillGesamtStSpr()
+        fillGesamtStBrg()
+        fillGesStNaw()
+        fillGesamtStandTm()
+        fillGesStAggrFhr()
+        LblGesStand.Text = "nach Etappenabschluss"
+        BtnEnde.Enabled = True
+    End Sub
 #End Region
 
 #Region " Events für Zeiten "

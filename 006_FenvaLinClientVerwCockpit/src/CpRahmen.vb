@@ -1,7 +1,7 @@
 Imports System
 Imports System.Windows
 Imports System.Data
-Imports System.Data.OleDb
+Imports OleDb
 Imports System.Drawing
 Imports System.ComponentModel
 Imports System.Windows.Forms

@@ -285,7 +285,6 @@ Public Class SimModJFDialog
         Dim FhrStNr, FhrSec, FhrMin, FhrH, FhrRest As Integer
 
         _AnzTM = 0
-        dsTableFa.BeginLoadData()
         dsTableFa.Clear()
         smTeam = smSim.TeamObjKeyAbk(abk)
         ' The first three characters of TStartNr must be numeric. They are converted implicitly to
@@ -418,7 +417,7 @@ Public Class SimModJFDialog
                 End If
             End If
             If newPmSt = True Then
-                btnOK.Enabled = True
+                btnZrck.Enabled = True
                 ' Example with 9 rows: a value of 100 raised gives +1.0 here, and each of the 8
                 ' others loses 0.125.
                 lNeu = _arrLstN.GetValue(zeile) * (newValue - 1)

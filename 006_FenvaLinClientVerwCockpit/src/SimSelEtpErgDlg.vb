@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On 
 Imports FenvaLin.Server.Simulator
 Imports FenvaLin.Server.DB_Daten
-Imports System.Data.OleDb
+Imports OleDb
 Public Class SimSelEtpErgDlg
     Private conn As OleDbConnection
     Private trans As OleDbTransaction
@@ -56,7 +56,6 @@ Public Class SimSelEtpErgDlg
             End If
         End While
         dbEtpFo.Abschließen(True)
-        FenvaLin.Server.DB_Daten.Allgemein.conn.Close()
     End Sub
 
 

@@ -55,6 +55,7 @@ Public Class StandingsForm
     Private conn As OleDb.OleDbConnection
     Private dbAllgemein As New DB_Daten.Allgemein
     Private dbEtpErg As New DB_Daten.EtpErgebnis
+    Private dbEtpFo As New DB_Daten.EtpFolge
     Private smFunk As New Simulator.SmFunktionen
     Private smSim As Simulator.SimSimulation
     Private smEtAbZZ As Simulator.SimEtAbZZ
@@ -88,10 +89,12 @@ Public Class StandingsForm
 
             Select Case TabTyp
                 Case Is < " " 'Prolog und Etappen
-                    If _EtpFoNr = 0 Then 'Prolog
+                    dbEtpFo.SelEtpIdTagByJahrLTag(DB_Daten.Allgemein.ConnectToAccess, smSim.SimJahr, _EtpFoNr + 1)
+                    dbEtpFo.Abschließen(False)
+                    If dbEtpFo.EtappeNr = 0 Then 'Prolog
                         Me.Text = "Ergebnis Prolog"
                     Else
-                        Me.Text = "Ergebnis der " & _EtpFoNr & " .Etappe (ohne Zeitgutschriften)"
+                        Me.Text = "Ergebnis der " & dbEtpFo.EtappeNr & " .Etappe (ohne Zeitgutschriften)"
                     End If
 
                 Case "EtpZeit" : Me.Text = "Ergebnis der Etappe"
@@ -325,10 +328,8 @@ Public Class StandingsForm
 
         End Select
 
-        ' Clear prevents duplicate rows on a refill. BeginLoadData suspends notifications and
-        ' constraints until EndLoadData.
+        ' Clear prevents duplicate rows on a refill.
         dsTableGes.Clear()
-        dsTableGes.BeginLoadData()
 
         ' Example: grid 3 covers indices 80..119. With 100 entries (Anz 99), Ende becomes 99. An
         ' empty list gives Anz -1, so no row is added.

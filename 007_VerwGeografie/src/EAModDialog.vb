@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 Imports FenvaLin.Server.DB_Daten
 Imports FenvaLin.Server.Simulator
 
@@ -118,7 +118,7 @@ Public Class EAModDialog
         dbOrt.SelNamHöhById(conn, trans, _EtpZOId)
         Me.EtpZielOrt.Text = dbOrt.Name
         dbOrt.Abschließen(False)
-        dbTyp.selBWbyOKA(conn, trans, "etp", "typ", _EtpCoef)
+        dbTyp.selBWbyOKA(conn, trans, "etp", "typ", _EtpTyp)
         Me.EtappeTyp.Text = dbTyp.Beschreibung
         dbTyp.Abschließen(False)
 
@@ -1001,6 +1001,9 @@ Public Class EAModDialog
                         dbEtAb.KmStand = _kmSt
                         dbEtAb.UpdIstLg0(conn, trans, _EAId, _kmSt)
                     Else
+                        ' Mono shows a form modally disabled once it was shown modeless, so the
+                        ' map of the finished section is a new one.
+                        frm = New SubGeografie.Karte("A")
                         frm.SetKarte(trans, CInt((_PosSOLg + _PosZOLg) / 2), CInt((_PosSOBr + _PosZOBr) / 2), _
                                                     CInt(_Abstand), 0, 0, _EAId, True)
                         frm.ShowDialog(Me)
@@ -1197,7 +1200,7 @@ Public Class EAModDialog
     Private Sub fillUmg()
 
         _dsTableUmg.Clear()
-        _dsTableUmg.BeginLoadData()
+        Umgebung.DataSource = Nothing
         Me.Umgebung.ColumnHeadersVisible = False
         dbTyp.selABWbyOK(conn, "eta", "umg")
         While dbTyp.ReadNextABW
@@ -1209,7 +1212,7 @@ Public Class EAModDialog
             _dsRow.Item("UmgLang") = dbTyp.Beschreibung
             _dsTableUmg.Rows.Add(_dsRow)
         End While
-        _dsTableUmg.EndLoadData()
+        Umgebung.DataSource = _dsTableUmg
         dbTyp.Abschließen(False)
 
     End Sub

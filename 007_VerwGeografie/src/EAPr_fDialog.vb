@@ -1,7 +1,7 @@
 Public Class EAPrüfDialog
 
-    Dim conn As New System.Data.OleDb.OleDbConnection
-    Private trans As System.Data.OleDb.OleDbTransaction
+    Dim conn As New OleDb.OleDbConnection
+    Private trans As OleDb.OleDbTransaction
 
     Dim dbAllgemein As New FenvaLin.Server.DB_Daten.Allgemein
     Dim dbStrAb As New FenvaLin.Server.DB_Daten.StrAbschnitt

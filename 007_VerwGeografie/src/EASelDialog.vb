@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 Imports FenvaLin.Server.DB_Daten
 Imports SubGeografie
 Imports FenvaLin.Client.VerwCockpit
@@ -1058,7 +1058,7 @@ Public Class EASelDialog
             DbEtAb.Abschließen(False)
         End While
         _dsTableEA.Clear()
-        _dsTableEA.BeginLoadData()
+        Abschnitte.DataSource = Nothing
         For intI = 0 To _anzEA - 1
             _dsRow = _dsTableEA.NewRow
             _dsRow.Item("EAId") = _arrEAId(intI)
@@ -1079,7 +1079,7 @@ Public Class EASelDialog
             DbTyp.Abschließen(False)
             _dsTableEA.Rows.Add(_dsRow)
         Next
-        _dsTableEA.EndLoadData()
+        Abschnitte.DataSource = _dsTableEA
         Abschnitte.CurrentCell = New DataGridCell(GridRowSelectedEA, 0)
         ' Places the mouse over the selected row using a 24 px header and 19 px per row, capped at
         ' 15 rows. Example: row 3 gives a Y offset of 24 + 57 + 10 below the grid top.
@@ -1136,7 +1136,7 @@ Public Class EASelDialog
     Private Sub fillUmg()
         Dim i As Integer
         _dsTableUmg.Clear()
-        _dsTableUmg.BeginLoadData()
+        Umgebung.DataSource = Nothing
         Umgebung.ColumnHeadersVisible = False
 
         DbTyp.selABWbyOK(conn, trans, "eta", "umg")
@@ -1154,7 +1154,7 @@ Public Class EASelDialog
             _dsRow.Item("UmgLang") = DbTyp.Beschreibung
             _dsTableUmg.Rows.Add(_dsRow)
         End While
-        _dsTableUmg.EndLoadData()
+        Umgebung.DataSource = _dsTableUmg
         DbTyp.Abschließen(False)
     End Sub
 

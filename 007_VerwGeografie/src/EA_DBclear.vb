@@ -1,5 +1,5 @@
 Imports FenvaLin
-Imports System.Data.OleDb
+Imports OleDb
 
 Public Class EA_DBclear
     Private dbEtAb As New Server.DB_Daten.EtpAbschnitt

@@ -155,9 +155,7 @@ Public Class EtpNeuDialog
                 _SOId = SOrte.Item(myHitTest.Row, 0)
 
                 gridSO_Select()
-                ' This runs after gridSO_Select. Writing the full town name there re-enters
-                ' SOrtName_TextChanged, which disables Coeff and clears _SOrtNameOK. Enabling
-                ' Coeff here, after that, leaves the coefficient grid usable. Clearing
+                ' This runs after gridSO_Select and leaves the coefficient grid usable. Clearing
                 ' _SOrtNameAnf makes the next edit count as a change.
                 Coeff.Enabled = True
                 _SOrtNameAnf = ""
@@ -203,10 +201,12 @@ Public Class EtpNeuDialog
                 SOrtBeschr.Text = insDepBlank(dbOrt.Beschreibung)
                 _SOAbstLg0 = dbOrt.AbstandLgGr0
                 _SOAbstBr50 = dbOrt.AbstandBrGr50
-                ' dbOrt is closed before SOrtName is written, because that assignment can re-enter
-                ' SOrtName_TextChanged, and that handler runs a new dbOrt query through fillSOrte.
-                ' The Name property is still read after the close.
+                ' dbOrt is closed before SOrtName is written, because that assignment re-enters
+                ' SOrtName_TextChanged. Taking the name as the known text first keeps that handler
+                ' from resetting the start and its coordinates. The Name property is still read
+                ' after the close.
                 dbOrt.Abschließen()
+                _SOrtNameAnf = dbOrt.Name
                 SOrtName.Text = dbOrt.Name
             Else
                 dbOrt.Abschließen()
@@ -611,7 +611,7 @@ Public Class EtpNeuDialog
             dbOrt.SelAllByKoord(conn, trans, MitPosLg, MitPosBr, AbstandLg, AbstandBr)
         End If
         _dsTableSO.Clear()
-        _dsTableSO.BeginLoadData()
+        SOrte.DataSource = Nothing
         While dbOrt.readNextAll
             If _EntfLuftL <= AbstandLg * 1.15 Then
                 _dsRow = _dsTableSO.NewRow()
@@ -636,7 +636,7 @@ Public Class EtpNeuDialog
             End If
         End If
         dbOrt.Abschließen()
-        _dsTableSO.EndLoadData()
+        SOrte.DataSource = _dsTableSO
 
     End Sub
     '---------------------------------------------------------------------
@@ -684,7 +684,7 @@ Public Class EtpNeuDialog
     Private Sub fillEtpCoef()
 
         _dsTableEtpCoef.Clear()
-        _dsTableEtpCoef.BeginLoadData()
+        Coeff.DataSource = Nothing
         ' The Auspraegung values read here become the coefficient strings matched in
         ' gridCoeff_Click.
         dbTyp.selABWbyOK(conn, "etp", "cof")
@@ -695,7 +695,7 @@ Public Class EtpNeuDialog
             _dsTableEtpCoef.Rows.Add(_dsRow)
         End While
         dbTyp.Abschließen()
-        _dsTableEtpCoef.EndLoadData()
+        Coeff.DataSource = _dsTableEtpCoef
         Coeff.CurrentRowIndex = 1
 
     End Sub
@@ -806,7 +806,7 @@ Public Class EtpNeuDialog
                           ByVal AbstandBr As Int32)
 
         _dsTableZO.Clear()
-        _dsTableZO.BeginLoadData()
+        ZOrte.DataSource = Nothing
 
         dbOrt.SelAllByKoord(conn, trans, MitPosLg, MitPosBr, AbstandLg, AbstandBr)
         Dim check As Boolean
@@ -835,7 +835,7 @@ Public Class EtpNeuDialog
             End If
         End While
         dbOrt.Abschließen()
-        _dsTableZO.EndLoadData()
+        ZOrte.DataSource = _dsTableZO
         _ZOId = False
         _EntfLuftL = 0
         ZOrtName.Text = ""

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 Imports FenvaLin.Server
 Imports SubGeografie
 
@@ -22,7 +22,7 @@ Public Class EtpSelectDialog : Inherits System.Windows.Forms.Form
     ''' Holds the last transaction begun by a button handler and is Nothing before that. The same
     ''' variable is passed to every read.
     ''' </summary>
-    Private trans As System.Data.OleDb.OleDbTransaction
+    Private trans As OleDb.OleDbTransaction
     Private dbAllgemein As New FenvaLin.Server.DB_Daten.Allgemein
     Private dbEtpFo As New FenvaLin.Server.DB_Daten.EtpFolge
     Private dbEtappe As New FenvaLin.Server.DB_Daten.Etappe
@@ -448,10 +448,10 @@ Public Class EtpSelectDialog : Inherits System.Windows.Forms.Form
 
     Private Sub fillEtappen()
 
-        ' Rows are cleared and reloaded in read order, which is north to south. BeginLoadData and
-        ' EndLoadData suspend notifications during the bulk add.
+        ' Rows are cleared and reloaded in read order, which is north to south. The grid is unbound
+        ' during the bulk add, as Mono's DataGrid shows no rows added while bound.
         _dsTable.Clear()
-        _dsTable.BeginLoadData()
+        Etappen.DataSource = Nothing
 
         dbEtappe.SelAllSortNordSüd(conn)
         ' i is local, so every refill writes the arrays from index 0 again. At most 512 stages
@@ -497,7 +497,7 @@ Public Class EtpSelectDialog : Inherits System.Windows.Forms.Form
             _dsTable.Rows.Add(_dsRow)
         Next a
 
-        _dsTable.EndLoadData()
+        Etappen.DataSource = _dsTable
 
         ' After a refill no row is selected, so the stage actions stay disabled until the next
         ' selection. btnKarte keeps its state.

@@ -1,6 +1,6 @@
 Imports FenvaLin.Server.Simulator
 Imports FenvaLin.Server.DB_Daten
-Imports System.Data.OleDb
+Imports OleDb
 Imports SubGeografie
 
 Public Class OrtModDialog
@@ -1185,7 +1185,7 @@ Public Class OrtModDialog
 
         ' 3. Ausgabe Zeilen ab _orte
         _dsTableOrt.Rows.Clear()
-        _dsTableOrt.BeginLoadData()
+        Orte.DataSource = Nothing
         _AnzOrte = 0
 
         Do While dbOrt.readNextNaBe
@@ -1201,7 +1201,7 @@ Public Class OrtModDialog
         Loop
 
         'Ladeende signalisieren
-        _dsTableOrt.EndLoadData()
+        Orte.DataSource = _dsTableOrt
         dbOrt.Abschließen(False)
 
         ' With no match, validation is switched back on for a new entry.

@@ -5,8 +5,8 @@
 Public Class TourEtpFoDialog
 
 #Region "Deklarationen"
-	Dim conn As New System.Data.OleDb.OleDbConnection
-	Dim trans As System.Data.OleDb.OleDbTransaction				 ' OleDb-Transaktion
+	Dim conn As New OleDb.OleDbConnection
+	Dim trans As OleDb.OleDbTransaction				 ' OleDb-Transaktion
 	Dim dbAllgemein As New FenvaLin.Server.DB_Daten.Allgemein  		' allgemeine Funktionen (Verbindung)
 	Dim dbTour 		As New FenvaLin.Server.DB_Daten.Tour  			' Tour
 	Dim dbEtpFo		As New FenvaLin.Server.DB_Daten.EtpFolge  		' Etappenfolge
@@ -347,6 +347,9 @@ Public Class TourEtpFoDialog
 				If TourEtpFoStZeitDlg.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 					dbEtpFo.StartZeit = _StartZeit									  ' gewählte Startzeit aus DataGrid holen
 					dbOK = dbEtpFo.UpdStartZt(conn, trans, _EtpIdFreiSel, _TourJJJJ)			
+				Else
+					trans.Rollback()												  ' ohne Startzeit nicht anfügen
+					Exit Sub
 				End If
 			Else
 				' A stage that is not a time trial starts so that it finishes at the standard
@@ -587,7 +590,7 @@ Public Class TourEtpFoDialog
 		_ZOPosBr = 0																	' latitude Ziel-Ort letzte Etappe
 
 		_dsTableEtpMod.Clear()															' Tabelle löschen und füllen
-		_dsTableEtpMod.BeginLoadData()
+		EtpMod.DataSource = Nothing
 
 		dbEtpFo.SelAllByJahrSortLfdTag(conn, trans, _TourJJJJ)							' Etappenfolge sortiert lesen										
 		_slEtpIdMod.Clear()																' sortierte Liste der Daten löschen
@@ -679,9 +682,9 @@ Public Class TourEtpFoDialog
 
 		SummeKm.Text = SummeKmMod
 
-		_dsTableEtpMod.EndLoadData()
+		EtpMod.DataSource = _dsTableEtpMod
 
-		EtpMod.CurrentCell = New DataGridCell(_anzEtpMod -1, 0)							' letzte Etappe der Folge sichtbar 
+		If _anzEtpMod > 0 Then EtpMod.CurrentCell = New DataGridCell(_anzEtpMod -1, 0)							' letzte Etappe der Folge sichtbar 
 		' The selection is cleared because rows may have moved. Delete, Map and Time stay disabled
 		' until a row is chosen again.
 		_EtpIdModSel = 0
@@ -788,7 +791,6 @@ Public Class TourEtpFoDialog
 		TstyleEtpLng.HeaderText = "Länge(km) ."
 		TstyleEtpLng.Alignment = System.Windows.Forms.HorizontalAlignment.Right
 		TstyleEtpLng.Width = 64
-		TstyleEtpLng.Format = "d"
 		_dsTableStyleEtpFrei.GridColumnStyles.Add(TstyleEtpLng)
 
 		TstyleEtpDau.MappingName = "Dauer"												' Spalte Fahrzeit
@@ -814,7 +816,7 @@ Public Class TourEtpFoDialog
 		Dim slSummeFreiIdx As New SortedList
 
 		_dsTableEtpFrei.Clear()															' Tabelle löschen und füllen
-		_dsTableEtpFrei.BeginLoadData()
+		EtpFrei.DataSource = Nothing
 
 		_slEtpIdFrei.Clear()		
 		_slSOrtIdFrei.Clear()
@@ -913,7 +915,7 @@ Public Class TourEtpFoDialog
 			dbTyp.Abschließen(False)													' setzt "IsClosed" auf True 
 			_dsTableEtpFrei.Rows.Add(_dsRow)											' Zeile in Tabelle eintragen
 		Next i
-		_dsTableEtpFrei.EndLoadData()
+		EtpFrei.DataSource = _dsTableEtpFrei
 		btnAdd.Enabled = False
 		btnIns.Enabled = False
 	End Sub

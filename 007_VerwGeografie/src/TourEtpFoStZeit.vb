@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Data.OleDb
+Imports OleDb
 Imports FenvaLin.Server
 Imports FenvaLin.Server.DB_Daten
 Imports FenvaLin.Server.Simulator

@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Imports System.Data
-Imports System.Data.OleDb
+Imports OleDb
 Imports System.Windows.Forms
 
 Imports FenvaLin.Server.DB_Daten
@@ -962,7 +962,7 @@ Public Class TourNeuDialog
 
     Private Sub fillWiSt()
         _dsTableWS.Clear()
-        _dsTableWS.BeginLoadData()                   ' Turns off notifications, index maintenance, and constraints while loading data
+        WindStärke.DataSource = Nothing
         WindStärke.ColumnHeadersVisible = False
 
         ' "klm" and "wnd" select the wind-strength list.
@@ -980,12 +980,12 @@ Public Class TourNeuDialog
         End While
         dbTyp.Abschließen(False)
 
-        _dsTableWS.EndLoadData()               ' Turns on notifications, index maintenance, and constraints after loading data
+        WindStärke.DataSource = _dsTableWS
     End Sub
 
     Private Sub fillWiRi()
         _dsTableWR.Clear()
-        _dsTableWR.BeginLoadData()                   ' Turns off notifications, index maintenance, and constraints while loading data
+        WindRichtung.DataSource = Nothing
         WindRichtung.ColumnHeadersVisible = False
 
         dbTyp.selABWbyOK(conn, "klm", "wir")
@@ -1001,7 +1001,7 @@ Public Class TourNeuDialog
         End While
         dbTyp.Abschließen(False)
 
-        _dsTableWR.EndLoadData()               ' Turns on notifications, index maintenance, and constraints after loading data
+        WindRichtung.DataSource = _dsTableWR
     End Sub
 
     ''' <summary>
@@ -1011,7 +1011,7 @@ Public Class TourNeuDialog
     Private Sub fillVBP()
 
         _dsTableVBP.Clear()
-        _dsTableVBP.BeginLoadData()                   ' Turns off notifications, index maintenance, and constraints while loading data
+        BrgPunkte.DataSource = Nothing
         BrgPunkte.ColumnHeadersVisible = False
 
         dbTyp.selABWbyOK(conn, "ver", "brg")
@@ -1024,7 +1024,7 @@ Public Class TourNeuDialog
 
         dbTyp.Abschließen(False)
 
-        _dsTableVBP.EndLoadData()               ' Turns on notifications, index maintenance, and constraints after loading data
+        BrgPunkte.DataSource = _dsTableVBP
         ' selectVBP sets _VersBPOK, so after loading all four version flags are True even when no
         ' version was stored or chosen yet.
         selectVBP()
@@ -1033,7 +1033,7 @@ Public Class TourNeuDialog
     Private Sub fillVSP()
 
         _dsTableVSP.Clear()
-        _dsTableVSP.BeginLoadData()                   ' Turns off notifications, index maintenance, and constraints while loading data
+        SprPunkte.DataSource = Nothing
         SprPunkte.ColumnHeadersVisible = False
 
         dbTyp.selABWbyOK(conn, "ver", "spr")
@@ -1046,14 +1046,14 @@ Public Class TourNeuDialog
 
         dbTyp.Abschließen(False)
 
-        _dsTableVSP.EndLoadData()               ' Turns on notifications, index maintenance, and constraints after loading data
+        SprPunkte.DataSource = _dsTableVSP
         selectVSP()
     End Sub
 
     Private Sub fillVPr()
 
         _dsTableVPr.Clear()
-        _dsTableVPr.BeginLoadData()                   ' Turns off notifications, index maintenance, and constraints while loading data
+        Prämien.DataSource = Nothing
         Prämien.ColumnHeadersVisible = False
 
         dbTyp.selABWbyOK(conn, "ver", "prm")
@@ -1066,13 +1066,13 @@ Public Class TourNeuDialog
 
         dbTyp.Abschließen(False)
 
-        _dsTableVPr.EndLoadData()               ' Turns on notifications, index maintenance, and constraints after loading data
+        Prämien.DataSource = _dsTableVPr
         selectVPr()
     End Sub
 
     Private Sub fillVAF()
         _dsTableVAF.Clear()
-        _dsTableVAF.BeginLoadData()                   ' Turns off notifications, index maintenance, and constraints while loading data
+        AnzFhr.DataSource = Nothing
         AnzFhr.ColumnHeadersVisible = False
 
         dbTyp.selABWbyOK(conn, "ver", "fhr")
@@ -1084,7 +1084,7 @@ Public Class TourNeuDialog
         End While
         dbTyp.Abschließen(False)
 
-        _dsTableVAF.EndLoadData()               ' Turns on notifications, index maintenance, and constraints after loading data
+        AnzFhr.DataSource = _dsTableVAF
         selectVAnzF()
     End Sub
 

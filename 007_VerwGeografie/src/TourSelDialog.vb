@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 
 Partial Public Class TourSelDialog
 	Inherits Form
@@ -304,6 +304,8 @@ Public Sub createTourTable()
 	_dsColumn.ColumnName = "Status"
 	_dsTable.Columns.Add(_dsColumn)
 	_dsTable.EndInit()
+	' Without new rows Mono's DataGrid does not try to edit the empty list when it gets the focus.
+	_dsTable.DefaultView.AllowNew = False
 	TJahre.DataSource = _dsTable
 
 End Sub
@@ -471,7 +473,7 @@ End Sub
 		'load data for datagrid
 		'load intern arrays
 		'Build SQL-Operation, Fill grid with elements of join result
-		_dsTable.BeginLoadData()
+		TJahre.DataSource = Nothing
 
 		' Rows are first buffered in the arrays and the reader is closed. Only then does each
 		' row get its status description from a separate dbTyp query on the same connection.
@@ -505,7 +507,7 @@ End Sub
 			_dsTable.Rows.Add(_dsRow)
 		Next
 		'anzeigen
-		_dsTable.EndLoadData()
+		TJahre.DataSource = _dsTable
 
 		' After a refill no row is selected, so of the row actions only New is enabled until a
 		' row is picked again.

@@ -377,7 +377,7 @@ GebMM.Text = ""
 GebJJJJ.Text = ""
 Größe.Text = ""
 Gewicht.Text = ""
-If Nation.CurrentRowIndex >= 0 Then Nation.UnSelect(Nation.CurrentRowIndex)
+If _dsTableNat.Rows.Count > 0 Then Nation.UnSelect(Nation.CurrentRowIndex) ' Mono's CurrentRowIndex is 0, not -1, on an empty grid
 EigBerg.Checked = False
 EigSpr.Checked = False 
 EigSprH.Checked = False 
@@ -385,6 +385,7 @@ EigAusr.Checked = False
 EigVerf.Checked = False 
 EigTmp.Checked = False 
 EigZf.Checked = False 
+EigClas.Checked = False
 End Sub
 '*****************************************************
 Private Sub HistJahr_Selected(sender As Object, e As System.EventArgs) _
@@ -800,7 +801,7 @@ End Sub
 '*****************************************************
 Private Sub btnHistDel_Click(sender As Object, e As System.EventArgs) _
 	Handles btnHistDel.Click
-dbFhrHist.FahrerId = dbFahrer.FahrerId
+dbFhrHist.FahrerId = _FhrId
 ' The history row is identified by rider and _Tourjahr, the year last chosen or typed.
 dbFhrHist.TourJahr = _Tourjahr
 trans = conn.BeginTransaction()
@@ -878,6 +879,7 @@ _dsTableFhr = new system.Data.DataTable("Fahrer")
   _dsTableFhr.Columns.Add(_dsColumn)
 ' Schema-Definition abschließen
 _dsTableFhr.EndInit()
+_dsTableFhr.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
 Fahrer.DataSource = _dsTableFhr
 End sub
 '*****************************************************
@@ -950,6 +952,7 @@ If Not _FhrSelected Then
   End While
 ' Prüfen, ob Mehrfacheinträge gefunden wurden 
   _dsTableFhr.EndLoadData()
+  _dsTableFhr.AcceptChanges() ' Mono's DataGrid shows rows loaded this way only after AcceptChanges
   ' 0 means no single rider is chosen. btnHistIns refuses to insert history while _FhrId is 0.
   If _AnzFhr <> 1 Then
     _FhrId = 0
@@ -978,6 +981,7 @@ _dsTableNat = new system.Data.DataTable("Nation")
   _dsTableNat.Columns.Add(_dsColumn)
 ' Schema-Definition abschließen
 _dsTableNat.EndInit()
+_dsTableNat.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
 Nation.DataSource = _dsTableNat
 End sub
 '*****************************************************
@@ -1041,6 +1045,7 @@ If Not _FhrSelected Then
     End If
   Next
   _dsTableNat.EndLoadData()
+  _dsTableNat.AcceptChanges() ' Mono's DataGrid shows rows loaded this way only after AcceptChanges
 ' Zeile markieren
   If rowSelected > -1 Then 
     Nation.Select(rowSelected)

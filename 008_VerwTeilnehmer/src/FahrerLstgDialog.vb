@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 Imports FenvaLin.Server.Simulator
 Imports FenvaLin.Server.DB_Daten
 
@@ -154,6 +154,7 @@ Public Class FahrerLstgDialog
         _dsColumn.ColumnName = "Status"
         _dsTable.Columns.Add(_dsColumn)
         _dsTable.EndInit()
+        _dsTable.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         TJahre.DataSource = _dsTable
     End Sub
 
@@ -210,6 +211,7 @@ Public Class FahrerLstgDialog
             _dsTable.Rows.Add(_dsRow)
         Next
         _dsTable.EndLoadData()
+        _dsTable.AcceptChanges() ' Mono's DataGrid shows rows loaded this way only after AcceptChanges
         ' Stays disabled until a row is chosen.
         btnUpd.Enabled = False
     End Sub

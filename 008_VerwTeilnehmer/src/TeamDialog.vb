@@ -331,6 +331,7 @@ Partial Public Class TeamDialog
 
     Private Sub btnArb_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnArb.Click
         'Team bearbeiten
+        _Copy = False
         btnArb.Enabled = False
         btnKop.Enabled = False
         btnDel.Enabled = False
@@ -478,6 +479,7 @@ Partial Public Class TeamDialog
         _dsColumn.ColumnName = "Jahr"
         _dsTableTm.Columns.Add(_dsColumn)
         _dsTableTm.EndInit()
+        _dsTableTm.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         Teams.DataSource = _dsTableTm
     End Sub
 
@@ -531,6 +533,7 @@ Partial Public Class TeamDialog
             _dsTableTm.Rows.Add(_dsRow)
         End While
         _dsTableTm.EndLoadData()
+        _dsTableTm.AcceptChanges() ' Mono's DataGrid shows rows loaded this way only after AcceptChanges
         dbTeam.Abschließen(False)
         clearTeamDetail()
     End Sub

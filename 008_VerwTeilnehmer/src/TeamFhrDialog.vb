@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 Imports FenvaLin.Server.DB_Daten
 Imports FenvaLin.Server.Simulator
 Imports System.Collections
@@ -236,7 +236,6 @@ Public Class TeamFhrDialog
    Private Sub gridTTV_Select()
       If GridRowSelected >= 0 Then
          _FhrIdVorl = CLng(FahrerBisher.Item(GridRowSelected, 0))
-         ' dbFahrer stays loaded with this rider; fillUpdDBTT copies roles and weight from it.
          dbOK = dbFahrer.SelAllById(conn, trans, _FhrIdVorl)
          If dbFahrer.Sperre = False Then
             btnZuordVj.Enabled = True
@@ -326,8 +325,10 @@ Public Class TeamFhrDialog
          If dbTeam.Status = "use" Then
             MessageBox.Show("Team ist bereits einer Simulation zugeordnet," & ControlChars.CrLf & "kann nicht mehr verändert werden", "Fehler Team-Auswahl", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
          Else
-            TeamNameB.Text = CStr(Teams.Item(Teams.CurrentRowIndex, 1))
-            _Tourjahr = CInt(Teams.Item(Teams.CurrentRowIndex, 2))
+            ' Name and year come from the team read above: Mono's DataGrid no longer moves
+            ' CurrentRowIndex to the clicked row once it has been refilled.
+            TeamNameB.Text = dbTeam.TeamName
+            _Tourjahr = dbTeam.TourJahr
             TourjahrB.Text = CStr(_Tourjahr)
             ' TStartNr is the base of the team's start-number block; fillTT derives the first free
             ' start number from it.
@@ -368,8 +369,10 @@ Public Class TeamFhrDialog
       If checkTeamId() Then
 
          'Spaltenüberschrift für die anderen Tabellen einrichten
-         TeamNameV.Text = CStr(Teams.Item(Teams.CurrentRowIndex, 1))
-         TourjahrV.Text = CStr(Teams.Item(Teams.CurrentRowIndex, 2))
+         dbTeam.SelAllByTmId(conn, _TeamIdV)
+         dbTeam.Abschließen()
+         TeamNameV.Text = dbTeam.TeamName
+         TourjahrV.Text = CStr(dbTeam.TourJahr)
 
          'Liste der Fahrer dieses Teams im Vorjahr erstellen
          Dim AnzTT As Integer = fillTT(_dsTableTTV, _TeamId, _slTTvorl, False)
@@ -474,7 +477,7 @@ Public Class TeamFhrDialog
             Me.Cursor = Cursors.WaitCursor
             ' _slTTzu still holds the list from before this deletion; it is re-read only after the
             ' commit.
-            If _slTTzu.Count = 8 Then
+            If _slTTzu.Count = 9 Then
                dbOK = updTeamUnVoll()
             End If
          End If
@@ -542,6 +545,7 @@ Public Class TeamFhrDialog
       _dsTableTm.Columns.Add(_dsColumn)
 
       _dsTableTm.EndInit()
+      _dsTableTm.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
       Teams.DataSource = _dsTableTm
 
    End Sub
@@ -617,6 +621,7 @@ Public Class TeamFhrDialog
          _dsTableTm.Rows.Add(_dsRow)
       Loop
       _dsTableTm.EndLoadData()
+      _dsTableTm.AcceptChanges() ' Mono's DataGrid shows rows loaded this way only after AcceptChanges
 
       dbTeam.Abschließen()
    End Sub
@@ -648,6 +653,7 @@ Public Class TeamFhrDialog
 
       _dsTableTT.EndInit()
 
+      _dsTableTT.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
       FahrerZu.DataSource = _dsTableTT
    End Sub
 
@@ -716,6 +722,7 @@ Public Class TeamFhrDialog
 
       _dsTableTTV.EndInit()
 
+      _dsTableTTV.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
       FahrerBisher.DataSource = _dsTableTTV
    End Sub
 
@@ -826,6 +833,7 @@ Public Class TeamFhrDialog
 
       _dsTableFhr.EndInit()
 
+      _dsTableFhr.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
       FahrerAlle.DataSource = _dsTableFhr
    End Sub
 
@@ -994,6 +1002,7 @@ Public Class TeamFhrDialog
       Next
 
       dsTable.EndLoadData()
+      dsTable.AcceptChanges() ' Mono's DataGrid shows rows loaded this way only after AcceptChanges
 
       If mStNr Then
          If row > 0 Then
@@ -1115,8 +1124,10 @@ Public Class TeamFhrDialog
       Loop
       dbFahrer.Abschließen()
       _dsTableFhr.EndLoadData()
+      _dsTableFhr.AcceptChanges() ' Mono's DataGrid shows rows loaded this way only after AcceptChanges
 
-      FahrerAlle.CurrentRowIndex = smFunk.MinWert(row - 1, GridRowSelectedFhr + FahrerAlle.VisibleRowCount - 2)
+      ' Mono's DataGrid throws when CurrentRowIndex is set while it has no rows.
+      If row > 0 Then FahrerAlle.CurrentRowIndex = smFunk.MinWert(row - 1, GridRowSelectedFhr + FahrerAlle.VisibleRowCount - 2)
 
    End Sub
 #End Region
@@ -1142,6 +1153,10 @@ Public Class TeamFhrDialog
       Dim fhrAbbr As Boolean
       Dim dlgRes As DialogResult
       Dim ttDelBsr As Boolean
+
+      ' The other-team check, roles, weight and debut below read dbFahrer, so it must hold this rider.
+      dbFahrer.SelAllById(conn, trans, fhrId)
+      dbFahrer.Abschließen()
 
       ' ContainsValue is needed because the keys of _slTTzu are start numbers and the rider ids
       ' are the values.

@@ -1,4 +1,4 @@
-Imports System.Data.OleDb
+Imports OleDb
 Imports FenvaLin.Server.DB_Daten
 Imports System.Resources
 
@@ -142,11 +142,11 @@ Partial Public Class TourTeamCheck
                 ' hidden. If only the large image fails, the small one stays shown.
                 _arrTrikot.GetValue(i).BorderStyle = BorderStyle.FixedSingle
                 TrikotPath = dir & "\Controls\trk" & _slTeamKf.GetByIndex(i) & "ob.JPG"
-                _arrTrikot.GetValue(i).image = System.Drawing.Image.FromFile(dir & "\Controls\trk" & _slTeamKf.GetByIndex(i) & "ob.JPG")
+                _arrTrikot.GetValue(i).image = System.Drawing.Image.FromFile(dir & "/Controls/trk" & _slTeamKf.GetByIndex(i) & "ob.JPG")
                 _arrTrikot.GetValue(i).borderstyle = BorderStyle.None
                 _arrTrikot.GetValue(i).show()
                 _arrTrikotG.GetValue(i).BorderStyle = BorderStyle.FixedSingle
-                _arrTrikotG.GetValue(i).image = System.Drawing.Image.FromFile(dir & "\Controls\trk" & _slTeamKf.GetByIndex(i) & "obG.JPG")
+                _arrTrikotG.GetValue(i).image = System.Drawing.Image.FromFile(dir & "/Controls/trk" & _slTeamKf.GetByIndex(i) & "obG.JPG")
                 _arrTrikotG.GetValue(i).borderstyle = BorderStyle.None
                 _arrTrikotG.GetValue(i).show()
             Catch ex As System.Exception
