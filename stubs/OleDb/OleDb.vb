@@ -257,8 +257,11 @@ Namespace OleDb
             Return _rdr.IsDBNull(i)
         End Function
 
+        ' Mono's reader hands a REAL column over as a Single; SQLite holds it as a Double.
         Public Function GetValue(i As Integer) As Object
-            Return _rdr.GetValue(i)
+            Dim v As Object = _rdr.GetValue(i)
+            If TypeOf v Is Single Then Return _rdr.GetDouble(i)
+            Return v
         End Function
 
         Default Public ReadOnly Property Item(name As String) As Object

@@ -299,7 +299,7 @@ Public Class DatenbankTests
     Public Sub Staende_und_Ergebnisse_mit_Dezimalzeiten()
         Dim trans = conn.BeginTransaction
         Dim st As New EtpStand
-        st.SimId = 1 : st.TTId = 4 : st.EFlfdTag = 2 : st.EtappeId = 3 : st.GesZeitSek = 3600.5 : st.StartNr = 11
+        st.SimId = 1 : st.TTId = 4 : st.EFlfdTag = 2 : st.EtappeId = 3 : st.GesZeitSek = 4898.0004137 : st.StartNr = 11
         Assert.True(st.insSimStand(conn, trans))
         st.TTId = 5 : st.StartNr = 12 : st.DnaDns = "dna" : st.AusZeit = 1234.5
         Assert.True(st.insSimStandAuss(conn, trans))
@@ -326,7 +326,7 @@ Public Class DatenbankTests
         Assert.Equal(2, st.Verletzung)
         Assert.False(st.RoteStNr)
         Assert.True(st.readNextAll)
-        Assert.Equal(3600.5, st.GesZeitSek)
+        Assert.Equal(4898.0004137, st.GesZeitSek) ' the tiebreak digits of the start number stay
         st.Abschließen()
         tm.SelAllByKey(conn, Nothing, 1, 1, 2)
         Assert.True(tm.readNextAll)
