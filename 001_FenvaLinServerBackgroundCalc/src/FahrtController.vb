@@ -89,10 +89,12 @@ Public Class FahrtController
     End Sub
 
     ''' <summary>
-    ''' The calculation waits until the cockpit has taken the report.
+    ''' The calculation waits until the cockpit has taken the report. A cockpit already closed
+    ''' takes none.
     ''' </summary>
     Private Sub Melden(ByVal aufruf As Action)
         Dim form As Control = TryCast(mCockpit, Control)
+        If form IsNot Nothing AndAlso (form.IsDisposed OrElse Not form.IsHandleCreated) Then Return
         If form IsNot Nothing AndAlso form.InvokeRequired Then
             form.Invoke(aufruf)
         Else

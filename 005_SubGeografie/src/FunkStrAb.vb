@@ -142,14 +142,14 @@ Public Class FunkStrAb
             End If
 
             ' schreiben StrAbschnitte
+            _IstLgNeu = 0
             For i = 1 To cntStrAbs
                 smStrAb = CType(SimStrAbsList.GetByIndex(i - 1), SimStrAb)
                 dbNSt.EtAbId = smStrAb.EtAbId
                 dbNSt.Belag = smStrAb.Belag
                 dbNSt.Breite = CInt(smStrAb.Breite)
                 dbNSt.IstLg = CInt(smStrAb.IstLg)
-                ' _IstLgNeu is not reset here, so km stands continue from its current value: 0,
-                ' kmStandVor 1000 and lengths 200 and 300 give 1200 and 1500.
+                ' Example: kmStandVor 1000 and lengths 200 and 300 give 1200 and 1500.
                 _IstLgNeu += smStrAb.IstLg
                 If _IstLgNeu < 0 Then
                     _kmStLfd = CInt(kmStandVor + _IstLgNeu)

@@ -391,7 +391,7 @@ Public Class TourEtpFoDialog
 
 				trans = conn.BeginTransaction()
 
-				Dim TourEtpFoStZeitDlg As New TourEtpFoStZeit(_EtpIdModSel, trans, Me)
+				Dim TourEtpFoStZeitDlg As New TourEtpFoStZeit(_EtpIdFreiSel, trans, Me)
 				If (_slTypFrei.GetByIndex(_IdxFreiSel) = "ruh" Or _slTypFrei.GetByIndex(_IdxFreiSel) = "tra") Then
 					iNr = -1														  ' Ruhe- oder Transittag
 				ElseIf _slTypFrei.GetByIndex(_IdxFreiSel) = "apr" Then
@@ -420,6 +420,9 @@ Public Class TourEtpFoDialog
 						If TourEtpFoStZeitDlg.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 							dbEtpFo.StartZeit = _StartZeit							  ' gewählte Startzeit aus DataGrid holen
 							dbOK = dbEtpFo.UpdStartZt(conn, trans, _EtpIdFreiSel, _TourJJJJ)		
+						Else
+							trans.Rollback()											  ' ohne Startzeit nicht einfügen
+							Exit Sub
 						End If
 					Else
 						dbEtpFo.StartZeit = _StandardAnkZeit.Subtract(_slDauerFrei.GetByIndex(_IdxFreiSel))

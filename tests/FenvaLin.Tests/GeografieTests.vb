@@ -154,6 +154,33 @@ Public Class GeografieTests
     End Sub
 
     <Fact>
+    Public Sub ZeitfahrenEinfügenZeigtEsUndOhneStartzeitNicht()
+        EtappeAnlegen()
+        SimDaten.Sql(conn, "UPDATE Etappe SET Status = 'frg', Typ = 'fze' WHERE EtappeId = 3")
+        SimDaten.Sql(conn, "INSERT INTO EtFolge (EFTourJahr, EFEtappeId, EFlfdTag, EFEtappeNr, EFStartZeit) VALUES (2027, 2, 1, -1, '17:30:00')")
+        Dim gezeigt As String = Nothing
+        Dim abbrechen As EventHandler = Sub(s, e)
+                                            For Each f In Application.OpenForms.OfType(Of VerwGeografie.TourEtpFoStZeit)().ToList()
+                                                gezeigt = f.Controls.Find("EtpBeschr", True)(0).Text
+                                                f.DialogResult = DialogResult.Cancel
+                                            Next
+                                        End Sub
+        AddHandler Application.Idle, abbrechen
+        Using dlg As New VerwGeografie.TourEtpFoDialog(2027)
+            dlg.Show()
+            SetzeFeld(dlg, "_EtpIdModSel", 2L)
+            SetzeFeld(dlg, "_EtpIdFreiSel", 3L)
+            SetzeFeld(dlg, "_IdxFreiSel", CType(Feld(dlg, "_slTypFrei"), SortedList).IndexOfValue("fze"))
+            SetzeFeld(dlg, "_EtpTypZf", True)
+            Aufruf(dlg, "btnIns_Click", dlg, EventArgs.Empty)
+        End Using
+        RemoveHandler Application.Idle, abbrechen
+        Assert.Equal("Flachetappe", gezeigt)
+        Assert.Equal(1L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM EtFolge"))
+        Assert.Equal(1L, SimDaten.Wert(conn, "SELECT EFlfdTag FROM EtFolge"))
+    End Sub
+
+    <Fact>
     Public Sub RuhetagWirdMitStatusUndLängeGelesen()
         Dim etp As New Etappe
         etp.SelAllEtpById(conn, Nothing, 2)
@@ -249,6 +276,24 @@ Public Class GeografieTests
         trans.Commit()
         Assert.Equal(1L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM EtAbschnitt"))
         Assert.Equal(1L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM EtAbschnitt WHERE EAStatus = 'neu'"))
+    End Sub
+
+    <Fact>
+    Public Sub RundeKopierenZähltStreckeJeAbschnittNeu()
+        EtappeAnlegen()
+        StreckeAnlegen()
+        SimDaten.Sql(conn, "UPDATE EtAbschnitt SET EAIstLg = 3000, EAStatus = 'mod' WHERE EtAbId = 1")
+        For Each id In {2, 3}
+            SimDaten.Sql(conn, "INSERT INTO EtAbschnitt (EtAbId, EAEtappeId, EAFolgeNr, EAStartOrtId, EAZielOrtId, EAPlanLg, EAIstLg, EAkmStand, EAStatus) VALUES (?, 3, ?, 3, 4, 3000, 0, 0, 'neu')", id, id + 10)
+        Next
+        ' Wie btnRkop: dieselbe FunkEtAb kopiert die Abschnitte der Runde nacheinander.
+        Dim fuEtAb As New SubGeografie.FunkEtAb
+        Dim trans = conn.BeginTransaction()
+        Assert.True(fuEtAb.copyEtAb_Mod(conn, trans, New EtpAbschnitt, 2, 1, 3000, False))
+        Assert.True(fuEtAb.copyEtAb_Mod(conn, trans, New EtpAbschnitt, 3, 1, 6000, False))
+        trans.Commit()
+        Assert.Equal(7000L, SimDaten.Wert(conn, "SELECT MIN(StrKmStand) FROM StrAbschnitt WHERE StrEAId = 3"))
+        Assert.Equal(9000L, SimDaten.Wert(conn, "SELECT MAX(StrKmStand) FROM StrAbschnitt WHERE StrEAId = 3"))
     End Sub
 
     <Fact>
