@@ -46,8 +46,13 @@ Public Class Hauptfenster
 
     Private Sub SimulationAnlegen()
         Dim eingabe As New Eingabe("Simulation anlegen", {"Tourjahr", "Teamjahr", "Name"}, Nothing)
+        Dim tourJahr, teamJahr As Short
         If eingabe.ShowDialog(Me) = DialogResult.OK Then
-            SimStart.Anlegen(Allgemein.ConnectToAccess(), CInt(eingabe.Felder(0).Text), CInt(eingabe.Felder(1).Text), eingabe.Felder(2).Text, BenutzerId)
+            If Short.TryParse(eingabe.Felder(0).Text, tourJahr) AndAlso Short.TryParse(eingabe.Felder(1).Text, teamJahr) Then
+                SimStart.Anlegen(Allgemein.ConnectToAccess(), tourJahr, teamJahr, eingabe.Felder(2).Text, BenutzerId)
+            Else
+                MsgBox("Tourjahr und Teamjahr müssen Zahlen sein.")
+            End If
         End If
         eingabe.Dispose()
     End Sub

@@ -13,9 +13,28 @@ Public Module SimStart
     ''' player, who leads the first team by short name. Returns the new SimId, 0 if it failed.
     ''' </summary>
     Public Function Anlegen(ByVal conn As OleDbConnection, ByVal tourJahr As Integer, ByVal teamJahr As Integer, ByVal name As String, ByVal benId As Long) As Long
-        Dim dbTour As New Tour, dbSim As New Simulation, dbSimTeam As New SimTeam, dbSplr As New Spieler
+        Dim dbTour As New Tour, dbSim As New Simulation, dbSimTeam As New SimTeam, dbSplr As New Spieler, dbTeam As New Team
         Dim trans As OleDbTransaction
+        Dim nameVergeben As Boolean = False
 
+        If name = "" Then
+            MsgBox("Bitte einen Namen für die Simulation angeben.")
+            Return 0
+        End If
+        dbSim.SelNameByName(conn, name)
+        While dbSim.readNextName()
+            If dbSim.Name = name Then nameVergeben = True
+        End While
+        If nameVergeben Then
+            MsgBox("Der Name " & name & " ist schon vergeben.")
+            Return 0
+        End If
+        dbTeam.SelAllByJahr(conn, Nothing, teamJahr)
+        If Not dbTeam.ReadNextTmId() Then
+            MsgBox("Das Teamjahr " & teamJahr & " hat keine Teams.")
+            Return 0
+        End If
+        dbTeam.Abschließen()
         dbTour.selVersByJahr(conn, tourJahr)
         dbTour.Abschließen(False)
         dbSim.Name = name : dbSim.TourJahr = tourJahr : dbSim.TeamJahr = teamJahr : dbSim.LeiterId = benId
@@ -30,10 +49,7 @@ Public Module SimStart
         dbSplr.SelSpIdByBenIdSimId(conn, dbSimTeam.SimId, benId)
         dbSplr.Abschließen()
         dbSimTeam.SelNamenBySimIdSortAbk(conn, dbSimTeam.SimId)
-        If Not dbSimTeam.readNextNamen() Then
-            MsgBox("Das Teamjahr " & teamJahr & " hat keine Teams.")
-            Return 0
-        End If
+        dbSimTeam.readNextNamen()
         dbSimTeam.Abschließen(False)
         dbSplr.TeamId = dbSimTeam.TeamId
         dbSimTeam.SpielerId = dbSplr.SpielerId

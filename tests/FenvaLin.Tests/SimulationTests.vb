@@ -30,6 +30,30 @@ Public Class SimulationTests
     End Sub
 
     <Fact>
+    Public Sub Anlegen_VergebenerNameOderTeamjahrOhneTeams_SchreibtNichts()
+        Dim conn = TestDb.Neu()
+        SimDaten.Anlegen(conn)
+        SimStart.Anlegen(conn, SimDaten.Jahr, SimDaten.Jahr, "Testlauf", 1)
+        Dim meldungen As New List(Of String)
+        Dim uhr As New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler uhr.Tick, Sub()
+                                 For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible And f.GetType().Name = "MessageBoxForm").ToList()
+                                     meldungen.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
+                                     box.Close()
+                                 Next
+                             End Sub
+        uhr.Start()
+        Assert.Equal(0L, SimStart.Anlegen(conn, SimDaten.Jahr, SimDaten.Jahr, "Testlauf", 1))
+        Assert.Equal(0L, SimStart.Anlegen(conn, SimDaten.Jahr, SimDaten.Jahr + 1, "Zweiter Lauf", 1))
+        uhr.Stop()
+
+        Assert.Equal({"Der Name Testlauf ist schon vergeben.", "Das Teamjahr 2031 hat keine Teams."}, meldungen)
+        Assert.Equal(1L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM Simulation"))
+        Assert.Equal(1L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM Spieler WHERE TeamId = 101"))
+        Assert.Equal(2L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM SimTeam"))
+    End Sub
+
+    <Fact>
     Public Sub TagVorbereiten_ErsterTagUndTagNachDemRuhetag()
         Dim conn = TestDb.Neu()
         SimDaten.Anlegen(conn)
