@@ -245,12 +245,13 @@ Public Class Etappe
                 _Beschr = rst.GetString(rst.GetOrdinal("Beschreibung"))
                 _SOId = rst.GetInt32(rst.GetOrdinal("StartOrtId"))
                 _ZOId = rst.GetInt32(rst.GetOrdinal("ZielOrtId"))
-                ' The map coordinates, the status and the length are read for every type, but the
-                ' remaining columns are read only for riding stages.
+                ' The map coordinates, the status, the length and the riding time are read for every
+                ' type, but the remaining columns are read only for riding stages.
                 _KarteLg0 = rst.GetInt32(rst.GetOrdinal("KarteLg0"))
                 _KarteBr50 = rst.GetInt32(rst.GetOrdinal("KarteBr50"))
                 _Status = rst.GetString(rst.GetOrdinal("Status"))
                 _IstLg = rst.GetInt32(rst.GetOrdinal("IstLg"))
+                _Fahrzeit = rst.GetDateTime(rst.GetOrdinal("Fahrzeit")).TimeOfDay
                 If _Typ <> "ruh" And _Typ <> "tra" Then
                     Try
                         _Coeff = rst.GetString(rst.GetOrdinal("Coeff"))
@@ -258,7 +259,6 @@ Public Class Etappe
                         ' do nothing 
                     End Try
                     _HDiff = rst.GetInt16(rst.GetOrdinal("HöheDiff"))
-                    _Fahrzeit = rst.GetDateTime(rst.GetOrdinal("Fahrzeit")).TimeOfDay
                     _PlanLg = rst.GetInt32(rst.GetOrdinal("PlanLg"))
                     _KalkLg = rst.GetInt32(rst.GetOrdinal("KalkLg"))
                     _Abstand = rst.GetInt32(rst.GetOrdinal("Abstand"))
@@ -317,7 +317,6 @@ Public Class Etappe
                 ' selects too few columns for it.
                 _EtpId = rst.GetInt32(rst.GetOrdinal("EtappeId"))
                 _Typ = rst.GetString(rst.GetOrdinal("Typ"))
-                If _Typ <> "ruh" And _Typ <> "tra" Then
                     Try
                         _Coeff = rst.GetString(rst.GetOrdinal("Coeff"))
                     Catch ex As Exception
@@ -336,7 +335,6 @@ Public Class Etappe
                     _KalkLg = rst.GetInt32(rst.GetOrdinal("KalkLg"))
                     _Abstand = rst.GetInt32(rst.GetOrdinal("Abstand"))
                     _Rundkurs = rst.GetBoolean(rst.GetOrdinal("Rundkurs"))
-                End If
             Else
                 _EtpId = Nothing
                 _Typ = Nothing

@@ -339,9 +339,9 @@ INSERT INTO Benutzer (BenutzerId, Name, Rolle) VALUES (1, 'Spielleiter', 'adm');
 
 -- Places for the rest day and the transfer day. Distances in metres from longitude 0 and latitude 50.
 INSERT INTO Ort (OrtId, Ortsname, KoorLg_Grad, KoorLg_Min, KoorLg_Sek, AbstandLgGrad0, KoorBr_Grad, KoorBr_Min, KoorBr_Sek, AbstandBrGrad50, Höhe, Ausdehnung, Beschreibung)
-    VALUES (1, 'Paris', 2, 21, 0, 171812, 48, 51, 0, -127788, 35, 5, 'Hauptstadt');
+    VALUES (1, 'Paris', 2, 21, 0, 171812, 48, 51, 0, -127788, 35, 5000, 'Hauptstadt');
 INSERT INTO Ort (OrtId, Ortsname, KoorLg_Grad, KoorLg_Min, KoorLg_Sek, AbstandLgGrad0, KoorBr_Grad, KoorBr_Min, KoorBr_Sek, AbstandBrGrad50, Höhe, Ausdehnung, Beschreibung)
-    VALUES (2, 'Lyon', 4, 50, 0, 374479, 45, 45, 0, -472260, 170, 3, 'Stadt an der Rhone');
+    VALUES (2, 'Lyon', 4, 50, 0, 374479, 45, 45, 0, -472260, 170, 3000, 'Stadt an der Rhone');
 
 -- Rest day and transfer day: stages without a race, which the stage order may use more than once.
 INSERT INTO Etappe (EtappeId, StartOrtId, ZielOrtId, Typ, Coeff, PlanLg, KalkLg, IstLg, HöheDiff, Beschreibung, KarteLg0, KarteBr50, Abstand, Fahrzeit, Rundkurs, Status)

@@ -433,7 +433,6 @@ If Jahr.Text.Length = 4 Then
     btnHistDel.Enabled = False
     Me.AcceptButton = btnHistIns
   End If  
-  btnHistIns.Enabled = True
   PlatzGes.Focus()  
 End If
 End Sub

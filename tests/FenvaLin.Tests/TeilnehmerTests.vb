@@ -181,16 +181,19 @@ Public Class TeilnehmerTests
             Assert.Equal(1L, Wert("SELECT Tempo FROM Fahrer WHERE FahrerId = ? AND Herkunft = 'NED'", dekker))
             Assert.Equal(1L, Wert("SELECT RoTempo FROM TourTeilnehmer WHERE FahrerId = ?", dekker))
 
-            ' Historie des allein gefundenen Fahrers ergänzen, ändern und löschen.
+            ' Historie des allein gefundenen Fahrers ergänzen, ändern und löschen; für ein Jahr mit
+            ' Historie wird das Einfügen nicht mehr angeboten.
             Eingeben(dlg, "FhrName", "Claassen")
-            Eingeben(dlg, "Jahr", "2025")
+            Eingeben(dlg, "Jahr", "2026")
             Eingeben(dlg, "PlatzGes", "12")
             Drücken(dlg, "btnHistIns")
-            Feld(Of ListBox)(dlg, "HistJahr").SelectedItem = "2025"
+            Wählen(dlg, "Fahrer", "FName", "Claassen")
+            Assert.False(Feld(Of Button)(dlg, "btnHistIns").Enabled)
+            Feld(Of ListBox)(dlg, "HistJahr").SelectedItem = "2026"
             Eingeben(dlg, "PlatzGes", "8")
             Drücken(dlg, "btnHistUpd")
-            Assert.Equal(8L, Wert("SELECT PlatzGesamt FROM FahrerHistorie WHERE FahrerId = ? AND Tourjahr = 2025", id))
-            Feld(Of ListBox)(dlg, "HistJahr").SelectedItem = "2025"
+            Assert.Equal(8L, Wert("SELECT PlatzGesamt FROM FahrerHistorie WHERE FahrerId = ? AND Tourjahr = 2026", id))
+            Feld(Of ListBox)(dlg, "HistJahr").SelectedItem = "2026"
             Drücken(dlg, "btnHistDel")
             Assert.Equal(0L, Wert("SELECT COUNT(*) FROM FahrerHistorie"))
 
