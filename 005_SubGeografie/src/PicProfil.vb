@@ -460,10 +460,13 @@ Public Class PicProfil
     End Function
 
     Public Sub SetSkalierung(ByVal prof As PictureBox, ByVal StrLänge As Int64, ByVal maxHöhe As Integer)
-        ' CreateGraphics draws straight onto the control, so anything drawn is lost when it
-        ' repaints. This call must come before any Fill routine, because they all draw through
+        ' The profile is drawn into the box's image, which the box paints again on every repaint,
+        ' so the box's own later paints do not wipe it. A new image is made only when the box has
+        ' another size. This call must come before any Fill routine, because they all draw through
         ' grafik.
-        grafik = prof.CreateGraphics
+        If prof.Image Is Nothing OrElse prof.Image.Size <> prof.ClientSize Then prof.Image = New Bitmap(prof.ClientSize.Width, prof.ClientSize.Height)
+        grafik = Graphics.FromImage(prof.Image)
+        prof.Invalidate()
 
         'Steigung -- Start-Ziel Tacho
         XPntKm = CSng((prof.Width - 60) / CDbl(StrLänge) * 1000)

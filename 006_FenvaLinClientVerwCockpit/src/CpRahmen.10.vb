@@ -559,6 +559,8 @@ Partial Public Class CpRahmen
         gpProfil.Text = gpProfil.Text.Substring(0, 15) & "Etappen-Abschnitt"
         BtnProfEtAb.Enabled = False
         gpProfil.Refresh()
+        ' A new image, so the section view is not drawn over the stage view.
+        Profil.Image = Nothing
 
         cpProf.FillProfEtAb(smSim, Profil)
 
