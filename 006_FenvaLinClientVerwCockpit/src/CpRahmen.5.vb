@@ -302,6 +302,8 @@ Partial Public Class CpRahmen
                     Dim i, rang As Integer
                     gpBrg.Text = gpBrg.Text.Substring(0, 18) & " " & smEtAbBW.KmStand / 1000
 
+                    ' Unbound while filling: Mono's read-only grid misses a first row in an empty table.
+                    BrgGrid.DataSource = Nothing
                     _dsTableBrg.Clear()
                     rang = 1
                     For i = 0 To smEtAbBW.EtAbBWListePkt.Count - 1
@@ -316,6 +318,7 @@ Partial Public Class CpRahmen
                         rang += 1
 
                     Next
+                    BrgGrid.DataSource = _dsTableBrg
 
                 End If
 
@@ -424,6 +427,8 @@ Partial Public Class CpRahmen
                 End If
             Next
 
+            ' Unbound while filling: Mono's read-only grid misses a first row added to an empty table.
+            TTaggrFhr.DataSource = Nothing
             _dsTableAFhr.Clear()
 
             For xi = 0 To sl.Count - 1
@@ -438,6 +443,7 @@ Partial Public Class CpRahmen
             Next
 
             _dsTableAFhr.EndLoadData()
+            TTaggrFhr.DataSource = _dsTableAFhr
 
         End If
 
@@ -687,6 +693,8 @@ Partial Public Class CpRahmen
     Private Sub fillGesamtStBrg()
         Dim i As Integer
 
+        ' Unbound while filling: Mono's read-only grid misses a first row added to an empty table.
+        OverviewBearingGrid.DataSource = Nothing
         _dsTableGesBrg.Clear()
 
         For i = 0 To smSim.GesStBrgListObjByPkt.Count - 1
@@ -712,6 +720,7 @@ Partial Public Class CpRahmen
         Next
 
         _dsTableGesBrg.EndLoadData()
+        OverviewBearingGrid.DataSource = _dsTableGesBrg
 
     End Sub
 

@@ -54,7 +54,9 @@ Partial Public Class CpRahmen
 			If smSimTt.DnaDns < "aaa" And smSimTt.PunkteAggrSum > 0 Then lstObj.Add(Math.Round(-smSimTt.PunkteAggrSum - smSimTt.StartNr / 100000, 5), smSimTt)
 		Next uhrzeit
 
-		' Clear removes the old rows before the new ones are added.
+		' Clear removes the old rows before the new ones are added. The grid is unbound while
+		' filling: Mono's read-only grid misses a first row added to an empty table.
+		GesAggrFhr.DataSource = Nothing
 		_dsTableGesAFhr.Clear()
 		For idx = 0 To lstObj.Count - 1
 			smSimTt = DirectCast(lstObj.GetByIndex(idx), SimTT)
@@ -71,6 +73,7 @@ Partial Public Class CpRahmen
 			_dsTableGesAFhr.Rows.Add(dsRow)
 		Next idx
 		_dsTableGesAFhr.EndLoadData()
+		GesAggrFhr.DataSource = _dsTableGesAFhr
 
 	End Sub
 

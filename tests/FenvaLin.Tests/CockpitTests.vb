@@ -163,6 +163,7 @@ Public Class CockpitTests
     Private sim As SimSimulation
     Private dialoge As New List(Of String)
     Private dialogPrüfen As Action(Of Form)
+    Private datenÄndern As Action(Of OleDb.OleDbConnection)
     Private imLauf As Boolean = True
 
     Private Shared Function K(Of T As Control)(frm As Form, name As String) As T
@@ -207,6 +208,7 @@ Public Class CockpitTests
         Next
         Dim conn = TestDb.Neu()
         SimDaten.Anlegen(conn)
+        If datenÄndern IsNot Nothing Then datenÄndern(conn)
         Dim simId = FenvaLin.Client.SimStart.Anlegen(conn, SimDaten.Jahr, SimDaten.Jahr, "Testlauf", 1)
         Dim ini = FenvaLin.Client.SimStart.TagVorbereiten(conn, simId)
         sim = ini.smSim
@@ -350,11 +352,17 @@ Public Class CockpitTests
 
     ''' <summary>
     ''' Im Ziel alle Zwischenzeiten und Sprintpunkte; nach Sichern der Gesamtstand nach Zeit und der
-    ''' Teams und die gesicherten Tage.
+    ''' Teams und die gesicherten Tage. Die Bergwertung (Kategorie 4, ein Platz) und der zum Ausreißen
+    ''' geschickte Fahrer stehen vorn in ihren Rastern, die jede Zeile ihrer Tabelle zeigen.
     ''' </summary>
     <Fact>
     Public Sub ErgebnisseImZielUndNachDemSichern()
-        Dim zeilen As New List(Of String)
+        Dim zeilen As New List(Of String), einzeln As New List(Of String)
+        datenÄndern = Sub(c)
+                          SimDaten.Sql(c, "UPDATE EtAbschnitt SET EAPBKategorie = 'bk4' WHERE EtAbId = 101")
+                          ' Zeitlimit 100 %: kein Fahrer scheidet nach dem Ausreißen im Ziel aus
+                          SimDaten.Sql(c, "UPDATE Typ SET Wert = 100 WHERE Objekt = 'lmt'")
+                      End Sub
         dialogPrüfen = Sub(f)
                            For Each g In f.Controls.OfType(Of DataGrid).Where(Function(x) x.DataSource IsNot Nothing)
                                Dim tab = CType(g.DataSource, DataTable)
@@ -367,6 +375,11 @@ Public Class CockpitTests
         Dim meldungen = ImCockpit(
             Sub(cp)
                 imLauf = False
+                ZeileKlicken(K(Of DataGrid)(cp, "Teams"), "AAA")
+                ZeileKlicken(K(Of DataGrid)(cp, "Fahrer"), "013")
+                K(Of Button)(cp, "BtnFreeze").PerformClick()
+                K(Of CheckBox)(cp, "AufgAusr").Checked = True
+                K(Of Button)(cp, "BtnAkt").PerformClick()
                 K(Of CheckBox)(cp, "SimGsAuto").Checked = False
                 sim.TaktSimGeschw = TimeSpan.Zero
                 K(Of Button)(cp, "BtnWeiter").PerformClick()
@@ -375,6 +388,10 @@ Public Class CockpitTests
                 K(Of Button)(cp, "BtnZZall").PerformClick()
                 K(Of Button)(cp, "BtnSprAll").PerformClick()
                 K(Of Button)(cp, "BtnSave").PerformClick()
+                For Each g In {"TTBrg", "GesStBrg", "TTaggrFhr", "GesAggrFhr"}.Select(Function(n) K(Of DataGrid)(cp, n))
+                    Dim tab = CType(g.DataSource, DataTable)
+                    einzeln.Add(g.VisibleRowCount - tab.Rows.Count & " " & CStr(tab.Rows(0)("StNr")))
+                Next
                 For Each knopf In {"BtnGesDlg", "BtnGesTmDlg", "BtnEtpDlg"}
                     Klick(K(Of Button)(cp, knopf), 2, 2)
                 Next
@@ -392,6 +409,9 @@ Public Class CockpitTests
         Assert.StartsWith("18 1|" & sim.smFunk.FührNull(3, sieger.StartNr) & " Test Fahrer" & sieger.StartNr & "|0:" & zielZeit.ToString("mm\:ss") & "|", zeilen(2))
         Assert.StartsWith("2 1|", zeilen(3))
         Assert.Equal("1. Etappe", zeilen(4))
+        Dim berg = CType(CType(sim.EtAbBWObjIdxKm(0), SimEtAbBW).EtAbBWObjIdxPl(0), SimTT).StartNr
+        Dim bergZeile = "0 " & sim.smFunk.FührNull(3, berg) & " Test Fahrer" & berg
+        Assert.Equal({bergZeile, bergZeile, "0 013 Test Fahrer13", "0 013 Test Fahrer13"}, einzeln.ToArray())
     End Sub
 
     ''' <summary>Die Gruppenliste zeigt auch nach vielen Takten ihren Kopf und ihre Zeilen.</summary>
