@@ -720,9 +720,10 @@ Public Class CpHeliSicht
                 ' Same 22-character rule as the helicopter title.
                 cpR.gpHeliStr.Text = cpR.gpHeliStr.Text.Substring(0, 22) & "Gruppe " & CStr(grp)
 
-                ' Refresh repaints the group box now, so its pending paint does not wipe the
-                ' map drawn next.
+                ' Refresh repaints the group box now and invalidates the picture box in it; Update
+                ' paints that too, so no pending paint wipes the map drawn next.
                 cpR.gpHeliStr.Refresh()
+                cpR.StreckeAkt.Update()
                 gCprStr.Clear(System.Drawing.Color.White)
 
                 smStrAb = smSim.StrAbObjKeyKm(smSim.StrAbKmKeyId(smStand.StrAbId))
