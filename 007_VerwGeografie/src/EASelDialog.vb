@@ -706,6 +706,7 @@ Public Class EASelDialog
                 Next
                 FrmFortschritt.Hide()
                 EAMod.ShowDialog(Me)
+                EAMod.Dispose()
                 fillEtAb()
                 DbTyp.selBWbyOKA(conn, trans, "etp", "sta", _EtpStatus)
                 EtpStat.Text = DbTyp.Beschreibung
