@@ -771,7 +771,7 @@ Public Class EASelDialog
             If DbOK Then
                 EtAbMitLg.SelAllByEtpIdKmNoErsSortKm(conn, trans, _EtpId, HKmSt)
                 EtAbMitLg.ReadNextAll()
-                If DbEtAb.Status <> "neu" Then
+                If EtAbMitLg.Status <> "neu" Then
                     MsgBox("kein passender Etappenabschnitt für Teilung gefunden")
                 Else
                     FolgeEAId = EtAbMitLg.EtAbId
@@ -786,7 +786,7 @@ Public Class EASelDialog
         ' and is marked "mod". HKmSt then moves on, so the next pass continues after it. The last
         ' index was handled above, hence Count - 2.
         For i = 0 To WechselLgStand.Count - 2
-
+            If Not DbOK Then Exit For
             DbEtAb.SelAllByEtpIdKmNoErsSortKm(conn, trans, _EtpId, HKmSt)
             DbEtAb.ReadNextAll()
 
@@ -805,13 +805,13 @@ Public Class EASelDialog
                 If DbOK Then
                     EtAbMitLg.SelAllByEtpIdKmNoErsSortKm(conn, trans, _EtpId, HKmSt)
                     EtAbMitLg.ReadNextAll()
-                    If DbEtAb.Status <> "neu" Then
+                    If EtAbMitLg.Status <> "neu" Then
                         MsgBox("kein passender Etappenabschnitt für Teilung gefunden")
                     Else
                         FolgeEAId = EtAbMitLg.EtAbId
                         DbOK = FuEtAb.synchroPlanLg(conn, trans, FolgeEAId, AbschnKmStand)
                         EtAbMitLg.Abschließen(False)
-                        DbOK = FuEtAb.copyEtAb_Mod(conn, trans, DbEtAb, FolgeEAId, EtAbRkId, HKmSt, False)
+                        If DbOK Then DbOK = FuEtAb.copyEtAb_Mod(conn, trans, DbEtAb, FolgeEAId, EtAbRkId, HKmSt, False)
                         If DbOK Then
                             EtAbMitLg.UpdStatus(conn, trans, FolgeEAId, "mod")
                             HKmSt = FuEtAb.KmStand
