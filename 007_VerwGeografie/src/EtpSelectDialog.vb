@@ -227,6 +227,7 @@ Public Class EtpSelectDialog : Inherits System.Windows.Forms.Form
         Dim form1 As New EASelDialog(_EtpId)
         Dim reply As DialogResult
         reply = form1.ShowDialog(Me)
+        form1.Dispose()
 
         Me.Show()
         fillEtappen()
