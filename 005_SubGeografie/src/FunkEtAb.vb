@@ -489,8 +489,8 @@ Public Class FunkEtAb
                             dbEtAb.StartOrtId = _SOId
                             dbEtAb.ZielOrtId = neuOrtId
                             ' Example: PlanLg 1000 with distances 30 and 70 gives 300 and 700. A
-                            ' first distance of 0 gives the first half 100 and the second the full
-                            ' length.
+                            ' first distance of 0 gives the first half 100 and the second the other
+                            ' 900.
                             If LgOrtMod = 0 Then
                                 dbEtAb.PlanLg = 100
                             Else
@@ -515,7 +515,7 @@ Public Class FunkEtAb
                             dbEtAb.EtAbFolgeNr = CLng(_FoNr * 2 + 1)
                             dbEtAb.StartOrtId = neuOrtId
                             dbEtAb.ZielOrtId = _ZOId
-                            dbEtAb.PlanLg = CInt(_PlanLg * LgModOrt / (LgOrtMod + LgModOrt))
+                            dbEtAb.PlanLg = _PlanLg - dbEtAb.PlanLg
                             dbEtAb.NeutrLg = strRestLg
                             dbEtAb.KmStand = _kmSt
                             dbEtAb.HoehenDiff = _ZOHöhe - _MOHöhe

@@ -294,22 +294,27 @@ Public Class GeografieTests
         trans.Commit()
         Assert.Equal(7000L, SimDaten.Wert(conn, "SELECT MIN(StrKmStand) FROM StrAbschnitt WHERE StrEAId = 3"))
         Assert.Equal(9000L, SimDaten.Wert(conn, "SELECT MAX(StrKmStand) FROM StrAbschnitt WHERE StrEAId = 3"))
-        ' Runde 1 (Grenoble - Pontcharra) und 2 (Pontcharra - Grenoble) vor dem Rest 3, der für eine Kopie zu kurz ist.
+        ' Runde 1 (Grenoble - Pontcharra) und 2 (Pontcharra - Grenoble) vor dem Rest 3: erst ohne, dann mit Platz für eine Kopie.
         SimDaten.Sql(conn, "DELETE FROM EtAbschnitt")
-        For Each r In {New Object() {1, 2, 3, 5, 3000, 3000, "mod"}, New Object() {2, 6, 5, 3, 3000, 6000, "mod"}, New Object() {3, 7, 3, 4, 0, 50000, "neu"}, New Object() {4, 1, 3, 4, 0, 50000, "ers"}, New Object() {5, 3, 5, 4, 0, 50000, "ers"}}
+        For Each r In {New Object() {1, 2, 3, 5, 40000, 40000, "mod"}, New Object() {2, 6, 5, 3, 40000, 80000, "mod"}, New Object() {3, 7, 3, 4, 0, 0, "neu"}, New Object() {4, 1, 3, 4, 0, 0, "ers"}, New Object() {5, 3, 5, 4, 0, 0, "ers"}}
             SimDaten.Sql(conn, "INSERT INTO EtAbschnitt (EtAbId, EAEtappeId, EAFolgeNr, EAStartOrtId, EAZielOrtId, EAPlanLg, EAKalkLg, EANeutrLg, EAIstLg, EAkmStand, EAHöheDiff, EAPlanHöhenW, EAPlanBreite, EAPlanKurven, EAPlanBelag, EAPlanUmgebung, EAStatus) VALUES (?, 3, ?, ?, ?, 40000, 0, 0, ?, ?, 0, 2, 6, 3, 4, 'lnd', ?)", r)
         Next
         Dim zu As EventHandler = Sub(s, e) Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(f) f.Close())
         AddHandler Application.Idle, zu
         Using dlg As New VerwGeografie.EASelDialog(3)
             dlg.Show()
-            SetzeFeld(dlg, "_EAId", 2L)
-            Aufruf(dlg, "fillEtAbDetail")
-            Aufruf(dlg, "btnRkop_Click", dlg, EventArgs.Empty)
+            For Each rest In {80000, 130000}
+                SimDaten.Sql(conn, "UPDATE EtAbschnitt SET EAPlanLg = ?, EAkmStand = ? WHERE EtAbId = 3", rest, 80000 + rest)
+                SetzeFeld(dlg, "_EAId", 2L)
+                Aufruf(dlg, "fillEtAbDetail")
+                Aufruf(dlg, "btnRkop_Click", dlg, EventArgs.Empty)
+                If rest = 80000 Then Assert.Equal(5L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM EtAbschnitt"))
+            Next
         End Using
         RemoveHandler Application.Idle, zu
-        Assert.Equal(5L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM EtAbschnitt"))
-        Assert.Equal(40000L, SimDaten.Wert(conn, "SELECT EAPlanLg FROM EtAbschnitt WHERE EtAbId = 3"))
+        ' Die Kopie von 1 endet bei 120000, der Rest beginnt, wo die Kopie von 2 endet.
+        Assert.Equal(120000L, SimDaten.Wert(conn, "SELECT EAkmStand FROM EtAbschnitt WHERE EAFolgeNr = 28 AND EAStatus = 'mod'"))
+        Assert.Equal(160000L, SimDaten.Wert(conn, "SELECT EAkmStand - EAPlanLg FROM EtAbschnitt WHERE EAFolgeNr = 15"))
     End Sub
 
     <Fact>
