@@ -132,32 +132,11 @@ Public Class GeografieTests
         fo.Abschließen(False)
     End Sub
 
-    <Fact>
-    Public Sub ZeitfahrenOhneStartzeitWirdNichtAngehängt()
-        EtappeAnlegen()
-        SimDaten.Sql(conn, "UPDATE Etappe SET Status = 'frg', Typ = 'fze' WHERE EtappeId = 3")
-        Dim abbrechen As EventHandler = Sub(s, e)
-                                            For Each f In Application.OpenForms.OfType(Of VerwGeografie.TourEtpFoStZeit)().ToList()
-                                                f.DialogResult = DialogResult.Cancel
-                                            Next
-                                        End Sub
-        AddHandler Application.Idle, abbrechen
-        Using dlg As New VerwGeografie.TourEtpFoDialog(2027)
-            dlg.Show()
-            SetzeFeld(dlg, "_EtpIdFreiSel", 3L)
-            SetzeFeld(dlg, "_IdxFreiSel", 2)
-            SetzeFeld(dlg, "_EtpTypZf", True)
-            Aufruf(dlg, "btnAdd_Click", dlg, EventArgs.Empty)
-        End Using
-        RemoveHandler Application.Idle, abbrechen
-        Assert.Equal(0L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM EtFolge"))
-    End Sub
-
-    <Fact>
-    Public Sub ZeitfahrenEinfügenZeigtEsUndOhneStartzeitNicht()
-        EtappeAnlegen()
-        SimDaten.Sql(conn, "UPDATE Etappe SET Status = 'frg', Typ = 'fze' WHERE EtappeId = 3")
-        SimDaten.Sql(conn, "INSERT INTO EtFolge (EFTourJahr, EFEtappeId, EFlfdTag, EFEtappeNr, EFStartZeit) VALUES (2027, 2, 1, -1, '17:30:00')")
+    ''' <summary>
+    ''' Öffnet die Etappenfolge 2027 und führt klicken aus; die Abfrage der Startzeit wird
+    ''' abgebrochen. Gibt die Etappe zurück, die sie zeigte.
+    ''' </summary>
+    Private Function StartzeitAbbrechen(ByVal klicken As Action(Of Form)) As String
         Dim gezeigt As String = Nothing
         Dim abbrechen As EventHandler = Sub(s, e)
                                             For Each f In Application.OpenForms.OfType(Of VerwGeografie.TourEtpFoStZeit)().ToList()
@@ -168,13 +147,37 @@ Public Class GeografieTests
         AddHandler Application.Idle, abbrechen
         Using dlg As New VerwGeografie.TourEtpFoDialog(2027)
             dlg.Show()
-            SetzeFeld(dlg, "_EtpIdModSel", 2L)
-            SetzeFeld(dlg, "_EtpIdFreiSel", 3L)
-            SetzeFeld(dlg, "_IdxFreiSel", CType(Feld(dlg, "_slTypFrei"), SortedList).IndexOfValue("fze"))
-            SetzeFeld(dlg, "_EtpTypZf", True)
-            Aufruf(dlg, "btnIns_Click", dlg, EventArgs.Empty)
+            klicken(dlg)
         End Using
         RemoveHandler Application.Idle, abbrechen
+        Return gezeigt
+    End Function
+
+    <Fact>
+    Public Sub ZeitfahrenOhneStartzeitWirdNichtAngehängt()
+        EtappeAnlegen()
+        SimDaten.Sql(conn, "UPDATE Etappe SET Status = 'frg', Typ = 'fze' WHERE EtappeId = 3")
+        StartzeitAbbrechen(Sub(dlg)
+                               SetzeFeld(dlg, "_EtpIdFreiSel", 3L)
+                               SetzeFeld(dlg, "_IdxFreiSel", 2)
+                               SetzeFeld(dlg, "_EtpTypZf", True)
+                               Aufruf(dlg, "btnAdd_Click", dlg, EventArgs.Empty)
+                           End Sub)
+        Assert.Equal(0L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM EtFolge"))
+    End Sub
+
+    <Fact>
+    Public Sub ZeitfahrenEinfügenZeigtEsUndOhneStartzeitNicht()
+        EtappeAnlegen()
+        SimDaten.Sql(conn, "UPDATE Etappe SET Status = 'frg', Typ = 'fze' WHERE EtappeId = 3")
+        SimDaten.Sql(conn, "INSERT INTO EtFolge (EFTourJahr, EFEtappeId, EFlfdTag, EFEtappeNr, EFStartZeit) VALUES (2027, 2, 1, -1, '17:30:00')")
+        Dim gezeigt = StartzeitAbbrechen(Sub(dlg)
+                                             SetzeFeld(dlg, "_EtpIdModSel", 2L)
+                                             SetzeFeld(dlg, "_EtpIdFreiSel", 3L)
+                                             SetzeFeld(dlg, "_IdxFreiSel", CType(Feld(dlg, "_slTypFrei"), SortedList).IndexOfValue("fze"))
+                                             SetzeFeld(dlg, "_EtpTypZf", True)
+                                             Aufruf(dlg, "btnIns_Click", dlg, EventArgs.Empty)
+                                         End Sub)
         Assert.Equal("Flachetappe", gezeigt)
         Assert.Equal(1L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM EtFolge"))
         Assert.Equal(1L, SimDaten.Wert(conn, "SELECT EFlfdTag FROM EtFolge"))
