@@ -19,8 +19,8 @@ Public Class FunkEtAb
     Dim trans As OleDb.OleDbTransaction
     Dim _DBOK As Boolean
     ''' <summary>
-    ''' _firstEtAb, _vorEAmSprW and _StatModEA2 are only ever set to True in this class, so later
-    ''' calls on the same instance keep reporting True.
+    ''' _firstEtAb and _vorEAmSprW are only ever set to True in this class, so later calls on the
+    ''' same instance keep reporting True.
     ''' </summary>
     Dim _firstEtAb As Boolean
     Dim _EtpId As Long
@@ -126,16 +126,19 @@ Public Class FunkEtAb
         Dim etpId, foNr, eaFoNr As Long
         Dim eaId As Long
         Dim lngAlt As Single
-        Dim kmSt As Single
+        Dim kmSt, kmStAlt As Single
         Dim gueg As Long
         Dim EA1GeladenI As Boolean
         Dim SNEA1 As Long
 
+        _UpdEA2 = False
+        _StatModEA2 = False
         _DBOK = dbEtAb.SelAllByEtAbId(conn, trans, etabId)
         If _DBOK Then
             etpId = dbEtAb.EtappeId
             eaFoNr = dbEtAb.EtAbFolgeNr
             kmSt = dbEtAb.KmStand
+            kmStAlt = kmSt
             If dbEtAb.IstLg > 0 Then
                 lngAlt = dbEtAb.IstLg
             Else
@@ -264,7 +267,7 @@ Public Class FunkEtAb
                             ' instead.
                             If _DiffLng <> 0 Then
                                 'in nachfolgenden EA, ohne neuEtAb den KmSt ändern
-                                setKmStNextEA(conn, trans, dbEtAb, etpId, etabId, dbEtAb.KmStand)
+                                setKmStNextEA(conn, trans, dbEtAb, etpId, etabId, dbEtAb.KmStand, kmStAlt)
                             End If
                         End If
                     End If
@@ -285,21 +288,21 @@ Public Class FunkEtAb
     End Function
 
     ''' <summary>
-    ''' Rewrites the end km marks of the sections from kmSt on, skipping eaId, as a running sum of
-    ''' planned lengths in km order. Example: kmSt 4500 with following lengths 2000 and 3000 gives
-    ''' 6500 and 9500. The function never assigns a result, so it always returns False.
+    ''' Rewrites the end km marks of the sections after kmStAlt, the old end of eaId, skipping eaId, as
+    ''' a running sum of planned lengths in km order from kmSt. Example: kmSt 4500 with following
+    ''' lengths 2000 and 3000 gives 6500 and 9500. The function never assigns a result, so it always returns False.
     ''' </summary>
     Public Function setKmStNextEA(ByVal conn As OleDb.OleDbConnection, _
          ByVal trans As OleDb.OleDbTransaction, _
          ByVal dbEtAb As EtpAbschnitt, _
-         ByVal etpId As Long, ByVal eaId As Long, ByVal kmSt As Long) As Boolean
+         ByVal etpId As Long, ByVal eaId As Long, ByVal kmSt As Long, ByVal kmStAlt As Long) As Boolean
 
         Dim listEtAb As New SortedList
         Dim listPlanLg As New SortedList
         Dim snEtAb As Integer
 
         ' Ids and lengths are collected first, so the reader is closed before the updates run.
-        dbEtAb.SelAllByEtpIdKmNoErsSortKm(conn, trans, etpId, kmSt)
+        dbEtAb.SelAllByEtpIdKmNoErsSortKm(conn, trans, etpId, kmStAlt)
         Do While dbEtAb.ReadNextAll()
             If dbEtAb.EtAbId <> eaId Then
                 ' Two sections with the same km mark make SortedList.Add throw.

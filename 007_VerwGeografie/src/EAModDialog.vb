@@ -980,7 +980,7 @@ Public Class EAModDialog
                 ' Änderung kmStand in Tabelle update
                 If dbOK Then
                     ' Following sections are shifted only when this section's end km changed.
-                    If kmDiff <> 0 Then fuEtAb.setKmStNextEA(conn, trans, dbEtAb, _EtpId, _EAId, _kmSt)
+                    If kmDiff <> 0 Then fuEtAb.setKmStNextEA(conn, trans, dbEtAb, _EtpId, _EAId, _kmSt, kmOld)
                 End If
 
                 If dbOK Then

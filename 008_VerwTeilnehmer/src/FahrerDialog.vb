@@ -448,6 +448,7 @@ ElseIf smFunk.CheckStr_NumLim(Jahr.Text, 1990, _JahrAktuell) Then
     btnHistIns.Enabled = False
     btnHistUpd.Enabled = True
     Me.AcceptButton = btnHistUpd
+    _Tourjahr = Jahr.Text
 	' Kontrolle, ob bereits ein Update eingestellt ist
 	ElseIf Not (HistJahr.SelectedItem = Jahr.Text) Then
     btnHistIns.Enabled = True

@@ -282,6 +282,27 @@ Public Class GeografieTests
     End Sub
 
     <Fact>
+    Public Sub PlanlängeÄndernBehältModelliertenAbschnittUndVerschiebtFolgende()
+        EtappeAnlegen()
+        SimDaten.Sql(conn, "DELETE FROM EtAbschnitt")
+        ' 1, 2 und 3 sind geteilt; in km-Folge 4 (modelliert), 5, 6, 7.
+        For Each r In {New Object() {1, 0, 0, "ers"}, New Object() {2, 0, 0, "ers"}, New Object() {3, 0, 0, "ers"}, New Object() {4, 10000, 10000, "mod"},
+                       New Object() {5, 10000, 20000, "neu"}, New Object() {6, 20000, 40000, "neu"}, New Object() {7, 20000, 60000, "neu"}}
+            SimDaten.Sql(conn, "INSERT INTO EtAbschnitt (EtAbId, EAEtappeId, EAFolgeNr, EAStartOrtId, EAZielOrtId, EAPlanLg, EAKalkLg, EANeutrLg, EAIstLg, EAkmStand, EAHöheDiff, EAPlanHöhenW, EAPlanBreite, EAPlanKurven, EAPlanBelag, EAPlanUmgebung, EAStatus) VALUES (?, 3, ?, 3, 4, ?, 0, 0, ?, ?, 0, 2, 6, 3, 4, 'lnd', ?)", r(0), r(0), r(1), r(1), r(2), r(3))
+        Next
+        ' Wie im Abschnitte-Dialog: dieselbe FunkEtAb für beide Änderungen; 5 wächst über das Ende von 6 hinaus.
+        Dim fuEtAb As New SubGeografie.FunkEtAb
+        Dim trans = conn.BeginTransaction()
+        Assert.True(fuEtAb.synchroPlanLg(conn, trans, 6, 25000))
+        Assert.True(fuEtAb.synchroPlanLg(conn, trans, 5, 40000))
+        trans.Commit()
+        Assert.Equal(10000L, SimDaten.Wert(conn, "SELECT EAIstLg FROM EtAbschnitt WHERE EtAbId = 4"))
+        For Each km In {New Object() {5, 50000L}, New Object() {6, 75000L}, New Object() {7, 90000L}}
+            Assert.Equal(km(1), SimDaten.Wert(conn, "SELECT EAkmStand FROM EtAbschnitt WHERE EtAbId = ?", km(0)))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub RundeKopierenZähltStreckeJeAbschnittNeu()
         EtappeAnlegen()
         StreckeAnlegen()

@@ -184,6 +184,9 @@ Public Class TeilnehmerTests
             ' Historie des allein gefundenen Fahrers ergänzen, ändern und löschen; für ein Jahr mit
             ' Historie wird das Einfügen nicht mehr angeboten.
             Eingeben(dlg, "FhrName", "Claassen")
+            Eingeben(dlg, "Jahr", "2025")
+            Eingeben(dlg, "PlatzGes", "20")
+            Drücken(dlg, "btnHistIns")
             Eingeben(dlg, "Jahr", "2026")
             Eingeben(dlg, "PlatzGes", "12")
             Drücken(dlg, "btnHistIns")
@@ -193,9 +196,14 @@ Public Class TeilnehmerTests
             Eingeben(dlg, "PlatzGes", "8")
             Drücken(dlg, "btnHistUpd")
             Assert.Equal(8L, Wert("SELECT PlatzGesamt FROM FahrerHistorie WHERE FahrerId = ? AND Tourjahr = 2026", id))
-            Feld(Of ListBox)(dlg, "HistJahr").SelectedItem = "2026"
+            ' Ein getipptes Jahr mit Historie ändert dessen Zeile und keine andere.
+            Eingeben(dlg, "Jahr", "2025")
+            Eingeben(dlg, "PlatzGes", "3")
+            Drücken(dlg, "btnHistUpd")
+            Assert.Equal("3 8", Wert("SELECT group_concat(PlatzGesamt, ' ') FROM (SELECT PlatzGesamt FROM FahrerHistorie WHERE FahrerId = ? ORDER BY Tourjahr)", id))
+            Feld(Of ListBox)(dlg, "HistJahr").SelectedItem = "2025"
             Drücken(dlg, "btnHistDel")
-            Assert.Equal(0L, Wert("SELECT COUNT(*) FROM FahrerHistorie"))
+            Assert.Equal(8L, Wert("SELECT PlatzGesamt FROM FahrerHistorie"))
 
             Wählen(dlg, "Fahrer", "FName", "Claassen")
             Drücken(dlg, "btnDel")
