@@ -322,8 +322,9 @@ Public Class StartHandler
             'Simulationsspieler anzeigen und checken und Dialog zur Anzeige, wer Todo hat
             For j = 0 To smSim.SimSplrListNamByAbk.Count - 1
                 Dim frmSplr As New SimModJFDialog(smSim, smEtappe, j)
-                ergb = frmSplr.ShowDialog() : If ergb = DialogResult.Cancel Then Exit Sub
+                ergb = frmSplr.ShowDialog() : If ergb = DialogResult.Cancel Then frmSplr.Dispose() : Exit Sub
                 frmSplr.Abschließen()
+                frmSplr.Dispose()
             Next j
 
             frmFortschritt.Show()
@@ -650,6 +651,7 @@ Public Class StartHandler
             ' ShowDialog blocks until the cockpit closes, and the connection is closed only
             ' afterwards.
             cockpit = New CpRahmen(conn, ctInitHdl, Me, ctZielHdl) : ergb = cockpit.ShowDialog()
+            cockpit.Dispose()
 
             Allgemein.conn.Close()
 

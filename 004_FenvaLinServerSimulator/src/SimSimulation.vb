@@ -1836,6 +1836,7 @@ Public Class SimSimulation
             smFhMdl.DisplayText(text)
         End If
         Dim i As DialogResult = smFhMdl.ShowDialog()
+        smFhMdl.Dispose()
     End Sub
 
     'Interaktion mit dem Trainer

@@ -699,6 +699,7 @@ Partial Public Class CpRahmen
         Try
             Dim frm As New IntermediateStandingsForm(smSim, "ZwZt", _maxZzIdx, newEtp)
             ret = frm.ShowDialog(Me)
+            frm.Dispose()
         Catch ex As Exception
             If smSim.Auslieferung = False Then MsgBox(ex.ToString)
         End Try
@@ -708,12 +709,14 @@ Partial Public Class CpRahmen
 
         Dim frm As New IntermediateStandingsForm(smSim, "SprPkt", _maxSwIdx, False)
         ret = frm.ShowDialog(Me)
+        frm.Dispose()
     End Sub
     Private Sub BtnBrgAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnBrgAll.Click
         Dim ret As System.Windows.Forms.DialogResult
 
         Dim frm As New IntermediateStandingsForm(smSim, "BrgPkt", _maxBwIdx, False)
         ret = frm.ShowDialog(Me)
+        frm.Dispose()
     End Sub
 
     Private Sub BtnEzAll_Click(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles BtnEzAll.MouseDown
@@ -747,12 +750,14 @@ Partial Public Class CpRahmen
 
         Dim frm As New StandingsForm(smSim, "EtpZeit")
         ret = frm.ShowDialog(Me)
+        frm.Dispose()
     End Sub
     Private Sub BtnGesDlg_Click(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles BtnGesDlg.MouseDown
         Dim ret As System.Windows.Forms.DialogResult
 
         Dim frm As New StandingsForm(smSim, "GesZeit")
         ret = frm.ShowDialog(Me)
+        frm.Dispose()
 
     End Sub
     Private Sub BtnAllEtpDlg_Click(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles BtnEtpDlg.MouseDown
@@ -760,6 +765,7 @@ Partial Public Class CpRahmen
 
         Dim frm As New SimSelEtpErgDlg(conn, smSim)
         ret = frm.ShowDialog(Me)
+        frm.Dispose()
 
     End Sub
     Private Sub BtnAllEndZtTmDlg_Click(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles BtnEndZtTmAlle.MouseDown
@@ -773,18 +779,21 @@ Partial Public Class CpRahmen
 
         Dim frm As New StandingsForm(smSim, "GesSpr")
         ret = frm.ShowDialog(Me)
+        frm.Dispose()
     End Sub
     Private Sub BtnGesBrgDlg_Click(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles BtnGesBrgDlg.MouseDown
         Dim ret As System.Windows.Forms.DialogResult
 
         Dim frm As New StandingsForm(smSim, "GesBrg")
         ret = frm.ShowDialog(Me)
+        frm.Dispose()
     End Sub
     Private Sub BtnGesTmDlg_Click(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles BtnGesTmDlg.MouseDown
         Dim ret As System.Windows.Forms.DialogResult
 
         Dim frm As New StandingsForm(smSim, "GesTm")
         ret = frm.ShowDialog(Me)
+        frm.Dispose()
     End Sub
 
 End Class

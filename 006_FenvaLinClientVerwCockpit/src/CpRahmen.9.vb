@@ -333,6 +333,7 @@ Partial Public Class CpRahmen
         ' Shows the current stage map as a modal dialog owned by this window.
         mapView.SetKarte(trans, CInt(smEtp.KarteAbstandLgGr0), CInt(smEtp.KarteAbstandBrGr50), CInt(smEtp.IstLg), 0, _EtpId, 0, True)
         mapView.ShowDialog(Me)
+        mapView.Dispose()
 
     End Sub
 #End Region

@@ -85,6 +85,7 @@ Public Class SimSelEtpErgDlg
         Dim dlg As New StandingsForm(Me.conn, Me.smSim, Me._selEtpFo)
         Dim retVal As DialogResult
         retVal = dlg.ShowDialog(Me)
+        dlg.Dispose()
     End Sub
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click

@@ -1003,10 +1003,12 @@ Public Class EAModDialog
                     Else
                         ' Mono shows a form modally disabled once it was shown modeless, so the
                         ' map of the finished section is a new one.
+                        frm.Dispose()
                         frm = New SubGeografie.Karte("A")
                         frm.SetKarte(trans, CInt((_PosSOLg + _PosZOLg) / 2), CInt((_PosSOBr + _PosZOBr) / 2), _
                                                     CInt(_Abstand), 0, 0, _EAId, True)
                         frm.ShowDialog(Me)
+                        frm.Dispose()
                     End If
                 End If
             End If
@@ -1043,6 +1045,7 @@ Public Class EAModDialog
             MessageBox.Show("kein Etappenabschnitt ausgewählt", "Modellierung Etappenabschnitte", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Else
             ergebnis = frmPrüf.ShowDialog(Me)
+            frmPrüf.Dispose()
             ' OK from the check dialog enables btnFix and Cancel withdraws it; any other result
             ' leaves btnFix as it was. btnCheck stays disabled either way until the next model
             ' run.

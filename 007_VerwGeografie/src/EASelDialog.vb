@@ -620,6 +620,7 @@ Public Class EASelDialog
                                 Karte.SetKarte(trans, LgStand, BrStand, _Abstand, 0, 0, _EAId, False)
                                 Karte.ShowDialog(Me)
                                 _MiId = Karte.OrtId
+                                Karte.Dispose()
                                 ' A map pick of the section's start, its finish or nothing inserts
                                 ' no town. The transaction still commits the status changes made
                                 ' above.
@@ -870,6 +871,7 @@ Public Class EASelDialog
     Private Sub btnCheck_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCheck.Click
         Dim prüf As New EAPrüfDialog(_EAId, 90)
         prüf.ShowDialog(Me)
+        prüf.Dispose()
     End Sub
 
     ' Karte für Abschnitt aufrufen
@@ -878,6 +880,7 @@ Public Class EASelDialog
 
         Karte.SetKarte(trans, (_PosSOLg + _PosZOLg) / 2, (_PosSOBr + _PosZOBr) / 2, _Abstand, 0, 0, _EAId, True)
         Karte.ShowDialog(Me)
+        Karte.Dispose()
     End Sub
 
     ' Ort neu eingeben
@@ -886,6 +889,7 @@ Public Class EASelDialog
         Dim Antwort As DialogResult
 
         Antwort = UmgFrm.ShowDialog(Me)
+        UmgFrm.Dispose()
 
     End Sub
 

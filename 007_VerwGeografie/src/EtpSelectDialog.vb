@@ -277,6 +277,7 @@ Public Class EtpSelectDialog : Inherits System.Windows.Forms.Form
         visKarteEtappe.SetKarte(trans, _EtpPosLgMitte, _EtpPosBrMitte, _EtpAbstandLg * 2, 0, _EtpId, 0, True)
 
         visKarteEtappe.ShowDialog(Me)
+        visKarteEtappe.Dispose()
 
     End Sub
 
@@ -286,6 +287,7 @@ Public Class EtpSelectDialog : Inherits System.Windows.Forms.Form
         ' btnNeu has DialogResult Ignore, so a modally shown EtpSelectDialog closes after this
         ' handler returns. The list is not refilled here.
         form1.ShowDialog(Me)
+        form1.Dispose()
         Me.Show()
 
     End Sub

@@ -1077,6 +1077,7 @@ Public Class OrtModDialog
         kkarte.SetKarte(trans, _AbstLg0, _AbstBr50, 50000, 0, 0, 0, False)
 
         kkarte.ShowDialog(Me)
+        kkarte.Dispose()
 
         HöheNN.SelectionStart = 0   'Werte konnten zufällig ausgesucht werden - scrollen stoppen
         HöheNN.SelectionLength = 0

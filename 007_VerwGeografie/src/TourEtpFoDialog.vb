@@ -300,6 +300,7 @@ Public Class TourEtpFoDialog
 		leafletDlg = New SubGeografie.Karte("T")								  ' Tour
 		leafletDlg.SetKarte(trans, 0, 0, 0, _TourJJJJ, 0, 0, False)
 		leafletDlg.ShowDialog(Me) 
+		leafletDlg.Dispose()
 	End Sub
 
 	Private Sub btnZeit_Clicked(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnZeit.Click
@@ -320,6 +321,7 @@ Public Class TourEtpFoDialog
 				MsgBox("Ändern der Startzeit nicht ausgeführt")
 			End If
 		End If
+		TourEtpFoStZeitDlg.Dispose()
 		' fillEtpMod moves the current cell to the last row, so the previously selected row is
 		' restored here.
 		EtpMod.CurrentRowIndex = GridRowSelected
@@ -345,10 +347,12 @@ Public Class TourEtpFoDialog
 
 			If _EtpTypZf Then													  ' bei Zeitfahren: neue Startzeit	
 				If TourEtpFoStZeitDlg.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+					TourEtpFoStZeitDlg.Dispose()
 					dbEtpFo.StartZeit = _StartZeit									  ' gewählte Startzeit aus DataGrid holen
 					dbOK = dbEtpFo.UpdStartZt(conn, trans, _EtpIdFreiSel, _TourJJJJ)			
 				Else
 					trans.Rollback()												  ' ohne Startzeit nicht anfügen
+					TourEtpFoStZeitDlg.Dispose()
 					Exit Sub
 				End If
 			Else
@@ -418,10 +422,12 @@ Public Class TourEtpFoDialog
 
 					If _EtpTypZf Then												  ' bei Zeitfahren: neue Startzeit	
 						If TourEtpFoStZeitDlg.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+							TourEtpFoStZeitDlg.Dispose()
 							dbEtpFo.StartZeit = _StartZeit							  ' gewählte Startzeit aus DataGrid holen
 							dbOK = dbEtpFo.UpdStartZt(conn, trans, _EtpIdFreiSel, _TourJJJJ)		
 						Else
 							trans.Rollback()											  ' ohne Startzeit nicht einfügen
+							TourEtpFoStZeitDlg.Dispose()
 							Exit Sub
 						End If
 					Else

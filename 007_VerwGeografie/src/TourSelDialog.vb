@@ -99,6 +99,7 @@ End Sub
 		' closes once this handler returns.
 		Dim dialogNeu As New TourNeuDialog(False, _BenId, _TourJahr)
 		dialogNeu.ShowDialog(Me)
+		dialogNeu.Dispose()
 		'mit Werten füllen
 		fillJahre()
 	FenvaLin.Server.DB_Daten.Allgemein.conn.Close()
@@ -110,6 +111,7 @@ End Sub
 		' closes once this handler returns.
 		Dim dialogUpd As New TourNeuDialog(True, _BenId, _TourJahr)
 		dialogUpd.ShowDialog(Me)
+		dialogUpd.Dispose()
 		'mit Werten füllen
 		fillJahre()
 	FenvaLin.Server.DB_Daten.Allgemein.conn.Close()
@@ -125,6 +127,7 @@ End Sub
 		Dim EtpKarte As New SubGeografie.Karte("T")
 		EtpKarte.SetKarte(trans, 0, 0, 0, _TourJahr, 0, 0, False)
 		EtpKarte.ShowDialog(Me)
+		EtpKarte.Dispose()
 
 	End Sub
 
@@ -271,6 +274,7 @@ End Sub
 		Me.Hide()
 		Dim dialogUpd As New TourEtpFoDialog(_TourJahr)
 		dialogUpd.ShowDialog(Me)
+		dialogUpd.Dispose()
 
 		'mit Werten füllen
 		MyBase.Show()

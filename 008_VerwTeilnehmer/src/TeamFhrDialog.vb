@@ -503,6 +503,7 @@ Public Class TeamFhrDialog
       Dim result As System.Windows.Forms.DialogResult
       Dim FhrDlg As New FahrerDialog
       result = FhrDlg.ShowDialog(Me)
+      FhrDlg.Dispose()
       Me.Show()
       fillFhr()
    End Sub
