@@ -288,9 +288,10 @@ Public Class FunkEtAb
     End Function
 
     ''' <summary>
-    ''' Rewrites the end km marks of the sections after kmStAlt, the old end of eaId, skipping eaId, as
-    ''' a running sum of planned lengths in km order from kmSt. Example: kmSt 4500 with following
-    ''' lengths 2000 and 3000 gives 6500 and 9500. The function never assigns a result, so it always returns False.
+    ''' Rewrites the end km marks of the sections after kmStAlt, the old end of eaId, skipping eaId,
+    ''' as a running sum of planned lengths in km order from kmSt. Example: kmSt 4500 with following
+    ''' lengths 2000 and 3000 gives 6500 and 9500. The function never assigns a result, so it always
+    ''' returns False.
     ''' </summary>
     Public Function setKmStNextEA(ByVal conn As OleDb.OleDbConnection, _
          ByVal trans As OleDb.OleDbTransaction, _
