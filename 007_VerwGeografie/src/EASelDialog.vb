@@ -191,7 +191,7 @@ Public Class EASelDialog
         If _EAPlLg = 0 And EAPlanLg.Text = "" Then
             updatecheck = False
         Else
-            If CInt(_EAPlLg) = CInt(EAPlanLg.Text) Then
+            If CInt(_EAPlLg) = Val(EAPlanLg.Text) Then
                 updatecheck = False
             Else
                 updatecheck = True

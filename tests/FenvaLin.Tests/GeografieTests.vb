@@ -303,6 +303,28 @@ Public Class GeografieTests
     End Sub
 
     <Fact>
+    Public Sub PlanlängeLeerOderOhneZahlWirdNichtÜbernommen()
+        EtappeAnlegen()
+        Dim zu As EventHandler = Sub(s, e) Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(f) f.Close())
+        AddHandler Application.Idle, zu
+        Using dlg As New VerwGeografie.EASelDialog(3)
+            dlg.Show()
+            ' Wie ein Klick auf die Zeile des Abschnitts 1.
+            SetzeFeld(dlg, "_EAId", 1L)
+            Aufruf(dlg, "gridEA_Select", 1L)
+            Dim planLg = dlg.Controls.Find("EAPlanLg", True)(0)
+            ' Wie der Benutzer: Feld betreten, Text ändern, mit dem Fokus verlassen.
+            For Each eingabe In {New Object() {"", 60000.0F}, New Object() {"abc", 60000.0F}, New Object() {"50000", 50000.0F}}
+                planLg.Focus()
+                planLg.Text = CStr(eingabe(0))
+                dlg.Controls.Find("EANeutrLg", True)(0).Focus()
+                Assert.Equal(eingabe(1), Feld(dlg, "_EAPlLg"))
+            Next
+        End Using
+        RemoveHandler Application.Idle, zu
+    End Sub
+
+    <Fact>
     Public Sub RundeKopierenZähltStreckeJeAbschnittNeu()
         EtappeAnlegen()
         StreckeAnlegen()
