@@ -385,26 +385,31 @@ Partial Public Class CpRahmen
         formTableFahrer()
         BtnFhr_exec()
         ' Pannen einfügen und Raster formatieren 
+        _dsTablePa.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         Panne.DataSource = _dsTablePa
         formTablePannen()
         BtnPanneClick_exec()
         BtnPanneClick_exec()
         ' Stürze einfügen und Raster formatieren 
+        _dsTableSt.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         Sturz.DataSource = _dsTableSt
         formTableStürze()
         BtnSturzClick_exec()
         BtnSturzClick_exec()
         'Verletzungen einfügen und Raster formatieren 
+        _dsTableVL.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         Verletzung.DataSource = _dsTableVL
         FillVerletz()
         formTableVerletz()
         BtnVerlClick_exec()
         'Ausgeschiedene einfügen und Raster formatieren 
+        _dsTableAuss.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         Ausgeschieden.DataSource = _dsTableAuss
         FillAuss()
         formTableAuss()
         BtnAussClick_exec()
         BtnAussClick_exec()
+        _dsTableZZ.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         ZzGrid.DataSource = _dsTableZZ
         formTableZZ(1, ZzGrid, _dsTableStyleZZ1)
         ZwZtGroup.Height = 0
@@ -415,10 +420,12 @@ Partial Public Class CpRahmen
         BrgGrid.DataSource = _dsTableBrg
         formTableBrg(1, BrgGrid, _dsTableStyleBrg)
         gpBrg.Height = 0
+        _dsTableEzTm.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         TTEzTm.DataSource = _dsTableEzTm
         formTableEzTm()
         gpEndZtTm.Height = 0
         If smSim.EtpTypZf = False Then
+            _dsTableAFhr.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
             TTaggrFhr.DataSource = _dsTableAFhr
             formTableAggrFhr()
         End If
@@ -437,31 +444,37 @@ Partial Public Class CpRahmen
         locateZZ1()
         locateGesEz()
         'Gesamtstände füllen und Tabs anzeigen
+        _dsTableGes.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         OverviewSingleGrid.DataSource = _dsTableGes
         fillGesamtStand("")
         formTableGes()
         BtnGesEz_exec()
         BtnGesEz_exec()
+        _dsTableGesSpr.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         OverviewSpeedGrid.DataSource = _dsTableGesSpr
         formTableGesSpr()
         fillGesamtStSpr()
         BtnGesSpr_exec()
         BtnGesSpr_exec()
+        _dsTableGesBrg.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         OverviewBearingGrid.DataSource = _dsTableGesBrg
         formTableGesBrg()
         fillGesamtStBrg()
         BtnGesBrg_exec()
         BtnGesBrg_exec()
+        _dsTableGesNaw.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         OverviewNavigationGrid.DataSource = _dsTableGesNaw
         formTableGesNaw()
         fillGesStNaw()
         BtnGesNaw_exec()
         BtnGesNaw_exec()
+        _dsTableGesTm.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         OverviewTimeGrid.DataSource = _dsTableGesTm
         fillGesamtStandTm()
         formTableGesTm()
         BtnGesTm_exec()
         BtnGesTm_exec()
+        _dsTableGesAFhr.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         GesAggrFhr.DataSource = _dsTableGesAFhr
         fillGesStAggrFhr()
         formTableGesAggrFhr()

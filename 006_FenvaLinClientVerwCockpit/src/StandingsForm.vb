@@ -283,6 +283,7 @@ Public Class StandingsForm
         Dim Ende As Integer
         Dim isTm As Boolean
 
+        dsTableGes.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         GesStEz.DataSource = dsTableGes
 
         Select Case TabTyp

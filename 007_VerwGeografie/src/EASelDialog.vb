@@ -928,6 +928,7 @@ Public Class EASelDialog
         _dsColumn.ColumnName = "Status"
         _dsTableEA.Columns.Add(_dsColumn)
         _dsTableEA.EndInit()
+        _dsTableEA.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         Abschnitte.DataSource = _dsTableEA
 
     End Sub
@@ -1085,7 +1086,7 @@ Public Class EASelDialog
             _dsTableEA.Rows.Add(_dsRow)
         Next
         Abschnitte.DataSource = _dsTableEA
-        Abschnitte.CurrentCell = New DataGridCell(GridRowSelectedEA, 0)
+        If _anzEA > 0 Then Abschnitte.CurrentCell = New DataGridCell(GridRowSelectedEA, 0)
         ' Places the mouse over the selected row using a 24 px header and 19 px per row, capped at
         ' 15 rows. Example: row 3 gives a Y offset of 24 + 57 + 10 below the grid top.
         System.Windows.Forms.Cursor.Position = New System.Drawing.Point( _
@@ -1110,6 +1111,7 @@ Public Class EASelDialog
         _dsColumn.ColumnName = "UmgLang"
         _dsTableUmg.Columns.Add(_dsColumn)
         _dsTableUmg.EndInit()
+        _dsTableUmg.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         Umgebung.DataSource = _dsTableUmg
 
     End Sub

@@ -558,6 +558,7 @@ Public Class EtpNeuDialog
         _dsColumn.ColumnName = "SOBeschr"
         _dsTableSO.Columns.Add(_dsColumn)
         _dsTableSO.EndInit()
+        _dsTableSO.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         SOrte.DataSource = _dsTableSO
 
     End Sub
@@ -765,6 +766,7 @@ Public Class EtpNeuDialog
         _dsColumn.ColumnName = "ZOBeschr"
         _dsTableZO.Columns.Add(_dsColumn)
         _dsTableZO.EndInit()
+        _dsTableZO.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         ZOrte.DataSource = _dsTableZO
 
     End Sub

@@ -381,6 +381,7 @@ Public Class EtpSelectDialog : Inherits System.Windows.Forms.Form
         _dsTable.Columns.Add(_dsColumn)
 
         _dsTable.EndInit()
+        _dsTable.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         Etappen.DataSource = _dsTable
     End Sub
 

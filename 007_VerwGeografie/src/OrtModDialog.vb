@@ -1126,6 +1126,7 @@ Public Class OrtModDialog
         _dsTableOrt.EndInit()
 
         '   Data
+        _dsTableOrt.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
         Orte.DataSource = _dsTableOrt
 
     End Sub

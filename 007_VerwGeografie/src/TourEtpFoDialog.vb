@@ -514,6 +514,7 @@ Public Class TourEtpFoDialog
 
 		_dsTableEtpMod.EndInit()
 
+		_dsTableEtpMod.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
 		EtpMod.DataSource = _dsTableEtpMod
 	End Sub
 
@@ -748,6 +749,7 @@ Public Class TourEtpFoDialog
 
 		_dsTableEtpFrei.EndInit()
 
+		_dsTableEtpFrei.DefaultView.AllowNew = False ' else Mono's read-only DataGrid fails when it gets the focus while empty
 		EtpFrei.DataSource = _dsTableEtpFrei
 	End Sub
 
