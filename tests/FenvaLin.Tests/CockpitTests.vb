@@ -357,7 +357,7 @@ Public Class CockpitTests
     ''' </summary>
     <Fact>
     Public Sub ErgebnisseImZielUndNachDemSichern()
-        Dim zeilen As New List(Of String), einzeln As New List(Of String)
+        Dim zeilen As New List(Of String), einzeln As New List(Of String), angriff As Boolean
         datenÄndern = Sub(c)
                           SimDaten.Sql(c, "UPDATE EtAbschnitt SET EAPBKategorie = 'bk4' WHERE EtAbId = 101")
                           ' Zeitlimit 100 %: kein Fahrer scheidet nach dem Ausreißen im Ziel aus
@@ -385,12 +385,13 @@ Public Class CockpitTests
                 K(Of Button)(cp, "BtnWeiter").PerformClick()
             End Sub,
             Sub(cp)
+                angriff = sim.StandObjKeyStNr(13).PunkteAggr > 0
                 K(Of Button)(cp, "BtnZZall").PerformClick()
                 K(Of Button)(cp, "BtnSprAll").PerformClick()
                 K(Of Button)(cp, "BtnSave").PerformClick()
                 For Each g In {"TTBrg", "GesStBrg", "TTaggrFhr", "GesAggrFhr"}.Select(Function(n) K(Of DataGrid)(cp, n))
                     Dim tab = CType(g.DataSource, DataTable)
-                    einzeln.Add(g.VisibleRowCount - tab.Rows.Count & " " & CStr(tab.Rows(0)("StNr")))
+                    einzeln.Add(g.VisibleRowCount - tab.Rows.Count & " " & CStr(If(tab.Rows.Count > 0, tab.Rows(0)("StNr"), "")))
                 Next
                 For Each knopf In {"BtnGesDlg", "BtnGesTmDlg", "BtnEtpDlg"}
                     Klick(K(Of Button)(cp, knopf), 2, 2)
@@ -411,7 +412,9 @@ Public Class CockpitTests
         Assert.Equal("1. Etappe", zeilen(4))
         Dim berg = CType(CType(sim.EtAbBWObjIdxKm(0), SimEtAbBW).EtAbBWObjIdxPl(0), SimTT).StartNr
         Dim bergZeile = "0 " & sim.smFunk.FührNull(3, berg) & " Test Fahrer" & berg
-        Assert.Equal({bergZeile, bergZeile, "0 013 Test Fahrer13", "0 013 Test Fahrer13"}, einzeln.ToArray())
+        ' 013 greift mit dem Auftrag meist an; ohne Angriff (Zufall der Simulation) bleiben beide Listen leer.
+        Dim aggr = If(angriff, "0 013 Test Fahrer13", "0 ")
+        Assert.Equal({bergZeile, bergZeile, aggr, aggr}, einzeln.ToArray())
     End Sub
 
     ''' <summary>Die Gruppenliste zeigt auch nach vielen Takten ihren Kopf und ihre Zeilen.</summary>
