@@ -31,6 +31,9 @@ Public Class GeografieTests
         Return obj.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(obj, args)
     End Function
 
+    ''' <summary>Schließt im Leerlauf jede offene Meldung, wie der Benutzer mit OK.</summary>
+    Private Shared ReadOnly MeldungenSchließen As EventHandler = Sub(s, e) Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(f) f.Close())
+
     Private Shared Function Gitter(frm As Form, name As String) As DataGrid
         Return CType(frm.Controls.Find(name, True)(0), DataGrid)
     End Function
@@ -305,8 +308,7 @@ Public Class GeografieTests
     <Fact>
     Public Sub PlanlängeLeerOderOhneZahlWirdNichtÜbernommen()
         EtappeAnlegen()
-        Dim zu As EventHandler = Sub(s, e) Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(f) f.Close())
-        AddHandler Application.Idle, zu
+        AddHandler Application.Idle, MeldungenSchließen
         Using dlg As New VerwGeografie.EASelDialog(3)
             dlg.Show()
             ' Wie ein Klick auf die Zeile des Abschnitts 1.
@@ -321,7 +323,7 @@ Public Class GeografieTests
                 Assert.Equal(eingabe(1), Feld(dlg, "_EAPlLg"))
             Next
         End Using
-        RemoveHandler Application.Idle, zu
+        RemoveHandler Application.Idle, MeldungenSchließen
     End Sub
 
     <Fact>
@@ -345,8 +347,7 @@ Public Class GeografieTests
         For Each r In {New Object() {1, 2, 3, 5, 40000, 40000, "mod"}, New Object() {2, 6, 5, 3, 40000, 80000, "mod"}, New Object() {3, 7, 3, 4, 0, 0, "neu"}, New Object() {4, 1, 3, 4, 0, 0, "ers"}, New Object() {5, 3, 5, 4, 0, 0, "ers"}}
             SimDaten.Sql(conn, "INSERT INTO EtAbschnitt (EtAbId, EAEtappeId, EAFolgeNr, EAStartOrtId, EAZielOrtId, EAPlanLg, EAKalkLg, EANeutrLg, EAIstLg, EAkmStand, EAHöheDiff, EAPlanHöhenW, EAPlanBreite, EAPlanKurven, EAPlanBelag, EAPlanUmgebung, EAStatus) VALUES (?, 3, ?, ?, ?, 40000, 0, 0, ?, ?, 0, 2, 6, 3, 4, 'lnd', ?)", r)
         Next
-        Dim zu As EventHandler = Sub(s, e) Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(f) f.Close())
-        AddHandler Application.Idle, zu
+        AddHandler Application.Idle, MeldungenSchließen
         Using dlg As New VerwGeografie.EASelDialog(3)
             dlg.Show()
             For Each rest In {80000, 130000}
@@ -357,7 +358,7 @@ Public Class GeografieTests
                 If rest = 80000 Then Assert.Equal(5L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM EtAbschnitt"))
             Next
         End Using
-        RemoveHandler Application.Idle, zu
+        RemoveHandler Application.Idle, MeldungenSchließen
         ' Die Kopie von 1 endet bei 120000, der Rest beginnt, wo die Kopie von 2 endet.
         Assert.Equal(120000L, SimDaten.Wert(conn, "SELECT EAkmStand FROM EtAbschnitt WHERE EAFolgeNr = 28 AND EAStatus = 'mod'"))
         Assert.Equal(160000L, SimDaten.Wert(conn, "SELECT EAkmStand - EAPlanLg FROM EtAbschnitt WHERE EAFolgeNr = 15"))
