@@ -84,6 +84,7 @@ Public Class SimCalcStand
 
                     smSim.StandListObjBySpur.Clear()
                     smSim.VorFGeschw = 0
+                    StNrErreicht = False
                     For i = 0 To smSim.StandListObjByPos.Count - 1
                         If i = 0 Then
                             smSim.RelPosBW = 0
@@ -194,8 +195,6 @@ Public Class SimCalcStand
                             If StNrTemp = smSim.StartNr Then
                                 StrAbIdStNr = smStand.StrAbId
                                 StNrErreicht = True
-                            Else
-                                StNrErreicht = False
                             End If
                         End If
                     Next
@@ -341,6 +340,7 @@ Public Class SimCalcStand
                             Else
                                 smStand.FluchtErfolg -= 1.0! * smSim.Takt
                             End If
+                            smTT = CType(smSim.TTObjKeyStNr(smStand.StartNr), SimTT)
                             If smStand.FluchtErfolg < -50.0! And smStand.gefEtpAnteil < 0.95 Then
                                 smStand.FluchtAbbruch = True
                                 smStand.FluchtErfolg = 0
