@@ -397,6 +397,7 @@ Public Class EtpAbschnitt
             rstFound = ReadNextAll()
 
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -525,6 +526,7 @@ Public Class EtpAbschnitt
             End If
 
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -551,6 +553,7 @@ Public Class EtpAbschnitt
             End If
 
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -566,6 +569,7 @@ Public Class EtpAbschnitt
             rstFound = ReadNextAll()
 
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -590,6 +594,7 @@ Public Class EtpAbschnitt
             rstFound = ReadNextAll()
 
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -613,6 +618,7 @@ Public Class EtpAbschnitt
             rstFound = ReadNextAll()
 
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -732,9 +738,11 @@ Public Class EtpAbschnitt
                 _Senke2 = False
                 _ReBog2 = False
                 _LiBog2 = False
+                _BogenRW = False
             End If
 
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -771,6 +779,7 @@ Public Class EtpAbschnitt
             End If
 
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -832,7 +841,7 @@ Public Class EtpAbschnitt
                 End If
 
             Else
-                _EtpId = 0L
+                _EtAbId = 0L
                 _SOId = 0L
                 _ZOId = 0L
                 _IstLg = 0L
@@ -846,6 +855,7 @@ Public Class EtpAbschnitt
             End If
 
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -872,6 +882,7 @@ Public Class EtpAbschnitt
             End If
 
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -907,7 +918,7 @@ Public Class EtpAbschnitt
             cmd.Parameters.Add("@PlHöhW", OleDb.OleDbType.SmallInt).Value = _PlHöhW
             cmd.Parameters.Add("@PlBreit", OleDb.OleDbType.SmallInt).Value = _PlBreit
             cmd.Parameters.Add("@PlBelag", OleDb.OleDbType.TinyInt).Value = _PlBelag
-            cmd.Parameters.Add("@PlUmg", OleDb.OleDbType.Char).Value = _PlUmg
+            cmd.Parameters.Add("@PlUmg", OleDb.OleDbType.Char).Value = If(_PlUmg, String.Empty)
             ' The new EtAbId is not read back, so _EtAbId still holds the id from the last read
             ' after an insert.
             cmd.ExecuteNonQuery()
