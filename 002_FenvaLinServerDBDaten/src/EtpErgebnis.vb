@@ -137,6 +137,7 @@ Public Class EtpErgebnis
 
         Catch ex As Exception
             MsgBox(ex.ToString)
+            rstFound = False
         End Try
         Return rstFound
     End Function
