@@ -119,6 +119,7 @@ Public Class EtpFolge
             End If
 
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
 
@@ -144,9 +145,11 @@ Public Class EtpFolge
                 OleDb.OleDbType.Integer) _
                 .Value = jahr
             rst = cmd.ExecuteReader
+            Return True
 
         Catch ex As Exception
             MsgBox(ex.ToString)
+            Return False
         End Try
     End Function
 
@@ -178,6 +181,7 @@ Public Class EtpFolge
                 _Startzeit = Nothing
             End If
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -224,6 +228,7 @@ Public Class EtpFolge
             End If
 
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -300,7 +305,9 @@ Public Class EtpFolge
         Try
             ' Ids are collected first because the reader must be closed before the updates can
             ' run.
-            SelAllByJahrSortLfdTag(conn, trans, jahr)
+            If Not SelAllByJahrSortLfdTag(conn, trans, jahr) Then
+                Throw New InvalidOperationException("EtFolge could not be read.")
+            End If
 
             While ReadNextAll()
                 If _LfdTag >= lfdTag Then
@@ -355,6 +362,7 @@ Public Class EtpFolge
             Next
         Catch e As Exception
             rstFound = False
+            Abschließen(False)
             trans.Rollback()
             MsgBox(e.ToString)
         End Try
