@@ -300,6 +300,7 @@ Public Class EtpStand
             End If
         Catch excpt As Exception
             MsgBox(excpt.ToString)
+            rstFound = False
         End Try
         Return rstFound
     End Function
@@ -385,7 +386,7 @@ Public Class EtpStand
                       "GesSprPkt = '" & 0 & "', " & _
                       "GesBrgPkt = '" & 0 & "', " & _
                       "DnaDns = ?, " & _
-                      "AusZeit = '" & _AusZeit & "', " & _
+                      "AusZeit = ?, " & _
                       "Gewicht = '" & 0 & "', " & _
                       "StartNr = '" & _StartNr & "'" & _
           " WHERE SimId = " & SimId & _
@@ -396,6 +397,7 @@ Public Class EtpStand
                 ' An empty string is sent when DnaDns is Nothing, for example after readNextAll
                 ' has run past the end.
                 cmd.Parameters.Add("@DnaDns", OleDbType.Char).Value = If(_DnaDns, "")
+                cmd.Parameters.Add("@AusZeit", OleDbType.Double).Value = _AusZeit
                 cmd.ExecuteNonQuery()
                 rst.Close()
             Else
@@ -412,7 +414,7 @@ Public Class EtpStand
                 cmd.Parameters.Add("@TTId", OleDbType.Integer).Value = _TTId
                 cmd.Parameters.Add("@lfdTag", OleDbType.SmallInt).Value = _EFlfdTag
                 cmd.Parameters.Add("@EtpId", OleDbType.Integer).Value = _EtappeId
-                cmd.Parameters.Add("@DnaDns", OleDbType.Char).Value = _DnaDns
+                cmd.Parameters.Add("@DnaDns", OleDbType.Char).Value = If(_DnaDns, "")
                 cmd.Parameters.Add("@AusZeit", OleDbType.Double).Value = _AusZeit
                 cmd.Parameters.Add("@StartNr", OleDbType.Integer).Value = _StartNr
 
