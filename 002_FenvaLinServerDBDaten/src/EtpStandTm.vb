@@ -141,6 +141,7 @@ Public Class EtpStandTm
             End If
         Catch excpt As Exception
             MsgBox(excpt.ToString)
+            rstFound = False
         End Try
         Return rstFound
     End Function
@@ -176,7 +177,7 @@ Public Class EtpStandTm
             rst = cmd.ExecuteReader()
             If rst.Read Then
                 sql = "UPDATE SimStandTm SET " & _
-                       "GesZeitSek = '" & _GesZeitSek.ToString & "'" & _
+                       "GesZeitSek = ?" & _
                 " WHERE SimId = " & _SimId & _
                 " AND TeamId = " & _TeamId & _
                 " AND EFlfdTag = " & _EFlfdTag
@@ -184,6 +185,7 @@ Public Class EtpStandTm
                 ' The reader is closed before the update runs on the same connection.
                 rst.Close()
                 cmd = New OleDbCommand(sql, conDB, trans)
+                cmd.Parameters.Add("@GesZeit", OleDbType.Double).Value = _GesZeitSek
                 cmd.ExecuteNonQuery()
             Else
                 rst.Close()
