@@ -277,7 +277,8 @@ Public Class Fahrer
             rst = cmd.ExecuteReader()
             rstFound = readNextAll()
         Catch ex As Exception
-            ' After an error, the method returns whatever rstFound held from the previous call.
+            ' After an error, the method returns False.
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -297,6 +298,8 @@ Public Class Fahrer
             cmd.Parameters.Add("@Name", OleDbType.VarWChar).Value = fhrName & "%"
             rst = cmd.ExecuteReader()
         Catch ex As Exception
+            If Not rst Is Nothing Then rst.Close()
+            rst = Nothing
             MsgBox(ex.ToString)
         End Try
     End Sub
@@ -359,6 +362,7 @@ Public Class Fahrer
                 _Clas = False
             End If
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -379,9 +383,9 @@ Public Class Fahrer
             cmd = New OleDbCommand(sql, conDB, trans)
             With cmd
                 .Parameters.Clear()
-                .Parameters.Add("@Name", OleDbType.Char).Value = _Name
-                .Parameters.Add("@Vname", OleDbType.Char).Value = _VName
-                .Parameters.Add("@Nation", OleDbType.Char).Value = _Nat
+                .Parameters.Add("@Name", OleDbType.Char).Value = If(_Name, String.Empty)
+                .Parameters.Add("@Vname", OleDbType.Char).Value = If(_VName, String.Empty)
+                .Parameters.Add("@Nation", OleDbType.Char).Value = If(_Nat, String.Empty)
                 .Parameters.Add("@GebDatTT", OleDbType.SmallInt).Value = _GebDatTT
                 .Parameters.Add("@GebDatMM", OleDbType.SmallInt).Value = _GebDatMM
                 .Parameters.Add("@GebDatJJ", OleDbType.Integer).Value = _GebDatJJ
