@@ -172,6 +172,7 @@ Public Class FahrerHist
                 _Jahr = 0
             End If
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -222,6 +223,8 @@ Public Class FahrerHist
             ' The reader is closed here, so this method needs no Abschließen afterwards.
             rst.Close()
         Catch ex As Exception
+            rstFound = False
+            If Not rst Is Nothing AndAlso Not rst.IsClosed Then rst.Close()
             MsgBox(ex.ToString)
         End Try
         Return rstFound
