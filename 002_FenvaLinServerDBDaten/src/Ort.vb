@@ -183,6 +183,7 @@ Public Class Ort
             End If
         Catch exp As Exception
             MsgBox(exp.ToString())
+            rstFound = False
         End Try
         Return (rstFound)
     End Function
@@ -193,6 +194,7 @@ Public Class Ort
             rst = cmd.ExecuteReader()
             rstFound = readNextAll()
         Catch exp As Exception
+            rstFound = False
             MsgBox(exp.ToString())
         End Try
         Return (rstFound)
@@ -207,8 +209,10 @@ ByVal MitPosLg As Int32, ByVal MitPosBr As Int32, ByVal AbstandLg As Int32, ByVa
                 " AND AbstandBrGrad50 BETWEEN " & Val(MitPosBr - AbstandBr) & " AND " & Val(MitPosBr + AbstandBr) & ") ORDER BY OrtsName"
             cmd = New OleDbCommand(sql, conDB, trans)
             rst = cmd.ExecuteReader()
+            rstFound = rst.HasRows
         Catch exp As Exception
             MsgBox(exp.ToString())
+            rstFound = False
         End Try
         Return (rstFound)
     End Function
@@ -223,8 +227,10 @@ ByVal MitPosLg As Int32, ByVal MitPosBr As Int32, ByVal AbstandLg As Int32, ByVa
             ' Prefix match: "Pa" becomes "Pa%". Wildcards inside Name also act as patterns.
             cmd.Parameters.Add("@Name", OleDbType.VarWChar).Value = Name & "%"
             rst = cmd.ExecuteReader()
+            rstFound = rst.HasRows
         Catch exp As Exception
             MsgBox(exp.ToString())
+            rstFound = False
         End Try
         Return (rstFound)
     End Function
@@ -281,6 +287,7 @@ ByVal MitPosLg As Int32, ByVal MitPosBr As Int32, ByVal AbstandLg As Int32, ByVa
                 _AbstBrGr50 = Nothing
             End If
         Catch exp As Exception
+            rstFound = False
             MsgBox(exp.ToString())
         End Try
         Return (rstFound)
@@ -294,6 +301,8 @@ ByVal MitPosLg As Int32, ByVal MitPosBr As Int32, ByVal AbstandLg As Int32, ByVa
             cmd.Parameters.Add("@Ausw", OleDbType.VarWChar).Value = ausw & "%"
             rst = cmd.ExecuteReader()
         Catch exp As Exception
+            If Not rst Is Nothing Then rst.Close()
+            rst = Nothing
             MsgBox(exp.ToString())
         End Try
     End Sub
@@ -317,6 +326,7 @@ ByVal MitPosLg As Int32, ByVal MitPosBr As Int32, ByVal AbstandLg As Int32, ByVa
                 _Beschreibung = Nothing
             End If
         Catch exp As Exception
+            rstFound = False
             MsgBox(exp.ToString())
         End Try
         Return (rstFound)
@@ -332,7 +342,7 @@ ByVal MitPosLg As Int32, ByVal MitPosBr As Int32, ByVal AbstandLg As Int32, ByVa
             ' OLE DB binds each ? by position, not by parameter name. The order of the Add calls
             ' must match the column list above.
             cmd.Parameters.Clear()
-            cmd.Parameters.Add("@Name", OleDbType.Char).Value = _OrtName
+            cmd.Parameters.Add("@Name", OleDbType.Char).Value = If(_OrtName, "")
             cmd.Parameters.Add("@LgGr", OleDbType.SmallInt).Value = _KoorLgGr
             cmd.Parameters.Add("@LgMi", OleDbType.SmallInt).Value = _KoorLgMin
             cmd.Parameters.Add("@LgSe", OleDbType.SmallInt).Value = _KoorLgSek
@@ -343,7 +353,7 @@ ByVal MitPosLg As Int32, ByVal MitPosBr As Int32, ByVal AbstandLg As Int32, ByVa
             cmd.Parameters.Add("@AbstBr", OleDbType.Integer).Value = _AbstBrGr50
             cmd.Parameters.Add("@Höhe", OleDbType.SmallInt).Value = _Höhe
             cmd.Parameters.Add("@Ausd", OleDbType.Integer).Value = _Ausdehnung
-            cmd.Parameters.Add("@Beschr", OleDbType.Char).Value = _Beschreibung
+            cmd.Parameters.Add("@Beschr", OleDbType.Char).Value = If(_Beschreibung, "")
             cmd.ExecuteNonQuery()
             rstFound = True
         Catch exp As Exception
