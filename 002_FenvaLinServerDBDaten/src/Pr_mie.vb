@@ -81,13 +81,14 @@ Public Class Prämie
         If mitFinalize Then Finalize()
     End Sub
 
-    Sub SelPräByVNrKatSrtPkt(ByVal conDB As OleDb.OleDbConnection, _
+    Function SelPräByVNrKatSrtPkt(ByVal conDB As OleDb.OleDbConnection, _
                              ByVal vers As Integer, _
-                             ByVal kat As String)
+                             ByVal kat As String) As Boolean
         ' Passes Nothing for the transaction, so this overload may only be used while the
-        ' connection has no pending transaction. Its result is dropped.
-        SelPräByVNrKatSrtPkt(conDB, Nothing, vers, kat)
-    End Sub
+        ' connection has no pending transaction. As in the main overload, True means the query
+        ' failed.
+        Return SelPräByVNrKatSrtPkt(conDB, Nothing, vers, kat)
+    End Function
 
 
 ''' <summary>
