@@ -108,6 +108,7 @@ Public Class PunkteBerg
                 _Pkte = Nothing
             End If
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
