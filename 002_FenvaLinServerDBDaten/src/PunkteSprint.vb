@@ -148,6 +148,7 @@ Public Class PunkteSprint
                 _ZtGut = Nothing
             End If
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
