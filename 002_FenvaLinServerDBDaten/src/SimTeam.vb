@@ -166,6 +166,7 @@ Public Class SimTeam
 
         Catch ex As Exception
             rstFound = False
+            rst = Nothing
             MsgBox(ex.ToString)
         End Try
 
@@ -196,6 +197,7 @@ Public Class SimTeam
                 rst.Close()                         ' datenreader freigeben
             End If
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -212,6 +214,8 @@ Public Class SimTeam
 
         Catch ex As Exception
             rstFound = False
+            If Not rst Is Nothing Then rst.Close()
+            rst = Nothing
             MsgBox(ex.ToString)
         End Try
     End Sub
@@ -260,17 +264,17 @@ Public Class SimTeam
                 _TourJahr = Nothing
                 _TStartNr = Nothing
                 _Land = Nothing
-        ' From here the lists are Nothing, so Trikot, Hose or another readNextAll on this instance
-        ' throw.
-        _Trikot = Nothing
-        _Hose = Nothing
-        _Sponsor = Nothing
+        ' From here the lists are empty, so Trikot and Hose return "" until the next row is read.
+        _Trikot.Clear()
+        _Hose.Clear()
+        _Sponsor.Clear()
                 _Strategie = Nothing
                 _Status = Nothing
                 rstFound = False                    ' ende der daten ist erreicht, keine folgenden mehr lesen
                 rst.Close()                         ' datenreader freigeben
             End If
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
