@@ -97,6 +97,7 @@ Public Class Spieler
             End If
             rst.Close()
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -120,6 +121,7 @@ Public Class Spieler
             End If
             rst.Close()
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -149,6 +151,7 @@ Public Class Spieler
             End If
             rst.Close()
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -178,6 +181,7 @@ Public Class Spieler
                 _SpielerId = 0
             End If
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -206,6 +210,7 @@ Public Class Spieler
                 _SpielerId = 0
             End If
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -248,6 +253,7 @@ Public Class Spieler
                 _SpName = Nothing
             End If
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         Return rstFound
