@@ -228,6 +228,8 @@ Public Class StrAbschnitt
             rst = cmd.ExecuteReader
             rstFound = rst.Read
         Catch ex As Exception
+            ' After an error the point counts as still in use, so the callers do not delete it.
+            rstFound = True
             MsgBox(ex.ToString)
         End Try
         Return rstFound
@@ -268,6 +270,7 @@ Public Class StrAbschnitt
             End If
         Catch ex As Exception
             MsgBox(ex.ToString)
+            rstFound = False
         End Try
         Return rstFound
     End Function
@@ -315,6 +318,7 @@ Public Class StrAbschnitt
         Dim arrIdsStPu As Array = Array.CreateInstance(GetType(Long), 4096)
         Dim arrIdsZiPu As Array = Array.CreateInstance(GetType(Long), 4096)
         Dim cntSAit As Long
+        Dim delPu As New System.Collections.Generic.List(Of Long)
         Dim found As Boolean
         Dim cntSA As Integer
         Dim i As Integer
@@ -354,10 +358,13 @@ Public Class StrAbschnitt
                         Case 2
                             cntSAit = arrIdsZiPu(i)
                     End Select
-                    If Not Me.SelBySPId_OR_ZPId(conn, trans, cntSAit) Then
+                    If Not delPu.Contains(cntSAit) AndAlso Not Me.SelBySPId_OR_ZPId(conn, trans, cntSAit) Then
                         Me.Abschließen(False)
-                        found = dbStrPu.delByStrPuId(conn, trans, cntSAit)
-                        If Not found Then Exit For
+                        If Not dbStrPu.delByStrPuId(conn, trans, cntSAit) Then
+                            found = False
+                            Exit Try
+                        End If
+                        delPu.Add(cntSAit)
                         _cntSPdel = _cntSPdel + 1
                     Else
                         Me.Abschließen(False)
