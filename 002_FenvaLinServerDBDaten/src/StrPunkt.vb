@@ -96,6 +96,7 @@ Public Class StrPunkt
             End If
         Catch ex As Exception
             MsgBox(ex.ToString)
+            rstFound = False
         End Try
         Return rstFound
     End Function
@@ -111,8 +112,10 @@ Public Class StrPunkt
             cmd.Parameters.Add("@LgGr", OleDbType.Integer).Value = länge
             cmd.Parameters.Add("@BrGr", OleDbType.Integer).Value = breite
             rst = cmd.ExecuteReader
+            rstFound = rst.HasRows
         Catch ex As Exception
             MsgBox(ex.ToString)
+            rstFound = False
         End Try
         Return rstFound
     End Function
@@ -125,8 +128,10 @@ Public Class StrPunkt
             sql = "SELECT StrPunktId FROM StrPunkt WHERE StrPunktId > 0"
             cmd = New OleDbCommand(sql, conn, trans)
             rst = cmd.ExecuteReader
+            rstFound = rst.HasRows
         Catch ex As Exception
             MsgBox(ex.ToString)
+            rstFound = False
         End Try
         Return rstFound
     End Function
@@ -150,6 +155,7 @@ Public Class StrPunkt
             End If
         Catch ex As Exception
             MsgBox(ex.ToString)
+            rstFound = False
         End Try
 
         Return rstFound
@@ -165,6 +171,7 @@ Public Class StrPunkt
                 _StrPunktId = 0
             End If
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
 
