@@ -197,6 +197,7 @@ Public Class Team
             _Sponsor.Clear()
             ' if found, set  values
             If rstFound Then
+                _TeamId = teamId
                 _TJahr = rst.GetInt16(rst.GetOrdinal("TourJahr"))
                 _TeamAbk = rst.GetString(rst.GetOrdinal("Kurzform"))
                 _TeamName = rst.GetString(rst.GetOrdinal("TeamName"))
@@ -273,6 +274,7 @@ Public Class Team
                 _Status = Nothing
             End If
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, Nothing)
         End Try
         Return rstFound
@@ -300,6 +302,7 @@ Public Class Team
                 _TeamName = Nothing
             End If
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, Nothing)
         End Try
         Return rstFound
@@ -341,6 +344,7 @@ Public Class Team
             End If
             rst.Close()
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, Nothing)
         End Try
         Return rstFound
@@ -397,6 +401,7 @@ Public Class Team
                 rst.Close()
             End If
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, Nothing)
         End Try
         Return rstFound
@@ -413,6 +418,7 @@ Public Class Team
                 rst.Close()
             End If
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, Nothing)
         End Try
         Return rstFound
@@ -442,6 +448,7 @@ Public Class Team
                 _TStartNr = 0
             End If
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString, MsgBoxStyle.OkOnly, Nothing)
         End Try
         Return rstFound
