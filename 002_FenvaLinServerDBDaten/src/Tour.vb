@@ -240,6 +240,8 @@ Public Class Tour
             rst = cmd.ExecuteReader()
 
         Catch Exc As Exception
+            If Not rst Is Nothing Then rst.Close()
+            rst = Nothing
             MsgBox(Exc.ToString)
 
         End Try
@@ -269,6 +271,7 @@ Public Class Tour
             End If
 
         Catch Exc As Exception
+            rstFound = False
             MsgBox(Exc.ToString)
 
         End Try
@@ -288,6 +291,9 @@ Public Class Tour
             rst = cmd.ExecuteReader()
 
         Catch Exc As Exception
+            Abschließen(False)
+            rst = Nothing
+            rstFound = False
             MsgBox(Exc.ToString)
 
         End Try
@@ -349,6 +355,8 @@ Public Class Tour
             End If
 
         Catch Exc As Exception
+            rstFound = False
+            Abschließen(False)
             MsgBox(Exc.ToString)
 
         End Try
@@ -371,6 +379,8 @@ Public Class Tour
             rst = cmd.ExecuteReader()
 
         Catch Exc As Exception
+            If Not rst Is Nothing Then rst.Close()
+            rst = Nothing
             MsgBox(Exc.ToString)
 
         End Try
@@ -397,6 +407,7 @@ Public Class Tour
             End If
 
         Catch Exc As Exception
+            rstFound = False
             MsgBox(Exc.ToString)
 
         End Try
@@ -449,6 +460,7 @@ Public Class Tour
             End If
 
         Catch Exc As Exception
+            rstFound = False
             MsgBox(Exc.ToString)
 
         End Try
@@ -476,6 +488,7 @@ Public Class Tour
             End If
 
         Catch Exc As Exception
+            rstFound = False
             MsgBox(Exc.ToString)
 
         End Try
@@ -510,6 +523,7 @@ Public Class Tour
             End If
 
         Catch Exc As Exception
+            rstFound = False
             MsgBox(Exc.ToString)
 
         End Try
@@ -534,9 +548,9 @@ Public Class Tour
             cmd = New OleDbCommand(sql, conn, trans)
             cmd.Parameters.Clear()
             cmd.Parameters.Add("@Tourjahr", OleDbType.Integer).Value = _Jahr
-            cmd.Parameters.Add("@Autor", OleDbType.Single).Value = _AutBId
+            cmd.Parameters.Add("@Autor", OleDbType.Integer).Value = _AutBId
             cmd.Parameters.Add("@Datum", OleDbType.DBDate).Value = _StDat
-            cmd.Parameters.Add("@Beschr", OleDbType.Char).Value = _Beschr
+            cmd.Parameters.Add("@Beschr", OleDbType.Char).Value = If(_Beschr, String.Empty)
             cmd.Parameters.Add("@Temp", OleDbType.Integer).Value = _Temp
             cmd.Parameters.Add("@Wolken", OleDbType.Integer).Value = _Wolken
             cmd.Parameters.Add("@Regen", OleDbType.Integer).Value = _Regen
@@ -575,7 +589,7 @@ Public Class Tour
 
         Try
             cmd = New OleDbCommand(sql, conDB, trans)
-            cmd.Parameters.Add("@Autor", OleDbType.Single).Value = _AutBId
+            cmd.Parameters.Add("@Autor", OleDbType.Integer).Value = _AutBId
             cmd.Parameters.Add("@Datum", OleDbType.DBDate).Value = _StDat
             cmd.Parameters.Add("@Beschr", OleDbType.Char).Value = If(_Beschr, String.Empty)
             cmd.Parameters.Add("@Temp", OleDbType.Integer).Value = _Temp
