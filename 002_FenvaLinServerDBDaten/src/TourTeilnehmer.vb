@@ -271,11 +271,13 @@ Public Class TourTeilnehmer
                 _RoWT = False
                 _GewAkt = 0
                 _JForm = 0
+                _VorrSt = 0
             End If
             ' The reader is closed here after a successful read, so the caller does not need
             ' Abschließen for this select.
             Abschließen(False)
         Catch expl As System.Exception
+            rstFound = False
             MsgBox(expl.ToString)
         End Try
         Return rstFound
@@ -305,6 +307,7 @@ Public Class TourTeilnehmer
             End If
             Abschließen(False)
         Catch expl As System.Exception
+            rstFound = False
             MsgBox(expl.ToString)
         End Try
         Return rstFound
@@ -379,6 +382,7 @@ Public Class TourTeilnehmer
                 _VorrSt = 0
             End If
         Catch expl As System.Exception
+            rstFound = False
             MsgBox(expl.ToString)
         End Try
         ' ------ Rückgabewert der Funktion ------
@@ -402,6 +406,7 @@ Public Class TourTeilnehmer
                 _JForm = 0
             End If
         Catch expl As System.Exception
+            rstFound = False
             MsgBox(expl.ToString)
         End Try
         ' ------ Rückgabewert der Funktion ------
