@@ -167,8 +167,8 @@ Public Class UmrissPkt
             If rstFound = True Then
 
                 ' Each getter must match the column type exactly (Int32, Single, Int16,
-                ' String). A different type throws, and the exception is only shown in a
-                ' message box.
+                ' String). A different type throws, the exception is shown in a message
+                ' box and the call returns False.
                 _KartePuId = rst.GetInt32(rst.GetOrdinal("KartePuId"))
                 _FolgeNr = rst.GetFloat(rst.GetOrdinal("FolgeNr"))
                 _KoorLgGr = rst.GetInt16(rst.GetOrdinal("KoorLgGr"))
@@ -196,6 +196,7 @@ Public Class UmrissPkt
             End If
 
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         readNextAll = rstFound
@@ -233,6 +234,7 @@ Public Class UmrissPkt
             End If
 
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
 
@@ -284,6 +286,7 @@ Public Class UmrissPkt
             End If
 
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
 
