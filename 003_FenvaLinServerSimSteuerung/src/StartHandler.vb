@@ -410,10 +410,10 @@ Public Class StartHandler
             End If
 
             If Not smSim.EtpTypZf Then 'keine Feldfolge bei Zeitfahren
-                For j = 1 To smSim.GesStTmListObjByZt.Count
+                For j = 1 To Min(smSim.GesStTmListObjByZt.Count, _slVorrTeam.Count)
                     ' Vehicle order 1 goes to the team with the smallest key in _slVorrTeam.
-                    ' _slVorrTeam needs at least as many entries as the team standings, or
-                    ' GetByIndex throws.
+                    ' The loop stops at the number of entries in _slVorrTeam, so teams
+                    ' without a starter get no vehicle order.
                     smSim.addTmFzgFolge(j, _slVorrTeam.GetByIndex(j - 1))
                 Next j
             End If
@@ -559,11 +559,11 @@ Public Class StartHandler
                     Next t
                 Next k
 
-                If j >= 50 And smTT IsNot Nothing Then _RückStSek50 = smTT.RückVTgSek
+                If j >= 50 Then _RückStSek50 = CType(_slVorrTT.GetByIndex(j), SimTT).RückVTgSek
             Next j
 
             ' The keys of the position list are the start positions 1 to Count added above.
-            For j = 1 To smSim.StandListObjByPos.Count - 1
+            For j = 1 To smSim.StandListObjByPos.Count
                 TTFahrend = 0
                 smStand = smSim.StandObjKeyPos(j)
                 smTT = smSim.TTObjKeyStNr(smStand.StartNr)
@@ -580,11 +580,11 @@ Public Class StartHandler
                             smTTtemp = smSim.GesStObjIdxZt(i)
                             If smTTtemp.AufgSieg And smTTtemp.TeamId <> smTT.TeamId Then
                                 smTT.VfFahrer(TTFahrend) = smTTtemp.StartNr
-                                ' After slot 4 is written, TTFahrend stays at 4. The checks
-                                ' for TTFahrend < 5 below therefore still pass, and a later
-                                ' block writes slot 4 again.
+                                ' After slot 4 is written, TTFahrend becomes 5, so the
+                                ' checks for TTFahrend < 5 below fail and no later block
+                                ' writes slot 4 again.
                                 If TTFahrend = 4 Then 'TT voll
-                                    Exit For
+                                    TTFahrend += 1 : Exit For
                                 Else
                                     TTFahrend += 1
                                 End If
@@ -597,7 +597,7 @@ Public Class StartHandler
                             If smTTtemp.TeamId <> smTT.TeamId Then
                                 smTT.VfFahrer(TTFahrend) = smTTtemp.StartNr
                                 If TTFahrend = 4 Then 'TT voll
-                                    Exit Do
+                                    TTFahrend += 1 : Exit Do
                                 Else
                                     TTFahrend += 1
                                 End If
@@ -615,7 +615,7 @@ Public Class StartHandler
                         If smTTtemp.AufgSpr And smTTtemp.TeamId <> smTT.TeamId Then
                             smTT.VfFahrer(TTFahrend) = smTTtemp.StartNr
                             If TTFahrend = 4 Then 'TT voll
-                                Exit For
+                                TTFahrend += 1 : Exit For
                             Else
                                 TTFahrend += 1
                             End If
@@ -657,6 +657,8 @@ Public Class StartHandler
 
         Catch ex As Exception
             smSim.SmFehler(ex.ToString, True)
+        Finally
+            If conn IsNot Nothing Then conn.Close()
         End Try
     End Sub
 
@@ -747,6 +749,7 @@ Public Class StartHandler
                     smEtAbBW = New SimEtAbBW(smEtAb.KmStand) : smSim.addEtAbBW(smEtAb.KmStand, smEtAbBW)
 
                     'distanz der Bergwertung noch checken von nachberechneter Bergwertung
+                    BWKnVorausTmp = smEtAb.IstLg
                     If smSim.VersionBP > 1 Then
                         ' BergWertung must have at least three characters here and two at the
                         ' 10000 check below, or Substring throws.
@@ -754,7 +757,6 @@ Public Class StartHandler
                             BWKnVorausTmp = smEtAb.KmStand
                         End If
                     End If
-                    BWKnVorausTmp = smEtAb.IstLg
                     For j = 1 To 5
                         If j < smSim.EtAbListObjBykm.Count Then
                             smEtAbTemp = smSim.EtAbObjIdxKm(smSim.EtAbListObjBykm.Count - 1 - j)
@@ -812,7 +814,7 @@ Public Class StartHandler
                             While dbPktSpr.ReadNextPPZ : smEtAbSW.CreateTblPkt(dbPktSpr.Punkte)
                                 If dbPktSpr.ZeitGut > 0 Then smEtAbSW.CreateTblBonus(dbPktSpr.ZeitGut)
                             End While
-                            dbPktBrg.Abschließen(False) : Exit For
+                            dbPktSpr.Abschließen(False) : Exit For
                         End If
                     Next k
                     j += 1
