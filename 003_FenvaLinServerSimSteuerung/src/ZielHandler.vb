@@ -330,6 +330,8 @@ Public Class ZielHandler
                         fehler = True
                     End If
                 End If
+            Else
+                fehler = True
             End If
 
             If Not fehler Then
@@ -429,6 +431,7 @@ Public Class ZielHandler
 
             If fehler Then
                 trans.Rollback()
+                smSim.SmFehler("Etappe nicht gespeichert", True)
             End If
             ' A rollback clears the transaction's Connection, so this check skips Commit when
             ' fehler was set and commits otherwise.
