@@ -15,7 +15,7 @@ Public Class SimEtAbBW
     End Property
     Default Public ReadOnly Property EtAbBWPunkte(ByVal i As Integer) As ArrayList
         Get
-            Return _arrPunkte(i)
+            Return _arrPunkte.GetRange(i, 1)
         End Get
     End Property
 
@@ -136,7 +136,7 @@ Public Class SimEtAbSW
     End Property
     Default Public ReadOnly Property EtAbSWPunkte(ByVal i As Integer) As ArrayList
         Get
-            Return _arrPunkte(i)
+            Return _arrPunkte.GetRange(i, 1)
         End Get
     End Property
     Public ReadOnly Property ArrBonus() As ArrayList
@@ -146,7 +146,7 @@ Public Class SimEtAbSW
     End Property
     Public ReadOnly Property EtAbSWBonus(ByVal i As Integer) As ArrayList
         Get
-            Return _arrBonus(i)
+            Return _arrBonus.GetRange(i, 1)
         End Get
     End Property
     Public Sub CreateTblPkt(ByVal punkte As Integer)
