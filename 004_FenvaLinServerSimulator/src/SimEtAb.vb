@@ -252,12 +252,15 @@ Public Class SimEtAb
             Dim j As Single = _WRicht - 11.25
             For i = 0 To 15
                 ' Needs InitWind with at least 16 ascending thresholds. If none exceeds j, the
-                ' previous text is returned unchanged, or Nothing on first use.
+                ' first sector (north) is used.
                 If j < _arrWindRiW(i) Then
                     _strWRicht = _WRicht & " Grad - " & _arrWindRiB(i)
                     Exit For
                 End If
             Next
+            If i > 15 Then
+                _strWRicht = _WRicht & " Grad - " & _arrWindRiB(0)
+            End If
             Return _strWRicht
         End Get
     End Property
