@@ -51,6 +51,7 @@ Partial Public Class SimGeschw
                                 End If
                             End If
                         Next
+                        If Not tmStandSP Is Nothing Then AbstandTM = tmStandSP.KmStand - smStand.KmStand - tmStandSP.FahrStrecke
                         If AbstandTM > 0.0F And AbstandTM < smStand.RelAbstandWS Then
                             _turboStufe = 1.0F
                             smStand.GsText = smStand.GsText + "Ah"
@@ -64,7 +65,7 @@ Partial Public Class SimGeschw
                             _supressGsVar = True
                             ' A teammate with no target position gets one place ahead of this
                             ' rider's, but never below 1.
-                            If tmStandSP.ZielPos < 0 Then tmStandSP.ZielPos = CInt(smFunk.MaxWert(1, smStand.ZielPos - 1))
+                            If tmStandSP.ZielPos <= 0 Then tmStandSP.ZielPos = CInt(smFunk.MaxWert(1, smStand.ZielPos - 1))
                             smStand.SpurVorgabe = tmStandSP.Spur
                         ElseIf smStand.ZielPos > 0 And smStand.Position > smStand.ZielPos + (1.0F - smStand.gefEtpAnteil) * 50.0F Then
                             GsAnhängen = GsZPosAnfahren(smStand, smStand.ZielPos, smStand.ZielPos + 1)
