@@ -56,7 +56,7 @@ Partial Public Class SimGeschw
                         ' Speed advantage of the rider ahead, limited to 0..3. It is used as a
                         ' bonus in the stronger formulas.
                         anzBePkt = smFunk.MinWert(3, smFunk.MaxWert(0, smStandVorF.Geschwindigkeit - smStand.Geschwindigkeit))
-                        If Not smGrp.keineFührAlleVoraus And _posInGrp > 1 Then
+                        If Not smGrp Is Nothing AndAlso Not smGrp.keineFührAlleVoraus And _posInGrp > 1 Then
                             If smTT.RoSprinter Then
                                 gsPre = GsWSanpassen(smStand)
                             ElseIf Not smTT.RoKletterer And Not smTT.AufgPl And smStand.Position > 10 Then
@@ -496,6 +496,8 @@ Partial Public Class SimGeschw
                         fuehren = True
                     ElseIf smTT(0) > 0 And smStand.AbstandHinten < smSim.LgFahrrad * 2 Then
                         fuehren = True 'Temporär
+                    ElseIf smStand.BelastQuote > 1.8 Then
+                        fuehren = True 'Temporär
                     ElseIf smStand.BelastQuote > 1.1 Then
                         If smStand.KeineFührung And smGrp(smTT.TeamId) > 1 Then
                             fuehren = True
@@ -507,16 +509,13 @@ Partial Public Class SimGeschw
                                 And smStand.AktionFührung > 12 _
                                 And smStand.AbstandHinten < smSim.LgFahrrad * 2 Then 'Temporär
                             fuehren = True
-                        End If
-                    ElseIf smStand.BelastQuote > 1.4 Then
-                        If _NachFbelastQ < smStand.BelastQuote - 0.4 Then
+                        ElseIf smStand.BelastQuote > 1.4 And _NachFbelastQ < smStand.BelastQuote - 0.4 Then
                             fuehren = True
-                        ElseIf _NachFbelastQ < smStand.BelastQuote - 0.3 And smStand.AbstandHinten < smSim.LgFahrrad * 2 _
+                        ElseIf smStand.BelastQuote > 1.4 And _NachFbelastQ < smStand.BelastQuote - 0.3 _
+                                    And smStand.AbstandHinten < smSim.LgFahrrad * 2 _
                                     And smStand.Geschwindigkeit < _geschwNachF + 0.2 Then
                             fuehren = True
                         End If
-                    ElseIf smStand.BelastQuote > 1.8 Then
-                        fuehren = True 'Temporär
                     End If
                 End If
                 If fuehren Then
@@ -593,7 +592,7 @@ Partial Public Class SimGeschw
                     If smTT.AufgTmp Then GsGrpFührung = GsGrpFührung + 0.1
                     gsPre = GsBeschleunigungFix(smStand, GsGrpFührung, smStand.gefEtpAnteil)
                 Else
-                    _turboStufe = 1.8
+                    If fuehren Or _anzGrpFhr = 1 Or smSim.EtpTyp <> "fzt" Then _turboStufe = 1.8
                     gsPre = GsBeschleunigung(smStand, GsGrpFührung)
                     smGrp.keineFührAlleVoraus = False
                 End If
