@@ -157,7 +157,7 @@ Partial Public Class SimGeschw
 				' Mountain stages halve every offset computed above.
 				If smEtp.Typ = "emt" Then VZ = VZ / 2
 				
-				smGrp.ZuAbschlag = smFunk.MaxWert(smGrp.ZuAbschlag, VZ)
+				smGrp.ZuAbschlag = VZ
 				smStand.GsText = smStand.GsText & "GZ"
 			End If
 		Catch ex As Exception
@@ -404,7 +404,7 @@ Partial Public Class SimGeschw
 						GsKreisel = GsAusreissen(smStand)
 					ElseIf smStand.AbstandHinten > smSim.LgFahrrad And smStand.AbstandHinten < smStand.SollAbstand * 2 Then
 						If _posInGrp = 1 Or deltaKmX > 10 Or Stopper Then
-							If smStand.BelastQuote > 1.6 And smStand.BelastQuote > smStandNachF.BelastQuote Then
+							If smStand.BelastQuote > 1.6 AndAlso Not smStandNachF Is Nothing AndAlso smStand.BelastQuote > smStandNachF.BelastQuote Then
 								GsKreisel = GsAusscheren(smStand, True)
 							ElseIf Not smStandNachF Is Nothing Then
 								' The longer a rider has led, the smaller the load margin over the
@@ -662,7 +662,7 @@ Partial Public Class SimGeschw
 					GSneu = vNeu * (GsVar / 5000 + 1)
 				End If
 				GsVar = smFunk.NormVerteil(1.5)
-				If smTT.AufgZt Then
+				If smTT.AufgZt Or smTT.RoZeitfahrer Then
 					GSneu = vNeu * (GsVar / 5000 + 1)
 				Else
 					GSneu = vNeu * (GsVar / 5000 + 0.99)
