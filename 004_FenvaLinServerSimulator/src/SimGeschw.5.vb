@@ -378,6 +378,7 @@ Partial Public Class SimGeschw
             If doVorfahren = True Then
                 If smStand.TeamPlatz > 1 And smStand.TeamPlatz < 6 And Me._anzGrpFhr > 2 Then
                     If Me._grpAvgGeschwDyn > 0 Then
+                        smfGeschwDyn = Me._grpAvgGeschwDyn
                         If smStand.Gruppe > 1 Then
                             Me.smGrpTemp = Me.smSim.GrpListObjByNr(smStand.Gruppe - 1)
                             If Me._posInGrp > 1 Then
@@ -426,7 +427,7 @@ Partial Public Class SimGeschw
                 Me._supressGrupp = False
             End If
 
-            GsStandard = Me.GsBeschleunigung(smStand, gsdif)
+            If GsStandard = 0 Then GsStandard = Me.GsBeschleunigung(smStand, gsdif)
 
         Catch ex As Exception
             Me.smSim.SmFehler(ex.ToString(), False)
