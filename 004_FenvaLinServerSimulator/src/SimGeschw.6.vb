@@ -455,7 +455,7 @@ Partial Public Class SimGeschw 'CLASS (Beschleunigungsberechnungen)
                             ' For example, BelastQuote 1.0, AbstandHinten 7 and max(LgFahrrad,
                             ' SollAbstand) = 2 give 1.3 - 1.0 - 0.5 = -0.2, so the leader eases
                             ' off when the rider behind has let a gap open.
-                            GsAbstand = 1.3 - .BelastQuote - ((.AbstandHinten) - smFunk.MaxWert(smSim.LgFahrrad, .SollAbstand)) / 10
+                            If smTT.AufgZug = False Then GsAbstand = 1.3 - .BelastQuote - ((.AbstandHinten) - smFunk.MaxWert(smSim.LgFahrrad, .SollAbstand)) / 10
 
                         ElseIf .Abstand > _
                                            .RelAbstandWS Then
@@ -678,7 +678,7 @@ Partial Public Class SimGeschw 'CLASS (Beschleunigungsberechnungen)
                                         3.0! - .BelastQuote - (.AbstEigFhrWSGH + smSim.LgFahrrad) / 10
                                 ElseIf abstZiel > 200 And
                                          (.AbstEigFhrWSGV > 0.0! And
-                                         .AbstEigFhrWSGH < .RelAbstandWS / 2) And
+                                         .AbstEigFhrWSGV < .RelAbstandWS / 2) And
                                          (smTT.RoSprinter = True Or smTT.AufgSpr = True) Then
                                     'Windschatten halten, sonst überziehen
                                     Erhoeh =
@@ -740,7 +740,7 @@ Partial Public Class SimGeschw 'CLASS (Beschleunigungsberechnungen)
                                                     .WSeigTeam = True Then
                                                     GsAbstand = GsWSanpassen(smStand)
 
-                                                ElseIf (abstZiel / (smSim.KmStEndPosSW - .KmStand) / _
+                                                ElseIf (smSim.KmStEndPosSW > .KmStand) And (abstZiel / (smSim.KmStEndPosSW - .KmStand) / _
                                                     Math.Sqrt(Math.Sqrt(CDbl(.Position))) < 10) And _
                                                     (.Position > smSim.RelPosSW) And smSim.RelPosSW > 0 Then
                                                     'PositionÄnderung im Windschatten
