@@ -43,8 +43,12 @@ Partial Public Class SimGeschw
                             End If
                         End If
                     Next
-                    geschwAvg = geschwAvg / zp
-                    smTeam.AvgGeschw = geschwAvg
+                    If zp > 0 Then
+                        geschwAvg = geschwAvg / zp
+                        smTeam.AvgGeschw = geschwAvg
+                    Else
+                        geschwAvg = smTeam.AvgGeschw
+                    End If
                     ' After each new pace estimate the team lead goes back to team place 1.
                     smSim.FührungNeu = 1    'neu setzen Team-Führung nach Temposchätzung 
                 Else
