@@ -129,7 +129,7 @@ Partial Public Class SimGeschw
                     If abstKurve > mglGeschw Then
                         StrAbAkt = True
                     Else
-                        gefahren += abstKurve
+                        gefahren = abstKurve
                     End If
                 Else
                     WinkelDiff = Abs(Kurvenwinkel - smStrAb.Richtung)
