@@ -344,6 +344,9 @@ Partial Public Class SimGeschw
           End If
           ' A rider behind position 25 whose front rider has finished just matches slipstream.
           If smStandVorF.ZielAnkunft And smStand.Position > 25 Then Gs = GsWSanpassen(smStand)   ' Windschattenfahrer
+        Else
+          _VorFbelastQ = 0
+          _VorFAusr = False
         End If
 
         If Not smStandNachF Is Nothing Then
@@ -360,6 +363,8 @@ Partial Public Class SimGeschw
           End If
         Else
           smTTNachF = Nothing
+          _geschwNachF = 0
+          _NachFbelastQ = 0
         End If
 
         If Not smSim.EtpTypZf Then
@@ -487,7 +492,7 @@ Partial Public Class SimGeschw
           End If
 
         ElseIf smStand.Position < 20 And FremdFhr And Not smTT.AufgZug Then
-          If smStand.TeamId = smStandVorF.TeamId Then
+          If Not smStandVorF Is Nothing AndAlso smStand.TeamId = smStandVorF.TeamId Then
             Gs = gsAusscheren(smStand, True)
           Else
             Gs = GsVerfolgen(smStand)
