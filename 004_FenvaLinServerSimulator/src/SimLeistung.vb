@@ -40,7 +40,7 @@ Public Class SimLeistung
 
             ' The flat and climbing quotes are blended with the gradient as weight. Gradient 3
             ' gives (flat + 3 * climb) / 4.
-            If neigung > 0 Then Quote = (anstQuote + anstQuoteAct * neigung) / (neigung + 1)
+            If neigung > 0 Then Quote = (anstQuote + anstQuoteAct * neigung) / (neigung + 1) Else Quote = anstQuote
 
             If Quote > 100 Then Quote *= 1.01
         ElseIf smsim.EtpTyp = "apr" Or smsim.EtpTyp = "fze" Or smsim.EtpTyp = "fzt" Then
