@@ -345,7 +345,7 @@ Public Class SimStrAb
                     ElseIf _richtung > _richtungIst + 5 Then
                         _KurveLinks = True
                     End If
-                    If Math.Abs(_richtung - _richtungIst) < 30 Then
+                    If Math.Abs(_richtung - _richtungIst) >= 30 Then
                         _KurveEng = True
                     End If
                 End If
