@@ -52,6 +52,8 @@ Public Class SimSpurwahl
     Private _AbstKurve As Single
     Private _RechtsKurve, _LinksKurve, _EngeKurve As Boolean
     Private _lastTeamId As Long
+    Private _lastTeamIdZiel As Long
+    Private _lastTeamZZ As SimEtAbZZ
     Private _WSneu As Single
 
 #End Region
@@ -114,7 +116,6 @@ Public Class SimSpurwahl
             ' findVerpflegung, which reads _BreiteVoraus.
             _BreiteVoraus = findEngpass(smstand, smetab)
             _AnzSpuren = smFunk.MinWert(_AnzSpuren, _BreiteVoraus / smsim.SpurBreite)
-            findVerpflegung(smstand, smetab)
 
             _slSpuren.Clear()
             _slSpuren.Capacity = 120
@@ -197,6 +198,7 @@ Public Class SimSpurwahl
             Next
             smstand.AnzFrSpLi = cntFrSpLi(lSpur)
             smstand.AnzFrSpRe = cntFrSpRe(lSpur)
+            findVerpflegung(smstand, smetab)
 
             ' If the lane is free and no side lane is free, the current lane becomes the target.
             ' If the lane is free with free side lanes and no change is required, the target is
@@ -362,7 +364,7 @@ Public Class SimSpurwahl
             If smGrp.AbstandZiel > 5000 Then 'kein Versorgen innerhalb von 5km vor dem Ziel
                 smTT = smsim.TTListObjByStNr(smStand.StartNr)
 
-                If smTT.VersorgungFL = "m" Then
+                If Not smTT Is Nothing AndAlso smTT.VersorgungFL = "m" Then
                     AbstStrab = 1
                 Else
                     AbstStrab = 2
@@ -941,7 +943,7 @@ Public Class SimSpurwahl
                 IxKey += 1
             Else
                 AbstVor += smStrAb.IstLg
-                IxKey = smsim.StrAbListObjByKm.IndexOfKey(smStand.StrAbKm) + 1
+                IxKey += 1
                 If AbstVor >= abstmax Then Exit While
             End If
 
@@ -1045,7 +1047,7 @@ Public Class SimSpurwahl
             If NachAbstand < -smStand.SollAbstand - 0.1 And NachAbstand > -smStand.RelAbstandWS / 3 Then
                 smStandTemp2.SpurVorgabe = smStand.Spur
                 If smStand.SpurVorgabe = 0 Then
-                    If Math.Abs(smStandTemp2.Spur - smStand.Spur) > 1 And Not smTT.AufgSpr Then
+                    If Math.Abs(smStandTemp2.Spur - smStand.Spur) > 1 And Not smTTtemp.AufgSpr Then
                         newVorgabe = (smStandTemp2.Spur + smStand.Spur * 2) / 3      '23.03.08
                     Else
                         newVorgabe = smStand.Spur
@@ -1053,7 +1055,7 @@ Public Class SimSpurwahl
                 End If
             ElseIf NachAbstand > -smStand.RelAbstandWS / 3 And Math.Abs(smStandTemp2.Spur - smStand.Spur) > 5 Then
                 smStandTemp2.SpurVorgabe = (smStandTemp2.Spur * 2 + smStand.Spur) / 3        '23.03.08
-                If smStand.SpurVorgabe = 0 And Not smTT.AufgSpr Then
+                If smStand.SpurVorgabe = 0 And Not smTTtemp.AufgSpr Then
                     ' Weighted 5:1 toward the own lane. For example, self 10 and other 16 give 11.
                     newVorgabe = (smStand.Spur * 5 + smStandTemp2.Spur) / 6  '23.03.08
                 End If
@@ -1454,12 +1456,12 @@ Public Class SimSpurwahl
                             Select Case smsim.EtpTyp
                                 Case "fzt"
                                     ' In "fzt", the team time is taken once by the rider with
-                                    ' TeamPlatz 5. _lastTeamId persists across calls to stop a
+                                    ' TeamPlatz 5. _lastTeamIdZiel persists across calls to stop a
                                     ' second taking for the same team.
                                     If smStand.TeamPlatz = 5 Then
-                                        If smStand.TeamId <> _lastTeamId Then
+                                        If smStand.TeamId <> _lastTeamIdZiel Then
                                             smZeitN.EndZeitNahmeTm(smStand)
-                                            _lastTeamId = smStand.TeamId
+                                            _lastTeamIdZiel = smStand.TeamId
                                         End If
                                     End If
                                 Case Else
@@ -1475,9 +1477,10 @@ Public Class SimSpurwahl
 
                             Case "fzt"
                                 If smStand.TeamPlatz = 5 Then
-                                    If smStand.TeamId <> _lastTeamId Then
+                                    If smStand.TeamId <> _lastTeamId Or Not smEtAbZZ Is _lastTeamZZ Then
                                         smZeitN.ZwZeitNahmeTm(smStand, smEtAbZZ)
                                         _lastTeamId = smStand.TeamId
+                                        _lastTeamZZ = smEtAbZZ
                                     End If
                                 End If
                             Case Else
