@@ -708,7 +708,7 @@ Public Class SimStand
             If _Grp > 3 Then
                 _KeineFührung = False
             ElseIf _Pos > 100 Then
-                smGrpTemp = CType(smSim.GrpObjIdxNr(_Grp), SimGruppe)
+                smGrpTemp = CType(smSim.GrpObjIdxNr(_Grp - 1), SimGruppe)
                 If smGrpTemp.AnzFhr < 10 Then
                     _KeineFührung = False
                 End If
@@ -906,12 +906,12 @@ Public Class SimStand
                         If spurVorF > 0 Then
                             _SpurVorgabe = spurVorF
                         End If
-                    ElseIf _Geschw < vmaxNeig And smgrp.AnzFhr > 12 Then
-                        _SollAbstand = CSng((smSim.LgFahrrad + 0.1) / smStrAb.Breite / 2)
-                    ElseIf _Geschw < vmaxNeig - 3 And smgrp.AnzFhr > 12 Then
-                        _SollAbstand = CSng((smSim.LgFahrrad + 0.1) / smStrAb.Breite / 2)
                     ElseIf _Geschw < vmaxNeig - 6 And smgrp.AnzFhr > 12 Then
                         _SollAbstand = CSng((smSim.LgFahrrad + 0.1) / smStrAb.Breite / 4)
+                    ElseIf _Geschw < vmaxNeig - 3 And smgrp.AnzFhr > 12 Then
+                        _SollAbstand = CSng((smSim.LgFahrrad + 0.1) / smStrAb.Breite / 2)
+                    ElseIf _Geschw < vmaxNeig And smgrp.AnzFhr > 12 Then
+                        _SollAbstand = CSng((smSim.LgFahrrad + 0.1) / smStrAb.Breite / 2)
                     ElseIf posInGrp < _Geschw ^ 2 / 400 Then
                         _SollAbstand = smSim.LgFahrrad + smFunk.MaxWert(0.3, (_Geschw - 30) / 20)
                     Else
