@@ -43,6 +43,7 @@ Public Class SimVersorgung
                     End If
                 Else
                     smTTtemp1 = smsim.TTObjKeyStNr(i)
+                    If smTTtemp1 Is Nothing Then Continue For
                     ' In a group marked VVausetzen, a rider whose food and drink are each in stock
                     ' or above the thresholds drops all supply state, including the three
                     ' recipient slots.
@@ -214,13 +215,13 @@ Public Class SimVersorgung
         ' With two recipients, a drink load of 1500 exceeds the reserve of 1000. The stock gets
         ' 500 and 1000 stays loaded.
         If smstand.VorratFL = 0 And smstand.ZuladungFL > iVVBring * 500 Then
-            smstand.VorratFL = smFunk.MinWert(500, smstand.ZuladungFL)
-            smstand.ZuladungFL -= smFunk.MinWert(500, smstand.ZuladungFL)
+            smstand.VorratFL = smFunk.MinWert(500, smstand.ZuladungFL - iVVBring * 500)
+            smstand.ZuladungFL -= smFunk.MinWert(500, smstand.ZuladungFL - iVVBring * 500)
             smTTtemp1.FLBedarf = False
         End If
         If smstand.VorratVV = 0 And smstand.ZuladungVV > iVVBring * 100 Then
-            smstand.VorratVV = smFunk.MinWert(100, smstand.ZuladungVV)
-            smstand.ZuladungVV -= smFunk.MinWert(100, smstand.ZuladungVV)
+            smstand.VorratVV = smFunk.MinWert(100, smstand.ZuladungVV - iVVBring * 100)
+            smstand.ZuladungVV -= smFunk.MinWert(100, smstand.ZuladungVV - iVVBring * 100)
             smTTtemp1.VVBedarf = False
         End If
     End Sub
@@ -274,7 +275,7 @@ Public Class SimVersorgung
             For y = iStNr To iStNr + 8
                 smStandTemp = smsim.StandListObjByStNr.Item(y)
                 If Not smStandTemp Is Nothing Then
-                    If smStand.Gruppe > smStandTemp.Gruppe And (smStand.ZuladungFL = 0 Or smStand.ZuladungVV = 0) Then
+                    If smStand.Gruppe > smStandTemp.Gruppe And (smStandTemp.ZuladungFL = 0 Or smStandTemp.ZuladungVV = 0) Then
                         SumBedarfFhr += 1
                     End If
                 End If
@@ -365,16 +366,18 @@ Public Class SimVersorgung
                 ' go to an unlisted teammate.
                 If smstand.ZuladungFL > fEmpfänger * 1000 Or smstand.ZuladungVV > fEmpfänger * 200 Then
                     ' Only a teammate low on both drink (< 500) and food (< 100) is given spare
-                    ' load. His stock is set to these levels, not added to.
+                    ' load. His stock is topped up to these levels from the spare load only.
                     If smStandTemp.VorratFL < 500 And smStandTemp.VorratVV < 100 Then
                         smTTTemp = smsim.TTObjKeyStNr(smStandTemp.StartNr)
                         If smstand.ZuladungFL > fEmpfänger * 1000 Then
-                            smStandTemp.VorratFL = 500
-                            smstand.ZuladungFL -= 500
+                            iMenge = smFunk.MinWert(500 - smStandTemp.VorratFL, smstand.ZuladungFL - fEmpfänger * 1000)
+                            smStandTemp.VorratFL += iMenge
+                            smstand.ZuladungFL -= iMenge
                         End If
                         If smstand.ZuladungVV > fEmpfänger * 200 Then
-                            smStandTemp.VorratVV = 100
-                            smstand.ZuladungVV -= 100
+                            iMenge = smFunk.MinWert(100 - smStandTemp.VorratVV, smstand.ZuladungVV - fEmpfänger * 200)
+                            smStandTemp.VorratVV += iMenge
+                            smstand.ZuladungVV -= iMenge
                         End If
                         smTTTemp.VVBedarf = False
                         smTTTemp.FLBedarf = False
