@@ -197,7 +197,7 @@ Public Class SimZeitnahme
         ' The entry index is position minus one; ticks divided by 10000 give milliseconds.
         SiegZeit = CType(Int(CType(smEtAbZZ.EtAbZZIdxZt(SturzTnPos - 1), SimZwischenZeit).GefZeit.Ticks / 10000), Long)
       Else
-        If smSturz.Position > 1 Then
+        If SturzTnPos > 1 Then
           SiegZeit = CType(Int(CType(smEtAbZZ.EtAbZZIdxZt(SturzTnPos - 2), SimZwischenZeit).GefZeit.Ticks / 10000), Long)
         End If
       End If
