@@ -150,8 +150,7 @@ Public Class SmFunktionen
       End If
     Next lPos
     If rec = True Then
-      num = CInt(input)
-      If num < limMin Or num > limMax Then
+      If Not Integer.TryParse(input, num) OrElse (num < limMin Or num > limMax) Then
         rec = False
       End If
     End If
