@@ -90,6 +90,7 @@ Public Class FunkEtAb
         Dim ort As Integer
         Dim höhe As Integer
         Dim listOrte As New SortedList
+        Dim leserZu As Boolean
 
         Try
             dbEtAb.SelAllByEtpIdModSortKm(conn, trans, etpId)
@@ -100,6 +101,7 @@ Public Class FunkEtAb
             Loop
             listOrte.Add(dbEtAb.KmStand, dbEtAb.ZielOrtId)
             dbEtAb.Abschließen(True)
+            leserZu = True
             For ort = 0 To listOrte.Count - 1
                 dbOrt.SelAllById(conn, trans, listOrte.GetByIndex(ort))
                 höhe = smFunk.MaxWert(dbOrt.Höhe, höhe)
@@ -107,6 +109,7 @@ Public Class FunkEtAb
             Next
 
         Catch ex As System.Exception
+            If Not leserZu Then dbEtAb.Abschließen(True)
             MsgBox(ex.ToString)
         End Try
         Return höhe
@@ -231,8 +234,8 @@ Public Class FunkEtAb
                 dbEtAbGG.Abschließen(False)
                 If EA1GeladenI Then         ' neuer EA aufgeteilt ==> entspr. Gegen-EA aufteilen
                     If dbEtAbGG.Status = "ers" Then
-                        EtAb2Löschen(conn, trans, dbEtAbGG, eaId * 2)
-                        EtAb2Löschen(conn, trans, dbEtAbGG, eaId * 2 + 1)
+                        EtAb2Löschen(conn, trans, dbEtAbGG, EtAbIdByFoNr(conn, trans, etpId, gueg * 2))
+                        EtAb2Löschen(conn, trans, dbEtAbGG, EtAbIdByFoNr(conn, trans, etpId, gueg * 2 + 1))
                     ElseIf dbEtAbGG.Status = "mod" Then
                         _DBOK = dbStrAb.ctrlDelByEAId(conn, trans, eaId)
                         If _DBOK Then
@@ -285,6 +288,18 @@ Public Class FunkEtAb
         ' All updates run inside trans; on False, undoing them is up to whoever owns the
         ' transaction.
         Return _DBOK
+    End Function
+
+    Private Function EtAbIdByFoNr(ByVal conn As OleDb.OleDbConnection, _
+      ByVal trans As OleDb.OleDbTransaction, _
+      ByVal etpId As Long, ByVal foNr As Long) As Long
+        Dim dbSel As New EtpAbschnitt
+        Dim id As Long
+        If dbSel.SelAllByEtpIDFoNr(conn, trans, etpId, foNr) Then
+            id = dbSel.EtAbId
+        End If
+        dbSel.Abschließen(False)
+        Return id
     End Function
 
     ''' <summary>
@@ -562,7 +577,7 @@ ProzEnde:
             foNr = dbEtAb.EtAbFolgeNr
             If dbEtAb.SelAllByEtpIDFoNr(conn, trans, etpId, foNr * 2) Then
                 dbEtAb.Abschließen(False)
-                weiter = EtAb2Löschen(conn, trans, dbEtAb, eaId * 2)
+                weiter = EtAb2Löschen(conn, trans, dbEtAb, dbEtAb.EtAbId)
             Else
                 dbEtAb.Abschließen(False)
             End If
