@@ -134,10 +134,10 @@ Public Class FunkStrAb
         dbStrAb.Abschließen(True)
 
         If Not reverse Then
-            ' With no source rows nothing is written, and the return value is whatever DBOK holds
-            ' from an earlier call on this instance.
+            ' With no source rows nothing is written and False is returned.
             If cntStrAbs = 0 Then
                 MsgBox("Kopieren nicht möglich - neu modellieren " & CStr(eaIdRef))
+                DBOK = False
                 GoTo fertig
             End If
 
@@ -573,6 +573,7 @@ fertig:
                     dbStrAb.Kurve = strComPix
                     dbStrAb.Richtung = _RichtungNeu
                     DBOK = dbStrAb.insStrAb(conn, trans)   ' Neuen StrAbschnitt abspeichern
+                    If Not DBOK Then Exit While
                 Else : Exit While
                 End If
 
@@ -618,6 +619,7 @@ fertig:
             Next
         Catch ex As Exception
             MsgBox(ex.ToString)
+            dbStrAb.Abschließen(True)
             dbStrPu.Abschließen(True)
         End Try
 
