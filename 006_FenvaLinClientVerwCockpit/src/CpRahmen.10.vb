@@ -295,7 +295,7 @@ Partial Public Class CpRahmen
                                                       MessageBoxButtons.OK, MessageBoxIcon.Information)                 '--- WT 3 x belegt !!! ---
                                 VVBring.Text = ""
                                 ret = DialogResult.No
-                            Else
+                            ElseIf _VVBringNeu <> smSim.StartNr Then
                                 smTT.VersorgungVV = "z"
                             End If
                         End If
@@ -497,14 +497,14 @@ Partial Public Class CpRahmen
     End Sub
     ''' <summary>
     ''' Moves riders toward the front of the five VfFahrer slots. Each step moves a rider into
-    ''' an empty slot directly left of it. There are three passes, whose last checked pair is
-    ''' slots 3-4, then 2-3, then 1-2. An integer Nothing is 0, so an empty slot is one holding
+    ''' an empty slot directly left of it. There are four passes, whose last checked pair is
+    ''' slots 3-4, then 2-3, then 1-2, then 0-1. An integer Nothing is 0, so an empty slot is one holding
     ''' 0.
     ''' </summary>
     Public Sub comprFremdFhr(smTTtemp1 As SimTT)
 
         Dim i, k As Integer
-        For i = 0 To 2
+        For i = 0 To 3
             For k = 0 To 3 - i
                 If smTTtemp1.VfFahrer(k) = Nothing And smTTtemp1.VfFahrer(k + 1) > Nothing Then
                     smTTtemp1.VfFahrer(k) = smTTtemp1.VfFahrer(k + 1)
