@@ -98,10 +98,10 @@ Partial Public Class CpRahmen
                                     Else
                                         dsRow("Abst") = smStand.Abstand
                                     End If
-                                End If
 
-                                'Geschwindigkeit
-                                dsRow("Geschw") = smStand.Geschwindigkeit
+                                    'Geschwindigkeit
+                                    dsRow("Geschw") = smStand.Geschwindigkeit
+                                End If
 
                                 ' Load quote and lane go only into the non-delivery table.
                                 ' Otherwise those columns keep their defaults.
@@ -122,7 +122,9 @@ Partial Public Class CpRahmen
 
                 End If
                 ' Selects the row derived from pos for the selected rider.
-                Fahrer.CurrentRowIndex = pos + 1
+                If pos > 0 Then
+                    Fahrer.CurrentRowIndex = pos - 1
+                End If
                 ' With a team filter active, the button to show all riders is enabled again.
                 If teamid > 0 Then
                     BtnFaAll.Enabled = True
