@@ -142,7 +142,7 @@ Partial Public Class CpRahmen
                                             Else
                                                 dsRow("Zeit") = "+ " & smFunk.FührNull(1, zzZeitRunden1.Minutes) & ":" & _
                                                                        smFunk.FührNull(2, zzZeitRunden1.Seconds) & "," & _
-                                                                       CInt(zzZeitRunden1.Milliseconds / 100)
+                                                                       (zzZeitRunden1.Milliseconds \ 100)
                                             End If
                                         Else
                                             If i = 0 Then
@@ -524,6 +524,7 @@ Partial Public Class CpRahmen
             End If
 
             If smTT.Naw Then
+                Dim nawErst As Boolean = filtTeam
                 If filtTeam = True Then
                     ' Gaps in the Naw table are measured from the first Naw rider's time, which
                     ' filtTeam captures once.
@@ -535,7 +536,7 @@ Partial Public Class CpRahmen
                 dsRow("Rang") = i + 1
                 dsRow("StNr") = smFunk.FührNull(3, smTT.StartNr) & " " & _
                                 smFunk.VornameKürzen(smTT.FhrName, 21)
-                If i = 0 Then
+                If nawErst Then
                     tm1 = secs2
 
                     msecs = tm1 Mod 60
