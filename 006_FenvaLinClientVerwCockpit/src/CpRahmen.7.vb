@@ -483,6 +483,7 @@ Partial Public Class CpRahmen
         BtnTmClick_exec()
     End Sub
     Private Sub BtnTmClick_exec()
+        Dim oldImage As System.Drawing.Image = BtnTm.Image
         ' Open or closed is read only from the height: anything at or below _GrBoxHMin counts as
         ' closed, and the next click opens it.
         If gpTeams.Height > _GrBoxHMin Then
@@ -492,10 +493,10 @@ Partial Public Class CpRahmen
             BtnTm.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03DN.ICO")
             gpTeams.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnTm, TippAuf)
-            ' Closing the team panel refills the rider list: by team id for EtpTypZf stages,
-            ' otherwise by the selected team and group.
+            ' Closing the team panel refills the rider list: by the selected team for EtpTypZf
+            ' stages, otherwise by the selected team and group.
             If smSim.EtpTypZf Then
-                fillFahrerZf(smTeam.TeamId)
+                fillFahrerZf(_SelectTm)
             Else
                 fillFahrer(_SelectTm, _SelectGr)
             End If
@@ -504,6 +505,7 @@ Partial Public Class CpRahmen
             gpTeams.Height = _TmHMax
             toolTipp.SetToolTip(BtnTm, TippZu)
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         ' The list is kept 12 units shorter than its group box so it stays inside the frame. A box
         ' height of 100 gives a list height of 88.
         Teams.Size = New System.Drawing.Size(Teams.Size.Width, gpTeams.Height - 12)
@@ -530,6 +532,7 @@ Partial Public Class CpRahmen
         BtnEtpClick_exec()
     End Sub
     Private Sub BtnEtpClick_exec()
+        Dim oldImage As System.Drawing.Image = BtnEtp.Image
         If gpEtappe.Height > _GrBoxHMin Then
             BtnEtp.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03DN.ICO")
             gpEtappe.Height = _GrBoxHMin
@@ -539,6 +542,7 @@ Partial Public Class CpRahmen
             gpEtappe.Height = _EtpHMax
             toolTipp.SetToolTip(BtnEtp, TippZu)
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
         locateEtAb()
 
@@ -555,6 +559,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub BtnEtAbClick_exec()
+        Dim oldImage As System.Drawing.Image = BtnEtAb.Image
         If StageStartGroup.Height > _GrBoxHMin Then
             BtnEtAb.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03DN.ICO")
             StageStartGroup.Height = _GrBoxHMin
@@ -571,6 +576,7 @@ Partial Public Class CpRahmen
             End If
             toolTipp.SetToolTip(BtnEtAb, TippZu)
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
         locateUmw()
 
@@ -587,6 +593,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub BtnWetterClick_exec()
+        Dim oldImage As System.Drawing.Image = BtnWetter.Image
         If gpWetter.Height > _GrBoxHMin Then
             BtnWetter.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03DN.ICO")
             gpWetter.Height = _GrBoxHMin
@@ -597,6 +604,7 @@ Partial Public Class CpRahmen
             gpWetter.Height = _UmwHMax
             toolTipp.SetToolTip(BtnWetter, TippZu)
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
         locateStrAb()
 
@@ -612,6 +620,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub BtnStraßeClick_exec()
+        Dim oldImage As System.Drawing.Image = BtnStraße.Image
         If gpStraße.Height > _GrBoxHMin Then
             BtnStraße.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03DN.ICO")
             gpStraße.Height = _GrBoxHMin
@@ -622,6 +631,7 @@ Partial Public Class CpRahmen
             gpStraße.Height = _StrHMax
             toolTipp.SetToolTip(BtnStraße, TippZu)
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
         locateSP()
 
@@ -636,6 +646,7 @@ Partial Public Class CpRahmen
         BtnSprPktClick_exec()
     End Sub
     Private Sub BtnSprPktClick_exec()
+        Dim oldImage As System.Drawing.Image = BtnSP.Image
         If SprintPointsBox.Height > _GrBoxHMin Then
             BtnSP.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03DN.ICO")
             SprintPointsBox.Height = _GrBoxHMin
@@ -646,6 +657,7 @@ Partial Public Class CpRahmen
             SprintPointsBox.Height = _SP_BPHMax
             toolTipp.SetToolTip(BtnSP, TippZu)
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
         locateBP()
 
@@ -666,6 +678,7 @@ Partial Public Class CpRahmen
     ''' This toggle calls no locate routine, because no panel in this chain sits below it.
     ''' </summary>
     Private Sub BtnBrgPktClick_exec()
+        Dim oldImage As System.Drawing.Image = BtnBP.Image
         If MountainPointsBox.Height > _GrBoxHMin Then
             BtnBP.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03DN.ICO")
             MountainPointsBox.Height = _GrBoxHMin
@@ -676,6 +689,7 @@ Partial Public Class CpRahmen
             MountainPointsBox.Height = _SP_BPHMax
             toolTipp.SetToolTip(BtnBP, TippZu)
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
     End Sub
 
@@ -683,6 +697,7 @@ Partial Public Class CpRahmen
         BtnGrClick_exec()
     End Sub
     Private Sub BtnGrClick_exec()
+        Dim oldImage As System.Drawing.Image = BtnGrp.Image
         If gpGruppen.Height > _GrBoxHMin Then
             BtnGrp.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03DN.ICO")
             gpGruppen.Height = _GrBoxHMin
@@ -701,6 +716,7 @@ Partial Public Class CpRahmen
             End If
 
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         ' This runs in all three branches, including the locked one, so the list always matches
         ' the box height minus 12.
         Gruppen.Size = New System.Drawing.Size(Gruppen.Size.Width, gpGruppen.Height - 12)
