@@ -239,7 +239,7 @@ Partial Public Class CpRahmen
         Else
             toolTipp.SetToolTip(BtnAuss, TippZu)
             BtnAuss.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
-            gpAusgeschieden.Height = _VlHMax
+            gpAusgeschieden.Height = _AussHMax
             gpAusgeschieden.Focus()
         End If
 
@@ -761,11 +761,11 @@ Partial Public Class CpRahmen
         ' as no team.
         If abk = Nothing Then
             If smSim.EtpTypZf Then
-                ' The list is refilled with the old _SelectTm before it is cleared; the Zf variant
-                ' always gets 0.
+                ' The list is refilled without a team filter before _SelectTm is cleared; both
+                ' variants get 0.
                 fillFahrerZf(0)
             Else
-                fillFahrer(_SelectTm, _SelectGr)
+                fillFahrer(0, _SelectGr)
             End If
             _SelectTm = 0
             smSim.SelTmCpR = 0
@@ -824,8 +824,8 @@ Partial Public Class CpRahmen
 
     Private Sub gridGr_Select(ByVal grp As Integer)
         Dim i, j As Integer
-        ' Any exception ends the method without a message, and the steps after the failing one are
-        ' skipped.
+        ' Any exception shows its message outside delivery, the steps after the failing one are
+        ' skipped, and the rider list is then refilled for the group without a team.
         Try
             If grp = 0 Then
                 _SelectGr = 0
@@ -855,6 +855,9 @@ Partial Public Class CpRahmen
             _SelectTm = 0
             fillFahrer(_SelectTm, _SelectGr)
         Catch ex As Exception
+            If smSim.Auslieferung = False Then MsgBox(ex.ToString)
+            _SelectTm = 0
+            fillFahrer(_SelectTm, _SelectGr)
         End Try
 
     End Sub
