@@ -52,7 +52,7 @@ Partial Public Class CpRahmen
             smSim.StartNr = stNr
             'Fill Tour-Track ---------------------------------------
             gpHeliStr.Text = gpHeliStr.Text.Substring(0, 22) & smTT.FhrName
-            _SelectGr = smStand.Gruppe
+            If Not smStand Is Nothing Then _SelectGr = smStand.Gruppe
             _SelectTT = True
             Call prepareTTupd()
             Me.fillTT(True, False, smSim.StartNr)
@@ -193,7 +193,7 @@ Partial Public Class CpRahmen
             _ClickVorher = False
         Else
             If Math.Abs(TTEzTm.CurrentRowIndex - GridRowSelected) = 1 Then
-                abk = TTEzTm(TTEzTm.CurrentRowIndex, 1).Substring(0, 3)
+                abk = TTEzTm(TTEzTm.CurrentRowIndex, 1)
                 Call gridEzTm_Select(abk)
             End If
         End If
@@ -424,11 +424,10 @@ Partial Public Class CpRahmen
             End If
         End If
         If smSim.EtpTypZf = True Then
-            fillFahrerZf(smTeam.TeamId)
+            fillFahrerZf(_SelectTm)
         Else
             Call fillFahrer(_SelectTm, _SelectGr)
         End If
-        Call fillFahrer(_SelectTm, _SelectGr)
         Call fillGruppen()
         'Aufruf Pause vom Cockpit in CoBase
         mController.pause()
