@@ -267,9 +267,9 @@ Partial Public Class IntermediateStandingsForm
                 If smEtAbZZ Is Nothing Then
                     Return
                 End If
-                ' Whether the heading says final standings depends on the label's pixel position.
-                ' The outcome therefore changes with the width of the working area.
-                If smSim.ZielErreicht = True And titel.Location.X > 800 Then
+                ' The heading says final standings only for the last checkpoint shown once the
+                ' finish has been reached.
+                If smSim.ZielErreicht = True And _idx = Me._idx - 1 Then
                     titel.Text = "Endstand bei km " & (smEtAbZZ.KmStand / 1000)
                 Else
                     titel.Text = "Zwischenzeit bei km " & (smEtAbZZ.KmStand / 1000)
@@ -280,7 +280,7 @@ Partial Public Class IntermediateStandingsForm
                 If smEtAbSW Is Nothing Then
                     Return
                 End If
-                If smSim.ZielErreicht = True And titel.Location.X > 800 Then
+                If smSim.ZielErreicht = True And _idx = Me._idx - 1 Then
                     titel.Text = "Sprintergebnis im Ziel"
                 Else
                     titel.Text = "Sprintergebnis bei km " & (smEtAbSW.KmStand / 1000)
@@ -296,6 +296,8 @@ Partial Public Class IntermediateStandingsForm
                     smEtAbBW = smSim.EtAbBWObjIdxKm(_idx)
                     titel.Text = "Bergankunft bei km " & (smEtAbBW.KmStand / 1000)
                     lenList = smEtAbBW.EtAbBWListePkt.Count - 1
+                Else
+                    Return
                 End If
             End If
 
