@@ -439,7 +439,6 @@ Public Class StandingsForm
                         Else
                             dsRow("Bonus" & i.ToString) = " "
                         End If
-                        dsRow("Bonus" & i.ToString) = " "
                     End If
 
                 Case "GesZeit"
