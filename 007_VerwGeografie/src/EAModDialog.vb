@@ -256,10 +256,13 @@ Public Class EAModDialog
         If Me.EAPlanLg.Text.Length > 0 Then
             If smFunk.CheckStr_NumLim(Me.EAPlanLg.Text, 100, 15000) Then
                 planLg = Me.EAPlanLg.Text
+            Else
+                planLg = _EAPlLg
+                Me.EAPlanLg.Text = _EAPlLg
             End If
             ' The plan length must reach 90% of the calculated length, so KalkLg 5000 needs at
-            ' least 4500. A KalkLg of 0 accepts any value. If CheckStr_NumLim rejects the text
-            ' (100–15000), planLg stays 0 for this test.
+            ' least 4500. A KalkLg of 0 accepts any length in range. If CheckStr_NumLim rejects
+            ' the text (100–15000), the last accepted length is restored and used for this test.
             If planLg >= _EAKaLg * 0.9 Or _EAKaLg = 0 Then
                 _PlLgOK = True
             Else
@@ -325,9 +328,9 @@ Public Class EAModDialog
         If _BreitOK = True Then
             _EABr = PlanStrBr.Text
             PlanStrBr.SelectionLength = 0
-            ' A new width overwrites the surface with 9 minus the width, so width 6 gives 3.
-            ' checkUpd then applies its narrow-road rule.
-            _EABelag = 9 - _EABr
+            ' A new width overwrites the surface with 9 minus the width, at least 1, so width 6
+            ' gives 3. checkUpd then applies its narrow-road rule.
+            _EABelag = smFunk.MaxWert(1, 9 - _EABr)
             PlanStrBel.Text = _EABelag
         Else
             PlanStrBr.Text = _EABr
@@ -1030,6 +1033,8 @@ Public Class EAModDialog
             Me.Cursor = Cursors.Default
 
         Catch ex As Exception
+            If Not trans Is Nothing AndAlso Not trans.Connection Is Nothing Then trans.Rollback()
+            Me.Cursor = Cursors.Default
             MsgBox(ex.ToString)
         End Try
 
@@ -1058,6 +1063,7 @@ Public Class EAModDialog
             End If
             btnCheck.Enabled = False
         End If
+        frmPrüf.Dispose()
 
     End Sub
     ' Funktion Fixier-Button
@@ -1148,6 +1154,7 @@ Public Class EAModDialog
             btnFix.Enabled = False
 
         Catch ex As Exception
+            If Not trans Is Nothing AndAlso Not trans.Connection Is Nothing Then trans.Rollback()
             MsgBox(ex.ToString)
         End Try
 
