@@ -53,6 +53,7 @@ Public Class EAPrüfDialog
 
     Private Sub btnStart_Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles btnStart.Click
         ' With no segments, showEA returns 0, Weiter stays off and OK is enabled at once.
+        _idxFirstStrAb = 0
         _idxLastStrAb = showEA(0)
         If _idxLastStrAb <= _slStrAb.Count - 1 Then
             btnWeiter.Enabled = True
@@ -336,6 +337,8 @@ Public Class EAPrüfDialog
             Next ' EA-Durchlauf Schleife
         Catch ex As Exception
             MsgBox(ex.ToString)
+        Finally
+            grf.Dispose()
         End Try
         ' Index of the segment where drawing stopped, or Count when all were drawn. Callers
         ' compare it with Count − 1.
