@@ -37,6 +37,7 @@ Public Class EA_DBclear
             ' = 75.
             frmFortschritt.setBalken(CInt((CDbl(x) / CDbl(slEAId.Count)) * 99.0# + 1))
             dbOK = dbStrAb.ctrlDelByEAId(conn, trans, CLng(slEAId.GetKey(x)))
+            If Not dbOK Then Exit For
             cntSA += dbStrAb.cntSAdel : cntSP += dbStrAb.cntSPdel
         Next
         cntEAersSA.Text = CStr(cntSA) : cntEAersSP.Text = CStr(cntSP)
