@@ -196,25 +196,25 @@ Public Class EtpSelectDialog : Inherits System.Windows.Forms.Form
                     btnFrei.Enabled = False
                     btnSperr.Enabled = False
                     btnDel.Enabled = True
-                    System.Windows.Forms.Cursor.Position = New Point(Me.Location.X + btnEA.Location.X + btnEA.Width / 2, _HöheTitel + btnEA.Location.Y + btnEA.Height / 2)
+                    System.Windows.Forms.Cursor.Position = New Point(Me.Location.X + btnEA.Location.X + btnEA.Width / 2, Me.Location.Y + _HöheTitel + btnEA.Location.Y + btnEA.Height / 2)
                 Case "frg"
                     btnEA.Enabled = False
                     btnFrei.Enabled = False
                     btnSperr.Enabled = True
                     btnDel.Enabled = False
-                    System.Windows.Forms.Cursor.Position = New Point(Me.Location.X + btnSperr.Location.X + btnSperr.Width / 2, _HöheTitel + btnSperr.Location.Y + btnSperr.Height / 2)
+                    System.Windows.Forms.Cursor.Position = New Point(Me.Location.X + btnSperr.Location.X + btnSperr.Width / 2, Me.Location.Y + _HöheTitel + btnSperr.Location.Y + btnSperr.Height / 2)
                 Case "gsp"
                     btnEA.Enabled = True
                     btnFrei.Enabled = True
                     btnSperr.Enabled = False
                     btnDel.Enabled = True
-                    System.Windows.Forms.Cursor.Position = New Point(Me.Location.X + btnFrei.Location.X + btnFrei.Width / 2, _HöheTitel + btnFrei.Location.Y + btnFrei.Height / 2)
+                    System.Windows.Forms.Cursor.Position = New Point(Me.Location.X + btnFrei.Location.X + btnFrei.Width / 2, Me.Location.Y + _HöheTitel + btnFrei.Location.Y + btnFrei.Height / 2)
                 Case "vll"
                     btnEA.Enabled = True
                     btnFrei.Enabled = True
                     btnSperr.Enabled = False
                     btnDel.Enabled = True
-                    System.Windows.Forms.Cursor.Position = New Point(Me.Location.X + btnFrei.Location.X + btnFrei.Width / 2, _HöheTitel + btnFrei.Location.Y + btnFrei.Height / 2)
+                    System.Windows.Forms.Cursor.Position = New Point(Me.Location.X + btnFrei.Location.X + btnFrei.Width / 2, Me.Location.Y + _HöheTitel + btnFrei.Location.Y + btnFrei.Height / 2)
             End Select
         End If
     End Sub
@@ -317,7 +317,7 @@ Public Class EtpSelectDialog : Inherits System.Windows.Forms.Form
                 fillEtappen()
             End If
         Catch ex As Exception
-            trans.Rollback()
+            If Not trans Is Nothing AndAlso Not trans.Connection Is Nothing Then trans.Rollback()
             MsgBox(ex.ToString)
         End Try
         Me.Cursor = Cursors.Default
