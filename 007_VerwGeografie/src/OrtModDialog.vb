@@ -272,6 +272,9 @@ Public Class OrtModDialog
             If smFunk.CheckStr_NumLim(LgGradW.Text, 0, 5) Then
                 btnUpd.Enabled = True
                 LgGradW.SelectionLength = 0
+            Else
+                LgGradW.SelectAll()
+                LgGradW.Focus()
             End If
 
         Else        'Grad = 0 (plausib!) - CheckST_N erst hier erledigt (kein Trigger)
@@ -410,7 +413,7 @@ Public Class OrtModDialog
         If LgSekW.TextLength > 0 Then
             ' The decimal field is recomputed from minutes and seconds, so both forms show the
             ' same value.
-            _MinInt = LgMinW.Text
+            _MinInt = Val(LgMinW.Text)
             _SekInt = LgSekW.Text
             TransGradDez()                              'Wert dez anpassen
             LgMinWdez.Text = smFunk.FührNull(4, _MinSekDez)
@@ -607,10 +610,12 @@ Public Class OrtModDialog
 
         'Check entfernt - alle drei Felder nötig (allgemein!)
 
-        _MinInt = LgMinO.Text                           'Übergabe aus tb
-        _SekInt = LgSekO.Text                           'Übergabe aus tb
-        TransGradDez()                                  'Wert dez anpassen
-        LgMinOdez.Text = smFunk.FührNull(4, _MinSekDez)
+        If LgMinO.TextLength > 0 And LgSekO.TextLength > 0 Then
+            _MinInt = LgMinO.Text                           'Übergabe aus tb
+            _SekInt = LgSekO.Text                           'Übergabe aus tb
+            TransGradDez()                                  'Wert dez anpassen
+            LgMinOdez.Text = smFunk.FührNull(4, _MinSekDez)
+        End If
 
         If LgSekO.TextLength > 0 Then
             If smFunk.CheckStr_NumLim(LgSekO.Text, 0, 59) Then
@@ -773,7 +778,7 @@ Public Class OrtModDialog
         'Check entfernt - alle drei Felder nötig!
 
         If BrSek.TextLength > 0 Then
-            _MinInt = BrMin.Text                           'Übergabe aus tb
+            _MinInt = Val(BrMin.Text)                        'Übergabe aus tb
             _SekInt = BrSek.Text                           'Übergabe aus tb
             TransGradDez()                                  'Wert dez anpassen
             BrMinDez.Text = smFunk.FührNull(4, _MinSekDez)
@@ -895,6 +900,8 @@ Public Class OrtModDialog
                         Else
                             _inpError = True
                         End If
+                    Else
+                        _inpError = True
                     End If
             End Select
         End If
@@ -935,6 +942,11 @@ Public Class OrtModDialog
 
         ' While _OrtSelected is set, the TextChanged raised by the next assignment skips fillOrte,
         ' so the grid keeps its current list.
+        If _AnzOrte = 1 Then
+            _fillSelect = True
+            fillOrtDetail()
+        End If
+
         _OrtSelected = True
         Ortsname.Text = _OrtName    'Vorschlag der zuletzt selekt. aufgreifen
         _OrtSelected = False        'Start fillOrtDetail (eigentliche Auswahlaktion)
@@ -1005,6 +1017,10 @@ Public Class OrtModDialog
     End Sub
 
     Private Sub btnUpd_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnUpd.Click
+
+        If checkDetail() Then
+            Exit Sub
+        End If
 
         ' 1. Record-Indikator füllen
         dbOrt.OrtId = _OrtId
