@@ -222,6 +222,8 @@ Public Class TourNeuDialog
     ''' _TourJOK and selects the text for retyping.
     ''' </summary>
     Private Sub TourJahr_Leaved(ByVal sender As Object, ByVal e As System.EventArgs) Handles TourJahr.Leave
+        ' A locked year belongs to the tour being edited and keeps its loaded state.
+        If TourJahr.ReadOnly Then Exit Sub
         If TourJahr.Text.Length <> 4 Then
             MessageBox.Show("Bitte 4-stellige Jahreszahl eingeben", "Eingabefehler", MessageBoxButtons.OK, MessageBoxIcon.Information)
             _TourJOK = False
@@ -396,14 +398,12 @@ Public Class TourNeuDialog
         Dim hti As DataGrid.HitTestInfo = WindStärke.HitTest(e.X, e.Y)
         Try
             GridRowSelected = hti.Row
-            ' Only a hit on a cell takes a value. A hit on the border or background resets the
-            ' code to 0 but leaves _WindOK and the shown text as they were.
+            ' Only a hit on a cell takes a value.
             If hti.Type = DataGrid.HitTestType.Cell Then
                 _WindSt = WindStärke.Item(hti.Row, 0)
                 WSText.Text = WindStärke.Item(hti.Row, 1)
                 _WindOK = True
                 checkEingabe()
-            Else : _WindSt = 0
             End If
         Catch ex As Exception
             ' Any failure while reading the grid clears both the code and its text; _WindOK is
@@ -411,6 +411,11 @@ Public Class TourNeuDialog
             _WindSt = 0
             WSText.Text = ""
         End Try
+    End Sub
+
+    Private Sub grid_Enter(ByVal sender As Object, ByVal e As System.EventArgs) _
+        Handles WindStärke.Enter, WindRichtung.Enter, BrgPunkte.Enter, SprPunkte.Enter, Prämien.Enter, AnzFhr.Enter
+        GridRowSelected = sender.CurrentRowIndex
     End Sub
 
     Private Sub gridWiSt_Key(ByVal sender As Object, ByVal e As System.EventArgs) _
@@ -437,7 +442,6 @@ Public Class TourNeuDialog
                 WRText.Text = WindRichtung.Item(hti.Row, 1)
                 _WiRiOK = True
                 checkEingabe()
-            Else : _WindRicht = 0
             End If
         Catch ex As Exception
             _WindRicht = 0
@@ -471,7 +475,6 @@ Public Class TourNeuDialog
             If hti.Type = DataGrid.HitTestType.Cell Then
                 _VBP = BrgPunkte.Item(hti.Row, 0)
                 selectVBP()
-            Else : _VBP = 0
             End If
         Catch ex As Exception
             _VBP = 0
@@ -488,7 +491,7 @@ Public Class TourNeuDialog
     End Sub
 
     ''' <summary>
-    ''' Shows the description of version _VBP and marks the choice as made.
+    ''' Shows the description of version _VBP and marks the choice as made for a code above 0.
     ''' </summary>
     Private Sub selectVBP()
         ' trans is assigned only in btnOK_Clicked, so before the first OK this lookup passes
@@ -496,8 +499,8 @@ Public Class TourNeuDialog
         dbTyp.selBWbyOKA(conn, trans, "ver", "brg", _VBP.ToString)
         VBPText.Text = dbTyp.Beschreibung
         dbTyp.Abschließen(False)
-        ' The flag is set whatever the lookup found, also for a code of 0.
-        _VersBPOK = True
+        ' The flag is set only for a code above 0; as on load, 0 counts as not set.
+        _VersBPOK = (_VBP > 0)
         checkEingabe()
     End Sub
 
@@ -508,7 +511,6 @@ Public Class TourNeuDialog
             If hti.Type = DataGrid.HitTestType.Cell Then
                 _VSP = SprPunkte.Item(hti.Row, 0)
                 selectVSP()
-            Else : _VSP = 0
             End If
         Catch ex As Exception
             _VSP = 0
@@ -528,7 +530,7 @@ Public Class TourNeuDialog
         dbTyp.selBWbyOKA(conn, trans, "ver", "spr", _VSP.ToString)
         VSPText.Text = dbTyp.Beschreibung
         dbTyp.Abschließen(False)
-        _VersSPOK = True
+        _VersSPOK = (_VSP > 0)
         checkEingabe()
     End Sub
 
@@ -539,7 +541,6 @@ Public Class TourNeuDialog
             If hti.Type = DataGrid.HitTestType.Cell Then
                 _VPr = Prämien.Item(hti.Row, 0)
                 selectVPr()
-            Else : _VPr = 0
             End If
         Catch ex As Exception
             _VPr = 0
@@ -559,7 +560,7 @@ Public Class TourNeuDialog
         dbTyp.selBWbyOKA(conn, trans, "ver", "prm", _VPr.ToString)
         VPrText.Text = dbTyp.Beschreibung
         dbTyp.Abschließen(False)
-        _VersPrOK = True
+        _VersPrOK = (_VPr > 0)
         checkEingabe()
     End Sub
 
@@ -570,7 +571,6 @@ Public Class TourNeuDialog
             If hti.Type = DataGrid.HitTestType.Cell Then
                 _VAF = AnzFhr.Item(hti.Row, 0)
                 selectVAnzF()
-            Else : _VAF = 0
             End If
         Catch ex As Exception
             _VAF = 0
@@ -590,7 +590,7 @@ Public Class TourNeuDialog
         dbTyp.selBWbyOKA(conn, trans, "ver", "fhr", _VAF.ToString)
         VAFText.Text = dbTyp.Beschreibung
         dbTyp.Abschließen(False)
-        _VersAFOK = True
+        _VersAFOK = (_VAF > 0)
         checkEingabe()
     End Sub
 
@@ -598,9 +598,11 @@ Public Class TourNeuDialog
 
 #Region "OK-Button"   ' OK-Button
     Private Sub checkEingabe()
-        ' All fourteen flags must be True. Every handler that changes a flag calls this again.
+        ' All fourteen flags must be True and the start date a real date. Every handler that
+        ' changes a flag calls this again.
         If _TourJOK And _BeschrOK And _TempOK And _WolkOK And _RegStOK And _RegQOK And _
-                _DatTTOK And _DatMMOK And _VersBPOK And _VersSPOK And _VersPrOK And _VersAFOK And _WindOK And _WiRiOK Then
+                _DatTTOK And _DatMMOK And _VersBPOK And _VersSPOK And _VersPrOK And _VersAFOK And _WindOK And _WiRiOK _
+                And IsDate(_TT & "." & _MM & "." & _TourJJJJ) Then
             btnOK.Enabled = True
         Else
             btnOK.Enabled = False
@@ -611,8 +613,8 @@ Public Class TourNeuDialog
         trans = conn.BeginTransaction
         dbTour.TourJahr = _TourJJJJ
         ' Day, month and year are joined as day.month.year text, e.g. 5, 7 and 2004 give
-        ' "5.7.2004". Day and month were range-checked each on its own, never against each other
-        ' or against the year.
+        ' "5.7.2004". Day and month were range-checked each on its own; the whole date is
+        ' checked before OK is enabled.
         dbTour.StartDatum = _TT & "." & _MM & "." & _TourJJJJ
         dbTour.AutorBenId = _BenId
         dbTour.Beschreibung = _Beschreibung
@@ -1025,8 +1027,8 @@ Public Class TourNeuDialog
         dbTyp.Abschließen(False)
 
         BrgPunkte.DataSource = _dsTableVBP
-        ' selectVBP sets _VersBPOK, so after loading all four version flags are True even when no
-        ' version was stored or chosen yet.
+        ' selectVBP sets _VersBPOK, so after loading a version flag is True only when a version
+        ' above 0 was stored.
         selectVBP()
     End Sub
 
