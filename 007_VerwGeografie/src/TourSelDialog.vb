@@ -262,7 +262,9 @@ End Sub
 			End If
 
 		Catch ex As Exception
-			trans.Rollback()
+			If trans IsNot Nothing AndAlso trans.Connection IsNot Nothing Then
+				trans.Rollback()
+			End If
 			MsgBox(ex.ToString)
 		End Try
 
@@ -520,6 +522,7 @@ End Sub
 		btnDel.Enabled = False
 		btnNeu.Enabled = True
 		btnUpd.Enabled = False
+		btnEtpFo.Enabled = False
 		btnKarte.Enabled = False
 
 
