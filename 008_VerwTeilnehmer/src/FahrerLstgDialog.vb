@@ -70,9 +70,9 @@ Public Class FahrerLstgDialog
     End Sub
 
     Private Sub gridTJ_Select()
-        ' GridRowSelected indexes _arrStatus directly, which works because fillJahre adds grid
-        ' rows in the same order as the arrays.
-        If _arrStatus(GridRowSelected) = "ent" Then
+        ' The status is looked up by the year of the chosen row, since the grid order may differ
+        ' from the order of the arrays.
+        If _arrStatus(Array.IndexOf(_arrTJahr, CLng(_TourJahr))) = "ent" Then
             btnUpd.Enabled = False
         Else
             btnUpd.Enabled = True
@@ -93,6 +93,7 @@ Public Class FahrerLstgDialog
                 sList1.Add(dbTT.FahrerId, dbTT.FormJahr)
             End While
             dbTT.Abschließen(False)
+            trans = conn.BeginTransaction()
             For cnt = 0 To sList1.Count - 1
                 dbOK = dbFhr.SelAllById(conn, trans, sList1.GetKey(cnt))
                 If dbOK = False Then Exit For
@@ -109,7 +110,6 @@ Public Class FahrerLstgDialog
                     sList2.SetByIndex(cnt, FunkTT.calcJForm(conn, trans, sList2.GetKey(cnt), _TourJahr, sList2.GetByIndex(cnt)))
                 Next
                 'update the TourTeilnehmer...
-                trans = conn.BeginTransaction()
                 dbTT.TourJahr = _TourJahr
                 For cnt = 0 To sList2.Count - 1
                     dbTT.FahrerId = sList2.GetKey(cnt)
@@ -273,9 +273,8 @@ Public Class FunkTourTeilnehmer
                     ' older results are divided down more.
                     orgJahr = tj - cnt + 1
                     ' Each recorded year adds a bonus that shrinks with age: orgJahr 1 gives
-                    ' Sqrt(24) / 5, about 0.98. orgJahr must stay at or below 25 for the root to
-                    ' be real.
-                    _FormNeu += (Math.Sqrt(25 - orgJahr)) / 5
+                    ' Sqrt(24) / 5, about 0.98. From orgJahr 25 on, the bonus is zero.
+                    _FormNeu += (Math.Sqrt(Math.Max(0, 25 - orgJahr))) / 5
                     If dbHist.PlatzGesamt > 0 Then
                         ' A first place overall in the tour year adds Sqrt(199) / 3, about 4.70.
                         _FormNeu += (Math.Sqrt(dbHist.PlatzGesamt * -1 + 200)) / 3 / orgJahr
