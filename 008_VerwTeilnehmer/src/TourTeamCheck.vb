@@ -27,7 +27,12 @@ Partial Public Class TourTeamCheck
     Private _slTeamId As New SortedList
     Private _slTeamNm As New SortedList
     Public Sub Abschließen()
-        Me.Finalize()
+        Me.Close()
+    End Sub
+    Private Sub BildFreigeben(ByVal pb As PictureBox)
+        Dim alt As System.Drawing.Image = pb.Image
+        pb.Image = Nothing
+        If alt IsNot Nothing Then alt.Dispose()
     End Sub
     Private Sub SimNeuForm_Loaded(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim i, VorX, VorY As Integer
@@ -120,6 +125,8 @@ Partial Public Class TourTeamCheck
             _arrAbk.GetValue(i).VISIBLE = False
             _arrTrikot.GetValue(i).hide()
             _arrTrikotG.GetValue(i).hide()
+            BildFreigeben(CType(_arrTrikot.GetValue(i), PictureBox))
+            BildFreigeben(CType(_arrTrikotG.GetValue(i), PictureBox))
             _arrStNr.GetValue(i).VISIBLE = False
             _arrAnzF.GetValue(i).VISIBLE = False
             _arrName.GetValue(i).VISIBLE = False
@@ -134,7 +141,7 @@ Partial Public Class TourTeamCheck
         End While
         dbTeam.Abschließen(True)
 
-        For i = 0 To _slTeamKf.Count - 1
+        For i = 0 To Math.Min(_slTeamKf.Count, _arrCnt) - 1
             _arrAbk.GetValue(i).VISIBLE = True
             _arrAbk.GetValue(i).text = _slTeamKf.GetByIndex(i)
             Try
