@@ -227,6 +227,7 @@ Public Class Etappe
                 _HDiff = Nothing
             End If
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         SelAllSimById = rstFound
@@ -276,6 +277,7 @@ Public Class Etappe
                 _Rundkurs = Nothing
             End If
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         SelAllEtpById = rstFound
@@ -354,6 +356,7 @@ Public Class Etappe
                 _Rundkurs = Nothing
             End If
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         ReadNextEtpAll = rstFound
@@ -374,6 +377,7 @@ Public Class Etappe
                 _Status = Nothing
             End If
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         ReadNextEtpSOZO = rstFound
@@ -400,7 +404,7 @@ Public Class Etappe
             ' later.
             cmd.Parameters.Add("@IstLg", OleDbType.Integer).Value = 0
             cmd.Parameters.Add("@HDiff", OleDbType.Integer).Value = _HDiff
-            cmd.Parameters.Add("@Beschr", OleDbType.Char).Value = _Beschr
+            cmd.Parameters.Add("@Beschr", OleDbType.Char).Value = If(_Beschr, String.Empty)
             cmd.Parameters.Add("@KarteLg0", OleDbType.Integer).Value = _KarteLg0
             cmd.Parameters.Add("@KarteBr50", OleDbType.Integer).Value = _KarteBr50
             cmd.Parameters.Add("@Abstand", OleDbType.Integer).Value = _Abstand

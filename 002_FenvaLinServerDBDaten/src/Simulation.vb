@@ -315,7 +315,7 @@ Public Class Simulation
 	Public Function readNextSplr() As Boolean
 		Try
 			' Returns False after the last row and clears the player fields. An exception
-			' leaves the fields as they were and returns the result of the previous read.
+			' leaves the fields as they were and returns False.
 			rstFound = rst.Read
 			If rstFound = True Then
 				_BenId = rst.GetInt32(rst.GetOrdinal("BenutzerId"))
@@ -329,6 +329,7 @@ Public Class Simulation
 				_SplrName = vbNullString
 			End If
 		Catch ex As Exception
+			rstFound = False
 			MsgBox(ex.ToString)
 		End Try
 		readNextSplr = rstFound
@@ -377,6 +378,7 @@ Public Class Simulation
 				_Temp = 0
 			End If
 		Catch ex As Exception
+			rstFound = False
 			MsgBox(ex.ToString)
 		End Try
 		SelWetterById = rstFound
@@ -407,6 +409,7 @@ Public Class Simulation
 				_VersionAnzFhr = 0
 			End If
 		Catch ex As Exception
+			rstFound = False
 			MsgBox(ex.ToString)
 		End Try
 		SelVersionById = rstFound
@@ -507,6 +510,7 @@ Public Class Simulation
 				_VersionAnzFhr = 0
 			End If
 		Catch ex As Exception
+			rstFound = False
 			MsgBox(ex.ToString)
 		End Try
 		readNextAll = rstFound
@@ -541,6 +545,7 @@ Public Class Simulation
 				rst.Close()
 			End If
 		Catch ex As Exception
+			rstFound = False
 			MsgBox(ex.ToString)
 		End Try
 		readNextName = rstFound

@@ -145,6 +145,7 @@ Public Class Typ
                     _Wert = rst.GetFloat(rst.GetOrdinal("Wert")) Else _Wert = 0
             End If
         Catch expl As System.Exception
+            rstFound = False
             MsgBox(expl.ToString)
         End Try
 
@@ -181,6 +182,7 @@ Public Class Typ
                 _Wert = 0
             End If
         Catch expl As System.Exception
+            rstFound = False
             MsgBox(expl.ToString)
         End Try
         ' ------ Rückgabewert der Funktion ------
