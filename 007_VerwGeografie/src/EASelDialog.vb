@@ -652,7 +652,7 @@ Public Class EASelDialog
             btnKarte.Enabled = False
         Catch ex As Exception
             MsgBox(ex.ToString)
-            trans.Rollback()
+            If Not trans Is Nothing AndAlso Not trans.Connection Is Nothing Then trans.Rollback()
             Exit Sub
         End Try
 

@@ -520,7 +520,7 @@ Public Class EtpNeuDialog
                 Coeff.Focus()
             End If
         Catch ex As Exception
-            trans.Rollback()
+            If Not trans Is Nothing AndAlso Not trans.Connection Is Nothing Then trans.Rollback()
             MsgBox(ex.ToString)
         End Try
         Allgemein.conn.Close()
