@@ -224,6 +224,18 @@ Public Class GeografieTests
     End Sub
 
     <Fact>
+    Public Sub OrtKoordinatenMitLeeremMinutenOderSekundenfeldVerlassen()
+        Using dlg As New VerwGeografie.OrtModDialog()
+            dlg.Show()
+            dlg.Controls.Find("LgMinO", True)(0).Text = "21"
+            Aufruf(dlg, "LgSekO_Leaved", dlg, EventArgs.Empty)
+            dlg.Controls.Find("BrSek", True)(0).Text = "30"
+            Aufruf(dlg, "BrSek_Leaved", dlg, EventArgs.Empty)
+            Assert.Equal("0083", dlg.Controls.Find("BrMinDez", True)(0).Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EtappeNeuBehältStartortUndKoordinaten()
         EtappeAnlegen()
         Using dlg As New VerwGeografie.EtpNeuDialog()
@@ -395,7 +407,7 @@ Public Class GeografieTests
     End Sub
 
     <Fact>
-    Public Sub BereinigenLöschtFreieStreckenpunkte()
+    Public Sub BereinigenLöschtFreieStreckenpunkteUndStreckeErsetzterAbschnitte()
         EtappeAnlegen()
         StreckeAnlegen()
         SimDaten.Sql(conn, "INSERT INTO StrPunkt (StrPunktId, AbstandLgGrad0, AbstandBrGrad50, Höhe) VALUES (99, 0, 0, 0)")
@@ -403,8 +415,14 @@ Public Class GeografieTests
             dlg.Show()
             Aufruf(dlg, "btnSPfrei_Click", dlg, EventArgs.Empty)
             Assert.Equal("1", dlg.Controls.Find("cntSPfrei", True)(0).Text)
+            Assert.Equal(4L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM StrPunkt"))
+            ' Ein ersetzter Abschnitt verliert seine Strecke; Punkte zweier Streckenabschnitte zählen einmal.
+            SimDaten.Sql(conn, "UPDATE EtAbschnitt SET EAStatus = 'ers' WHERE EtAbId = 1")
+            Aufruf(dlg, "btnEAers_Click", dlg, EventArgs.Empty)
+            Assert.Equal("3", dlg.Controls.Find("cntEAersSA", True)(0).Text)
+            Assert.Equal("4", dlg.Controls.Find("cntEAersSP", True)(0).Text)
         End Using
-        Assert.Equal(4L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM StrPunkt"))
+        Assert.Equal(0L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM StrPunkt"))
     End Sub
 
     <Fact>
