@@ -618,6 +618,7 @@ Public Class CpHeliSicht
                 MsgBox(ex.ToString)
             End If
         End Try
+        gCpr.Dispose() : gCprFb.Dispose()
 
     End Sub
 
