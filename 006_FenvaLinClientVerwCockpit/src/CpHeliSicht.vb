@@ -438,6 +438,7 @@ Public Class CpHeliSicht
                                     gCprFb.DrawLine(Me.FbBegrenzLi, cpR.gpHeliFb.Location.X + 22, cpR.gpHeliFb.Location.Y - 32, cpR.gpHeliFb.Location.X + 22, cpR.gpHeliFb.Location.Y - 32 + cpR.gpHeli.Size.Height)
                                     gCprFb.DrawLine(Me.FbBegrenzRe, cpR.gpHeliFb.Location.X + 25 + strMas, cpR.gpHeliFb.Location.Y - 32, cpR.gpHeliFb.Location.X + 25 + strMas, cpR.gpHeliFb.Location.Y - 32 + cpR.gpHeli.Size.Height)
                                     smEtAb = cpR.smEtAb
+                                    Dim oldWind As System.Drawing.Image = cpR.WindRi.Image
                                     If smEtAb.Wind = 0 Then
                                         cpR.WindRi.Image = System.Drawing.Image.FromFile(smSim.PFAD & "/Controls/wind_0.jpg")
                                     Else
@@ -449,6 +450,7 @@ Public Class CpHeliSicht
                                         If cnt = 0 Then cnt = 8
                                         cpR.WindRi.Image = System.Drawing.Image.FromFile(smSim.PFAD & "/Controls/wind_" & cnt & ".jpg")
                                     End If
+                                    If oldWind IsNot Nothing Then oldWind.Dispose()
 
                                     'Sprint-Takt anpassen?
                                     NeutrRestH = smStand.RestStrAb

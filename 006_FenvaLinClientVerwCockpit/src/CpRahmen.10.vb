@@ -532,6 +532,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub ProfilEtAb_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnProfEtAb.Click
+        Dim oldImage As System.Drawing.Image = BtnProfil.Image
 
         If gpProfil.Height = _GrBoxHMin Then
             ' The icon path is relative to the current directory, and Image.FromFile throws if
@@ -543,6 +544,7 @@ Partial Public Class CpRahmen
             Profil.Height = gpProfil.Height - 34
             toolTipp.SetToolTip(BtnProfil, TippZu)
         End If
+        If oldImage IsNot Nothing AndAlso oldImage IsNot BtnProfil.Image Then oldImage.Dispose()
 
         BtnProfEtp.Enabled = True
 
@@ -566,6 +568,7 @@ Partial Public Class CpRahmen
 
     End Sub
     Private Sub ProfilEtp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnProfEtp.Click
+        Dim oldImage As System.Drawing.Image = BtnProfil.Image
 
         If gpProfil.Height = _GrBoxHMin Then
             BtnProfil.Image = Image.FromFile(CurDir() + "/Controls/ARW03UP.ICO")
@@ -573,6 +576,7 @@ Partial Public Class CpRahmen
             Profil.Height = gpProfil.Height - 34
             toolTipp.SetToolTip(BtnProfil, TippZu)
         End If
+        If oldImage IsNot Nothing AndAlso oldImage IsNot BtnProfil.Image Then oldImage.Dispose()
 
         ' The section view is offered only when EtpTypZf is False.
         If smSim.EtpTypZf = False Then BtnProfEtAb.Enabled = True

@@ -254,6 +254,7 @@ Partial Public Class CpRahmen
 
   'dispEABild= Höhenprofil-Bild für EtAb laden
   Private Sub dispEABild()
+    Dim oldBild As System.Drawing.Image = EABild.Image
 
     ' After a failed image load the placeholder picture is shown up to three consecutive times.
     ' From the fourth failure on, the box is shrunk by the image height plus 4 so the picture area
@@ -272,6 +273,7 @@ Partial Public Class CpRahmen
       End If
       _CntBildFehl += 1
     End Try
+    If oldBild IsNot Nothing AndAlso oldBild IsNot EABild.Image Then oldBild.Dispose()
 
     ' Called after every height change above, so the dependent controls are placed against the
     ' current box size.

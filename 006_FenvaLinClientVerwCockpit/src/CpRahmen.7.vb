@@ -560,6 +560,7 @@ Partial Public Class CpRahmen
 
     Private Sub BtnEtAbClick_exec()
         Dim oldImage As System.Drawing.Image = BtnEtAb.Image
+        Dim oldBild As System.Drawing.Image = EABild.Image
         If StageStartGroup.Height > _GrBoxHMin Then
             BtnEtAb.Image = System.Drawing.Image.FromFile(CurDir() & "/Controls/ARW03DN.ICO")
             StageStartGroup.Height = _GrBoxHMin
@@ -577,6 +578,7 @@ Partial Public Class CpRahmen
             toolTipp.SetToolTip(BtnEtAb, TippZu)
         End If
         If oldImage IsNot Nothing Then oldImage.Dispose()
+        If oldBild IsNot Nothing AndAlso oldBild IsNot EABild.Image Then oldBild.Dispose()
 
         locateUmw()
 

@@ -14,6 +14,7 @@ Partial Public Class CpRahmen
 #Region " Fahrer "
 
     Private Sub BtnFhr_exec()
+        Dim oldImage As System.Drawing.Image = DriverButton.Image
         If gpFahrer.Height > _GrBoxHMin Then
             ' Icons are loaded from Controls under the current working directory, not the program
             ' folder. A missing file makes Image.FromFile throw.
@@ -32,6 +33,7 @@ Partial Public Class CpRahmen
                 fillFahrer(_SelectTm, _SelectGr)
             End If
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         ' Runs on both branches so the tactics panel and everything below follow the new height.
         locateTT()
 
@@ -56,6 +58,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub prepareTTupd()
+        Dim oldImage As System.Drawing.Image = BtnTT.Image
 
         ' The first block only acts when the panel is collapsed. For the player's own team, or
         ' when Auslieferung is off, it expands and moves the panels below. Otherwise it disables
@@ -72,6 +75,7 @@ Partial Public Class CpRahmen
                 BtnTT.Enabled = False
             End If
         End If
+        If oldImage IsNot Nothing AndAlso oldImage IsNot BtnTT.Image Then oldImage.Dispose()
 
         _EingabeZiel = False
         ' BtnFreeze and the pair BtnAkt/BtnZurück are never enabled at the same time. Edit mode
@@ -107,6 +111,7 @@ Partial Public Class CpRahmen
 
     End Sub
     Private Sub BtnTTClick_exec()
+        Dim oldImage As System.Drawing.Image = BtnTT.Image
 
         If SubjectGroup.Height > _TTHMin Then         'TT ist ausgefahren
 
@@ -127,6 +132,7 @@ Partial Public Class CpRahmen
             BtnTT.Enabled = True
 
         End If
+        If oldImage IsNot Nothing AndAlso oldImage IsNot BtnTT.Image Then oldImage.Dispose()
 
     End Sub
 
@@ -144,6 +150,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub BtnPanneClick_exec()
+        Dim oldImage As System.Drawing.Image = BtnPanne.Image
         ' Expanded means exactly _PaHMax; any other height is treated as collapsed and is set to
         ' the maximum.
         If gpPanne.Height = _PaHMax Then
@@ -157,6 +164,7 @@ Partial Public Class CpRahmen
             gpPanne.Show()
             gpPanne.Focus()
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         locateSt()
     End Sub
 
@@ -175,6 +183,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub BtnSturzClick_exec()
+        Dim oldImage As System.Drawing.Image = BtnSturz.Image
         If gpSturz.Height = _StHMax Then
             BtnSturz.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpSturz.Height = _GrBoxHMin
@@ -185,6 +194,7 @@ Partial Public Class CpRahmen
             gpSturz.Height = _StHMax
             gpSturz.Focus()
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         locateVl()
     End Sub
 
@@ -202,6 +212,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub BtnVerlClick_exec()
+        Dim oldImage As System.Drawing.Image = BtnVerletzung.Image
         If gpVerletzung.Height = _VlHMax Then
             BtnVerletzung.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpVerletzung.Height = _GrBoxHMin
@@ -212,6 +223,7 @@ Partial Public Class CpRahmen
             gpVerletzung.Height = _VlHMax
             gpVerletzung.Focus()
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
         locateAuss()
     End Sub
@@ -232,6 +244,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub BtnAussClick_exec()
+        Dim oldImage As System.Drawing.Image = BtnAuss.Image
         If gpAusgeschieden.Height = _AussHMax Then
             BtnAuss.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpAusgeschieden.Height = _GrBoxHMin
@@ -242,6 +255,7 @@ Partial Public Class CpRahmen
             gpAusgeschieden.Height = _AussHMax
             gpAusgeschieden.Focus()
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
     End Sub
 
@@ -258,6 +272,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub BtnProfil_exec()
+        Dim oldImage As System.Drawing.Image = BtnProfil.Image
         If gpProfil.Height > _GrBoxHMin Then
             BtnProfil.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpProfil.Height = _GrBoxHMin
@@ -277,6 +292,7 @@ Partial Public Class CpRahmen
             toolTipp.SetToolTip(BtnProfil, TippZu)
             BtnProfEtp.Enabled = False
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
         ' Both columns start under gpProfil, so both chains are relaid after a height change.
         locateZZ1()
@@ -319,6 +335,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub BtnZZ_exec()
+        Dim oldImage As System.Drawing.Image = BtnZZ.Image
         If ZwZtGroup.Height > _GrBoxHMin Then
             BtnZZ.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             ZwZtGroup.Height = _GrBoxHMin
@@ -329,6 +346,7 @@ Partial Public Class CpRahmen
             ZwZtGroup.Height = _ZZ1_3HMax
             toolTipp.SetToolTip(BtnZZ, TippZu)
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
         locateSpr()
     End Sub
@@ -347,6 +365,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub BtnSpr_exec()
+        Dim oldImage As System.Drawing.Image = BtnSpr.Image
         If SprGroup.Height > _GrBoxHMin Then
             BtnSpr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             SprGroup.Height = _GrBoxHMin
@@ -356,6 +375,7 @@ Partial Public Class CpRahmen
             SprGroup.Height = _SPHMax
             toolTipp.SetToolTip(BtnSpr, TippZu)
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         locateBrg1()
     End Sub
 
@@ -372,6 +392,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub BtnBrg1_exec()
+        Dim oldImage As System.Drawing.Image = BtnBrg.Image
         If gpBrg.Height > _GrBoxHMin Then
             BtnBrg.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03DN.ICO")
             gpBrg.Height = _GrBoxHMin
@@ -381,6 +402,7 @@ Partial Public Class CpRahmen
             gpBrg.Height = _BPHMax
             toolTipp.SetToolTip(BtnBrg, TippZu)
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         LocateEZtTm()
     End Sub
 
@@ -398,6 +420,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub BtnEZtTm_exec()
+        Dim oldImage As System.Drawing.Image = BtnEZtTm.Image
         If gpEndZtTm.Height <= _GrBoxHMin Then
             BtnEZtTm.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             gpEndZtTm.Height = _EndStTmHMax
@@ -411,6 +434,7 @@ Partial Public Class CpRahmen
             gpEndZtTm.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnEZtTm, TippAuf)
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         LocateAggrFhr()
 
     End Sub
@@ -428,6 +452,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub BtnAggrFhr_exec()
+        Dim oldImage As System.Drawing.Image = BtnAggrFhr.Image
         If gpAggrFhr.Height <= _GrBoxHMin Then
             BtnAggrFhr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             gpAggrFhr.Height = _AggrFhrHMax
@@ -441,6 +466,7 @@ Partial Public Class CpRahmen
             gpAggrFhr.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnAggrFhr, TippAuf)
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         LocateHeli()
     End Sub
 
@@ -464,6 +490,8 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub BtnHeli_exec()
+        Dim oldImage As System.Drawing.Image = BtnHeli.Image
+        Dim oldStrImage As System.Drawing.Image = BtnHeliStr.Image
         If gpHeli.Height <= _GrBoxHMin Then
             ' On first opening the track scale is 0. It is set to 1 and the enlarge button
             ' enabled; later openings keep the chosen scale.
@@ -492,9 +520,13 @@ Partial Public Class CpRahmen
             ' then shows misc20 instead of an arrow, since the controls cannot open without the
             ' tracks.
             If gpHeliStr.Height <> _GrBoxHMin Then BtnHeliStr_exec()
+            ' BtnHeliStr_exec has disposed the image taken above; the one it loaded is replaced next.
+            oldStrImage = BtnHeliStr.Image
             BtnHeliStr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/MISC20.ICO")
             toolTipp.SetToolTip(BtnHeliStr, TippStrAuf)
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
+        If oldStrImage IsNot Nothing AndAlso oldStrImage IsNot BtnHeliStr.Image Then oldStrImage.Dispose()
         ' Layout is resumed only for this repaint. gpHeli is left suspended again when the method
         ' ends.
         gpHeli.ResumeLayout()
@@ -522,6 +554,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub BtnGesEz_exec()
+        Dim oldImage As System.Drawing.Image = BtnGesStEz.Image
         If gpGesStEz.Height <= _GrBoxHMin Then
 
             BtnGesStEz.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
@@ -534,6 +567,7 @@ Partial Public Class CpRahmen
             gpGesStEz.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnGesStEz, TippAuf)
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         locateGesSpr()
 
     End Sub
@@ -552,6 +586,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub BtnGesSpr_exec()
+        Dim oldImage As System.Drawing.Image = BtnStSpr.Image
         If gpGesStSpr.Height <= _GrBoxHMin Then
 
             BtnStSpr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
@@ -564,6 +599,7 @@ Partial Public Class CpRahmen
             gpGesStSpr.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnStSpr, TippAuf)
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         locateGesBrg()
 
     End Sub
@@ -583,6 +619,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub BtnGesBrg_exec()
+        Dim oldImage As System.Drawing.Image = BtnStBrg.Image
         If gpGesStBrg.Height <= _GrBoxHMin Then
             BtnStBrg.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             gpGesStBrg.Height = _GesStSprHMax
@@ -594,6 +631,7 @@ Partial Public Class CpRahmen
             gpGesStBrg.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnStBrg, TippAuf)
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         locateGesNaw()
 
     End Sub
@@ -612,6 +650,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub BtnGesNaw_exec()
+        Dim oldImage As System.Drawing.Image = BtnStNaw.Image
         If gpGesStNaw.Height <= _GrBoxHMin Then
             BtnStNaw.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             gpGesStNaw.Height = _GesStSprHMax
@@ -623,6 +662,7 @@ Partial Public Class CpRahmen
             gpGesStNaw.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnStNaw, TippAuf)
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         locateGesTm()
 
     End Sub
@@ -641,6 +681,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub BtnGesTm_exec()
+        Dim oldImage As System.Drawing.Image = BtnGesStEzTm.Image
         If gpGesStTm.Height <= _GrBoxHMin Then
             BtnGesStEzTm.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
             gpGesStTm.Height = _GesStSprHMax
@@ -652,6 +693,7 @@ Partial Public Class CpRahmen
             gpGesStTm.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnGesStEzTm, TippAuf)
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         locateGesAggrFhr()
 
     End Sub
@@ -670,6 +712,7 @@ Partial Public Class CpRahmen
 
 
     Private Sub BtnGesAggrFhr_exec()
+        Dim oldImage As System.Drawing.Image = BtnGesAggrFhr.Image
 
         If gpGesAggrFhr.Height <= _GrBoxHMin Then
             BtnGesAggrFhr.Image = Image.FromFile(System.IO.Directory.GetCurrentDirectory & "/Controls/ARW03UP.ICO")
@@ -682,6 +725,7 @@ Partial Public Class CpRahmen
             gpGesAggrFhr.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnGesAggrFhr, TippAuf)
         End If
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         locateHeliStr()
 
     End Sub
@@ -700,6 +744,7 @@ Partial Public Class CpRahmen
     End Sub
 
     Private Sub BtnHeliStr_exec()
+        Dim oldImage As System.Drawing.Image = BtnHeliStr.Image
         If gpHeliStr.Height <= _GrBoxHMin Then
             ' The controls open only while the helicopter panel is expanded; otherwise the click
             ' does nothing.
@@ -715,6 +760,7 @@ Partial Public Class CpRahmen
             gpHeliStr.Height = _GrBoxHMin
             toolTipp.SetToolTip(BtnHeliStr, TippAuf)
         End If
+        If oldImage IsNot Nothing AndAlso oldImage IsNot BtnHeliStr.Image Then oldImage.Dispose()
         gpHeliStr.Refresh()
     End Sub
 
