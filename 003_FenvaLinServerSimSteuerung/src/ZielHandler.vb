@@ -154,8 +154,9 @@ Public Class ZielHandler
                         ' Only riders with an earlier total or a sprint placing this stage are
                         ' updated.
                         If Not gesPktSpr = 0 Then
-                            ' Example: 20 points add 20 - 0.0004 = 19.9996, so totals with equal
-                            ' points but different histories rarely collide as keys.
+                            ' Points come negated, as they are sorted: 20 points add -20 - 0.0004 =
+                            ' -20.0004, so totals with equal points but different histories rarely
+                            ' collide as keys.
                             gesPktSpr = CType(gesPktSpr, Double) + pktBrg - ((pktBrg ^ 2) / 1000000)
                             ' Example: 15 sprint points lower the day form by 0.5.
                             smTT.FormTagReduz(CSng(pktBrg / 30))
@@ -183,8 +184,8 @@ Public Class ZielHandler
                                         End If
                                         pktBrg = CType(smEtAbBW.EtAbBWPktIdxPl(k), Double)
                                         smTT.FormTagReduz(CSng(pktBrg / 20))
-                                        ' Example: 10 points change the total by 10 - 0.001 =
-                                        ' 9.999.
+                                        ' Example: 10 points, read as -10, change the total by
+                                        ' -10 - 0.001 = -10.001.
                                         gesPktBrg = gesPktBrg + pktBrg - ((pktBrg ^ 2) / 100000)
                                         ' The seed alone (-TTId / 1E9) is never below -1, so only
                                         ' totals that carry points enter the mountain lists.
