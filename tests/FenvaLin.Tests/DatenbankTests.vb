@@ -4,7 +4,7 @@ Imports FenvaLin.Server.DB_Daten
 Imports Xunit
 
 ''' <summary>
-''' Die Datenklassen von 002 auf einer frischen Datenbank aus dem Schema-Skript, so wie die Jobs sie aufrufen.
+''' Die Datenklassen (FenvaLin.Server.DB_Daten) auf einer frischen Datenbank aus dem Schema-Skript, so wie die Jobs sie aufrufen.
 ''' </summary>
 Public Class DatenbankTests
 

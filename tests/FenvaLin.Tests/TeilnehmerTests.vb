@@ -6,7 +6,7 @@ Imports VerwTeilnehmer
 Imports Xunit
 
 ''' <summary>
-''' Die Teilnehmer-Jobs (008) über ihre Dialoge, wie das Hauptfenster sie öffnet, auf einer frischen Datenbank.
+''' Die Teilnehmer-Jobs (VerwTeilnehmer) über ihre Dialoge, wie das Hauptfenster sie öffnet, auf einer frischen Datenbank.
 ''' Meldungen werden mitgeschrieben und mit Yes bzw. OK beantwortet.
 ''' </summary>
 Public Class TeilnehmerTests
