@@ -294,6 +294,37 @@ Public Class GeografieTests
         trans.Commit()
         Assert.Equal(1L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM EtAbschnitt"))
         Assert.Equal(1L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM EtAbschnitt WHERE EAStatus = 'neu'"))
+
+        ' Zweimal geteilt: 1 in 2 und 3, dann 3 in 6 und 7. Zusammenführen von 3 entfernt auch 6 und 7.
+        trans = conn.BeginTransaction()
+        Assert.True(fuEtAb.EtAb2Einfügen(conn, trans, 1, 5))
+        trans.Commit()
+        Dim ea3 = SimDaten.Wert(conn, "SELECT EtAbId FROM EtAbschnitt WHERE EAFolgeNr = 3")
+        trans = conn.BeginTransaction()
+        Assert.True(fuEtAb.EtAb2Einfügen(conn, trans, ea3, 3))
+        trans.Commit()
+        trans = conn.BeginTransaction()
+        Assert.True(fuEtAb.EtAb2Löschen(conn, trans, New EtpAbschnitt, ea3))
+        trans.Commit()
+        Assert.Equal(1L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM EtAbschnitt"))
+        Assert.Equal(1L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM EtAbschnitt WHERE EAStatus = 'neu'"))
+
+        ' Wieder zweimal geteilt und 2 modelliert: eine neue Länge von 2 setzt 2 zurück und führt 6 und 7 in 3 zusammen.
+        trans = conn.BeginTransaction()
+        Assert.True(fuEtAb.EtAb2Einfügen(conn, trans, 1, 5))
+        trans.Commit()
+        ea2 = SimDaten.Wert(conn, "SELECT EtAbId FROM EtAbschnitt WHERE EAFolgeNr = 2")
+        ea3 = SimDaten.Wert(conn, "SELECT EtAbId FROM EtAbschnitt WHERE EAFolgeNr = 3")
+        trans = conn.BeginTransaction()
+        Assert.True(fuEtAb.EtAb2Einfügen(conn, trans, ea3, 3))
+        trans.Commit()
+        SimDaten.Sql(conn, "UPDATE EtAbschnitt SET EAStatus = 'mod' WHERE EtAbId = ?", ea2)
+        trans = conn.BeginTransaction()
+        Assert.True(fuEtAb.synchroPlanLg(conn, trans, ea2, 42000))
+        trans.Commit()
+        Assert.Equal(0L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM EtAbschnitt WHERE EAFolgeNr > 3"))
+        Assert.Equal(2L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM EtAbschnitt WHERE EAStatus = 'neu'"))
+        Assert.Equal(18000L, SimDaten.Wert(conn, "SELECT EAPlanLg FROM EtAbschnitt WHERE EAFolgeNr = 3"))
     End Sub
 
     <Fact>

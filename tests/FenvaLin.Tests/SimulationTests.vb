@@ -82,6 +82,30 @@ Public Class SimulationTests
         Assert.Equal(17, ini.smSim.GesStListObjByZt.Count)
         Assert.Equal(12, ini.smSim.GesStSprObjIdxPkt(0).StartNr)
         Assert.Equal(29, ini.smSim.DnaDnsObjIdxStNr(0))
+
+        ' Team BBB hat keinen Starter mehr: Tag 3 wird trotzdem vorbereitet und das Cockpit öffnet ohne Fehlermeldung.
+        SimDaten.Sql(conn, "UPDATE SimStand SET DnaDns = 'dna' WHERE SimId = ? AND EFlfdTag = 2 AND StartNr > 20", simId)
+        ini = SimStart.TagVorbereiten(conn, simId)
+        Dim fehler As New List(Of String), cockpit As Boolean
+        Dim uhr As New System.Windows.Forms.Timer With {.Interval = 20}
+        AddHandler uhr.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                    If TypeOf f Is FehlerMessage Then
+                        fehler.Add(f.Controls.Find("FehlerText", True)(0).Text) : f.Close()
+                    ElseIf TypeOf f Is SimModJFDialog Then
+                        f.DialogResult = DialogResult.OK
+                    ElseIf f.GetType().Name = "MessageBoxForm" Then
+                        f.Close()
+                    ElseIf TypeOf f Is CpRahmen And Not cockpit Then
+                        cockpit = True : f.BeginInvoke(New MethodInvoker(Sub() f.DialogResult = DialogResult.Cancel))
+                    End If
+                Next
+            End Sub
+        uhr.Start()
+        CType(ini.ctrlStartHdl, StartHandler).Init(ini.smSim.SimEtpId)
+        uhr.Stop()
+        Assert.True(fehler.Count = 0 And cockpit, String.Join(vbLf, fehler))
     End Sub
 
     ''' <summary>
