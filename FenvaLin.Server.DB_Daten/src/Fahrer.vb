@@ -298,7 +298,7 @@ Public Class Fahrer
             cmd.Parameters.Add("@Name", OleDbType.VarWChar).Value = fhrName & "%"
             rst = cmd.ExecuteReader()
         Catch ex As Exception
-            If Not rst Is Nothing Then rst.Close()
+            Abschließen(False)
             rst = Nothing
             MsgBox(ex.ToString)
         End Try

@@ -224,7 +224,7 @@ Public Class FahrerHist
             rst.Close()
         Catch ex As Exception
             rstFound = False
-            If Not rst Is Nothing AndAlso Not rst.IsClosed Then rst.Close()
+            Abschließen(False)
             MsgBox(ex.ToString)
         End Try
         Return rstFound

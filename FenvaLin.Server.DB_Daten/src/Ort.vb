@@ -301,7 +301,7 @@ ByVal MitPosLg As Int32, ByVal MitPosBr As Int32, ByVal AbstandLg As Int32, ByVa
             cmd.Parameters.Add("@Ausw", OleDbType.VarWChar).Value = ausw & "%"
             rst = cmd.ExecuteReader()
         Catch exp As Exception
-            If Not rst Is Nothing Then rst.Close()
+            Abschließen(False)
             rst = Nothing
             MsgBox(exp.ToString())
         End Try

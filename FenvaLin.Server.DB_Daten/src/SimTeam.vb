@@ -214,7 +214,7 @@ Public Class SimTeam
 
         Catch ex As Exception
             rstFound = False
-            If Not rst Is Nothing Then rst.Close()
+            Abschließen(False)
             rst = Nothing
             MsgBox(ex.ToString)
         End Try

@@ -240,7 +240,7 @@ Public Class Tour
             rst = cmd.ExecuteReader()
 
         Catch Exc As Exception
-            If Not rst Is Nothing Then rst.Close()
+            Abschließen(False)
             rst = Nothing
             MsgBox(Exc.ToString)
 
@@ -379,7 +379,7 @@ Public Class Tour
             rst = cmd.ExecuteReader()
 
         Catch Exc As Exception
-            If Not rst Is Nothing Then rst.Close()
+            Abschließen(False)
             rst = Nothing
             MsgBox(Exc.ToString)
 
