@@ -455,7 +455,6 @@ Partial Public Class SimGeschw 'CLASS (Beschleunigungsberechnungen)
                             ' For example, BelastQuote 1.0, AbstandHinten 7 and max(LgFahrrad,
                             ' SollAbstand) = 2 give 1.3 - 1.0 - 0.5 = -0.2, so the leader eases
                             ' off when the rider behind has let a gap open.
-                            If smTT.AufgZug = False Then GsAbstand = 1.3 - .BelastQuote - ((.AbstandHinten) - smFunk.MaxWert(smSim.LgFahrrad, .SollAbstand)) / 10
 
                         ElseIf .Abstand > _
                                            .RelAbstandWS Then

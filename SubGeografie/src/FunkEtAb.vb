@@ -234,8 +234,8 @@ Public Class FunkEtAb
                 dbEtAbGG.Abschließen(False)
                 If EA1GeladenI Then         ' neuer EA aufgeteilt ==> entspr. Gegen-EA aufteilen
                     If dbEtAbGG.Status = "ers" Then
+                        ' Deleting the first child also deletes its pair sibling.
                         EtAb2Löschen(conn, trans, dbEtAbGG, EtAbIdByFoNr(conn, trans, etpId, gueg * 2))
-                        EtAb2Löschen(conn, trans, dbEtAbGG, EtAbIdByFoNr(conn, trans, etpId, gueg * 2 + 1))
                     ElseIf dbEtAbGG.Status = "mod" Then
                         _DBOK = dbStrAb.ctrlDelByEAId(conn, trans, eaId)
                         If _DBOK Then

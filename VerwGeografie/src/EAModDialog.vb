@@ -1050,7 +1050,6 @@ Public Class EAModDialog
             MessageBox.Show("kein Etappenabschnitt ausgewählt", "Modellierung Etappenabschnitte", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Else
             ergebnis = frmPrüf.ShowDialog(Me)
-            frmPrüf.Dispose()
             ' OK from the check dialog enables btnFix and Cancel withdraws it; any other result
             ' leaves btnFix as it was. btnCheck stays disabled either way until the next model
             ' run.
