@@ -290,7 +290,9 @@ Public Class Etappe
             sql = "SELECT * FROM Etappe ORDER BY KarteBr50 DESC"
             cmd = New OleDbCommand(sql, conDB)
             rst = cmd.ExecuteReader()
+            rstFound = True
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         SelAllSortNordSüd = rstFound
@@ -305,7 +307,9 @@ Public Class Etappe
                     & soId & " AND ZielOrtId = " & zoId
             cmd = New OleDbCommand(sql, conDB, trans)
             rst = cmd.ExecuteReader()
+            rstFound = True
         Catch ex As Exception
+            rstFound = False
             MsgBox(ex.ToString)
         End Try
         SelIdBySOZO = rstFound

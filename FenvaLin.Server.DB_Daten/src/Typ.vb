@@ -174,7 +174,8 @@ Public Class Typ
             rstFound = rst.Read()
             If rstFound Then
                 ' ====== Datensatz gefunden - Werte in Eigenschaften übertragen ======
-                _Beschreibung = rst.GetString(rst.GetOrdinal("Beschreibung"))
+                If Not rst.IsDBNull(rst.GetOrdinal("Beschreibung")) Then _
+                    _Beschreibung = rst.GetString(rst.GetOrdinal("Beschreibung")) Else _Beschreibung = Nothing
                 If Not rst.IsDBNull(rst.GetOrdinal("Wert")) Then _
                     _Wert = rst.GetFloat(rst.GetOrdinal("Wert")) Else _Wert = 0
             Else

@@ -94,7 +94,8 @@ Public Class DatenbankTests
         Dim trans = conn.BeginTransaction
         Assert.True(etp.InsEtappe(conn, trans))
         ' EtpNeuDialog findet die neue Etappe über Start, Ziel, Status ent und Länge 0 wieder.
-        etp.SelIdBySOZO(conn, trans, 1, 2)
+        etp = New Etappe
+        Assert.True(etp.SelIdBySOZO(conn, trans, 1, 2))
         Assert.True(etp.ReadNextEtpSOZO)
         Assert.Equal("ent", etp.Status)
         Assert.Equal(0, etp.IstLg)
@@ -109,7 +110,8 @@ Public Class DatenbankTests
         Assert.Equal("1", etp.Coeff)
         etp.Abschließen()
         Dim typen As New List(Of String)
-        etp.SelAllSortNordSüd(conn)
+        etp = New Etappe
+        Assert.True(etp.SelAllSortNordSüd(conn))
         While etp.ReadNextEtpAll : typen.Add(etp.Typ) : End While
         Assert.Equal({"ruh", "efl", "tra"}, typen.ToArray)
     End Sub
