@@ -91,6 +91,7 @@ Public Class FunkEtAb
         Dim höhe As Integer
         Dim listOrte As New SortedList
         Dim leserZu As Boolean
+        Dim zielOrtId As Long
 
         Try
             dbEtAb.SelAllByEtpIdModSortKm(conn, trans, etpId)
@@ -98,8 +99,11 @@ Public Class FunkEtAb
                 ' SortedList rejects a repeated key, so two sections with the same km mark raise
                 ' an exception. It is shown and the height found so far is returned.
                 listOrte.Add(dbEtAb.KmStand, dbEtAb.StartOrtId)
+                zielOrtId = dbEtAb.ZielOrtId
             Loop
-            listOrte.Add(dbEtAb.KmStand, dbEtAb.ZielOrtId)
+            ' After the last row the reader has reset KmStand and ZielOrtId to 0, so the last
+            ' section's finish is kept from the loop; the key 0 is free.
+            listOrte.Add(dbEtAb.KmStand, zielOrtId)
             dbEtAb.Abschließen(True)
             leserZu = True
             For ort = 0 To listOrte.Count - 1

@@ -49,6 +49,7 @@ Public Class Karte
 
     Dim _MaxHöheOrte As Int32
     Dim _profHmax As Int32 = 120
+    Dim _profZuschlag As Int32
 
     Dim _PosLgMitte As Int32
     Dim _PosBrMitte As Int32
@@ -214,10 +215,14 @@ Public Class Karte
                 GpProfil.Visible = True
 
                 ' The profile grows for high stages. With a maximum of 2000 the height rises by
-                ' (2000 - 500) / 60 = 25, from 120 to 145.
+                ' (2000 - 500) / 60 = 25, from 120 to 145. The growth of the last call is taken
+                ' back first, so a repeated activation does not add it again.
+                _profHmax -= _profZuschlag
+                _profZuschlag = 0
                 If _MaxHöheOrte > 1000 Then
-                    _profHmax += (_MaxHöheOrte - 500) / 60
+                    _profZuschlag = (_MaxHöheOrte - 500) / 60
                 End If
+                _profHmax += _profZuschlag
 
                 GpProfil.Height = _profHmax
                 ' The plot sits 32 px below the group box top, leaving the legend row visible.
@@ -768,6 +773,8 @@ Public Class Karte
                 RechteckStart = True
                 x1 = e.X
                 y1 = e.Y
+                ' A click without a drag leaves an empty rectangle at the click point.
+                x = x1 : y = y1 : xW = 0 : yH = 0
 
             ElseIf PicKarte.Cursor Is Cursors.UpArrow Or _AuswahlStrAb Then
                 _AuswahlEtAb = True
@@ -848,10 +855,13 @@ Public Class Karte
             _PosBrMitte = _PosKarteOben - _AbstBrObUnt * 2 * (yH / 2 + y) / PicKarte.Height
 
             ' The larger fraction is used so the whole rectangle stays in view. A 200/1000 by
-            ' 50/500 selection gives 0.2, shrinking both extents to a fifth.
+            ' 50/500 selection gives 0.2, shrinking both extents to a fifth. A plain click only
+            ' centres the map on the click point.
             Dim faktor As Single = smFunk.MaxWert(xW / PicKarte.Width, yH / PicKarte.Height)
-            _AbstLgLiRe *= faktor
-            _AbstBrObUnt *= faktor
+            If faktor > 0 Then
+                _AbstLgLiRe *= faktor
+                _AbstBrObUnt *= faktor
+            End If
             SetMaßstab()
             PicKarte.Cursor = Cursors.Default
 
@@ -861,6 +871,7 @@ Public Class Karte
             Me.Refresh()
 
         ElseIf _AuswahlEtAb Then
+            _AuswahlEtAb = False
             _EAId = SearchEtAb(x1, y1, _slEtAb)
             PicKarte.Cursor = Cursors.Default
             BtnUmriss.Visible = False
@@ -940,7 +951,7 @@ Public Class Karte
             End If
         Next
 
-        sime = CType(slEtAbVar.GetByIndex(idx), SimEtAb)
+        If slEtAbVar.Count > 0 Then sime = CType(slEtAbVar.GetByIndex(idx), SimEtAb)
 
         Return etAbId
 

@@ -308,10 +308,10 @@ Public Class PicProfil
                             y1 = CSng(profil.Height + _HöheVersatz - (smStrAb.SPHöhe * YPntm))
                         End If
                         km = 1
-
-                        p = smStrAb.IndexSlEtAb
-                        smEtAb = CType(smSim.EtAbListObjBykm.GetByIndex(p), SimEtAb)
                     End If
+                    ' The stage section of each road section, so marks past the first one are met.
+                    p = smStrAb.IndexSlEtAb
+                    smEtAb = CType(smSim.EtAbListObjBykm.GetByIndex(p), SimEtAb)
 
                     ' Segments of 10 m or less keep the gradient, and so the colour, of the
                     ' segment before them.

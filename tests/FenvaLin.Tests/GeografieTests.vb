@@ -490,7 +490,22 @@ Public Class GeografieTests
             Assert.Equal(270, CInt(Aufruf(karte, "DisplayOrte", 5, True)))
             ' Der Kreis um Grenoble (475.98, 552.28) mit 20 px Radius ist rot.
             Assert.Equal(Color.Red.ToArgb(), bild.GetPixel(476, 572).ToArgb())
+            ' Das Profil einer hohen Etappe wächst einmal, nicht mit jeder Aktivierung.
+            SetzeFeld(karte, "_EtpId", 3L) : SetzeFeld(karte, "_EAId", 0L) : SetzeFeld(karte, "_MaxHöheOrte", 2000)
+            Aufruf(karte, "ChangeSizeKarte") : Aufruf(karte, "ChangeSizeKarte")
+            Assert.Equal(145, karte.Controls.Find("GpProfil", True)(0).Height)
+            ' Ein Klick mit dem Kreuz ohne Ziehen behält den Maßstab.
+            karte.Show()
+            Dim pic = karte.Controls.Find("PicKarte", True)(0)
+            pic.Cursor = Cursors.Cross
+            Dim breite = CSng(Feld(karte, "_AbstLgLiRe"))
+            Aufruf(karte, "PicKarte_Click", pic, New MouseEventArgs(MouseButtons.Left, 1, 300, 200, 0))
+            Aufruf(karte, "PicKarte_MouseUp", pic, New MouseEventArgs(MouseButtons.Left, 1, 300, 200, 0))
+            Assert.Equal(breite, CSng(Feld(karte, "_AbstLgLiRe")))
         End Using
+        ' Die größte Höhe einer Etappe zählt auch den Zielort ihres letzten modellierten Abschnitts.
+        SimDaten.Sql(conn, "UPDATE EtAbschnitt SET EAStatus = 'mod'")
+        Assert.Equal(270, New SubGeografie.FunkEtAb().getMaxHöheOrt(conn, Nothing, New EtpAbschnitt, 3))
     End Sub
 
     <Fact>
