@@ -139,10 +139,11 @@ Public Class CpHeliSicht
                         arrFahrer(Cbr).image = Image.FromFile(smSim.PFAD & "/Controls/trkWeiss" & _TeamSuffix)
                         arrFahrerG(Cbr).image = Image.FromFile(smSim.PFAD & "/Controls/trkWeiss" & _TeamSuffixG)
                         If smSim.EtpTyp <> "apr" Then smTT.addPrämie(smSim.VersionPrm, "TrkWeiss", 1)
-                    Else
-                        ' File name depends on the team abbreviation. If the file is missing,
-                        ' FromFile throws, and the Catch skips all later riders and the
-                        ' position labels.
+                    ElseIf IO.File.Exists(smSim.PFAD & "/Controls/trk" & smTeam.TeamAbk & _TeamSuffix) And _
+                            IO.File.Exists(smSim.PFAD & "/Controls/trk" & smTeam.TeamAbk & _TeamSuffixG) Then
+                        ' File name depends on the team abbreviation. A team without its two files
+                        ' keeps riders without a picture, and the later riders and the position
+                        ' labels are still built.
                         arrFahrer(Cbr).image = Image.FromFile(smSim.PFAD & "/Controls/trk" & smTeam.TeamAbk & _TeamSuffix)
                         arrFahrerG(Cbr).image = Image.FromFile(smSim.PFAD & "/Controls/trk" & smTeam.TeamAbk & _TeamSuffixG)
                     End If
@@ -518,7 +519,7 @@ Public Class CpHeliSicht
                                     End If
                                 End If
                                 If Kurve = False Or smStand.RestStrAb > 100 Then
-                                    If strMas > smStrAb.Breite * 20 Then CrBrEngpass = True     'Engpass
+                                    If strMas > smStrAb.Breite * 20 * cpR.HeliSpurMaßstab Then CrBrEngpass = True     'Engpass
                                     If CrSKurve = False Then
                                         NeutrRestH += smStrAb.IstLg
                                         If NeutrRestH > 100 Then Exit For

@@ -399,7 +399,8 @@ Public Class SimModJFDialog
         Dim zlFirst As Boolean
 
         Try
-            smTT = smSim.TTObjKeyStNr(_TmStNr + zeile)
+            ' The row's start number leads its SNr text; rows skip riders without one.
+            smTT = smSim.TTObjKeyStNr(CInt(dsTableFa.Rows(zeile)("SNr").Substring(0, 3)))
             If plus = True Then
                 newValue = 1.01
                 ' A raise is allowed below 119, or below 124 when AufgSieg is set, and only while

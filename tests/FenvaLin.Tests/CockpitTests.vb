@@ -115,6 +115,19 @@ Public Class CockpitTests
             knopf("btnOK").PerformClick()
         End Using
         Assert.Equal({100.5F, 100.5F, 99.0F}, {11, 12, 13}.Select(Function(n) sim.TTObjKeyStNr(n).FormTag).ToArray())
+
+        ' Hinter einem nicht gestarteten Fahrer gilt die Grenze des Fahrers der Zeile (124 für den Etappensieg).
+        sim.TTObjKeyStNr(12).DnaDns = "dns"
+        sim.TTObjKeyStNr(13).AufgSieg = True : sim.TTObjKeyStNr(13).FormTag = 120
+        Dim uhr As New System.Windows.Forms.Timer With {.Interval = 50}
+        AddHandler uhr.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList().ForEach(Sub(f) f.Close())
+        uhr.Start()
+        Using dlg As New SimModJFDialog(sim, etp, 0)
+            dlg.Show()
+            CType(dlg.Controls.Find("plus1", True)(0), Button).PerformClick()
+            Assert.Equal(121.2F, CSng(CType(CType(dlg.Controls.Find("Fahrer", True)(0), DataGrid).DataSource, DataTable).Rows(1)("LNeu")))
+        End Using
+        uhr.Dispose()
     End Sub
 
     ''' <summary>Etappenergebnisse gesicherter Tage: Tag 1 (1. Etappe), Ruhetag, Tag 3 (2. Etappe).</summary>
