@@ -96,23 +96,23 @@ Partial Public Class SimGeschw 'CLASS (Beschleunigungsberechnungen)
                                     GsZug = GsBeschleunigung(smStand, -0.1)
                                     Exit For
                                 End If
-                            End If
-                        ElseIf smStandTemp.Ausgeschert = True And _
-                                smStandTemp.BelastQuote - .BelastQuote > 0.2 Then
-                            'Fahrer Vorne nicht gefunden, aber ausgeschert (kaputt)
-                            Kmpos = .ZielPos
-                            ' Kmpos is reused here as the swap buffer for exchanging ZielPos with
-                            ' the worn-out teammate. The loop end was evaluated once when the loop
-                            ' started, and Exit For follows, so the scan is not affected.
-                            .ZielPos = smStandTemp.ZielPos
-                            smStandTemp.ZielPos = Kmpos
-                            .SpurVorgabe = 0
+                            ElseIf smStandTemp.Ausgeschert = True And _
+                                    smStandTemp.BelastQuote - .BelastQuote > 0.2 Then
+                                'Fahrer Vorne nicht gefunden, aber ausgeschert (kaputt)
+                                Kmpos = .ZielPos
+                                ' Kmpos is reused here as the swap buffer for exchanging ZielPos with
+                                ' the worn-out teammate. The loop end was evaluated once when the loop
+                                ' started, and Exit For follows, so the scan is not affected.
+                                .ZielPos = smStandTemp.ZielPos
+                                smStandTemp.ZielPos = Kmpos
+                                .SpurVorgabe = 0
 
-                            _supressGrupp = True
-                            ' The push forward is 0.2 plus how much higher the pulled-out
-                            ' teammate's load is than this rider's.
-                            GsZug = GsVorfahren(smStand, 0.2 + smStandTemp.BelastQuote - .BelastQuote, 0.0!)
-                            Exit For
+                                _supressGrupp = True
+                                ' The push forward is 0.2 plus how much higher the pulled-out
+                                ' teammate's load is than this rider's.
+                                GsZug = GsVorfahren(smStand, 0.2 + smStandTemp.BelastQuote - .BelastQuote, 0.0!)
+                                Exit For
+                            End If
                         End If
 
                         ' Only the nearest teammate ahead is ever examined, because every path
