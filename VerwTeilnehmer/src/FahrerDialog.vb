@@ -554,7 +554,7 @@ Private Sub EtpSiege_TextChanged(sender As Object, e As System.EventArgs) _
 If EtpSiege.Text.Length > 0 Then
   ' The focus jumps after two digits or after a first digit above 1. For example, "3" jumps at
   ' once, while "1" waits for a second digit as in "12".
-  If EtpSiege.Text.Length = 2 Or CDbl(EtpSiege.Text) > 1 Then BestPlatz.Focus()
+  If EtpSiege.Text.Length = 2 Or Val(EtpSiege.Text) > 1 Then BestPlatz.Focus()
 End If
 End Sub
 '*****************************************************
@@ -595,7 +595,7 @@ End Sub
 Private Sub TageGe_TextChanged(sender As Object, e As System.EventArgs) _
 	Handles TageGe.TextChanged
 If TageGe.Text.Length > 0 Then
-  If TageGe.Text.Length = 2 Or CDbl(TageGe.Text) > 1 Then TageGr.Focus()
+  If TageGe.Text.Length = 2 Or Val(TageGe.Text) > 1 Then TageGr.Focus()
 End If
 End Sub
 '*****************************************************
@@ -615,7 +615,7 @@ End Sub
 Private Sub TageGr_TextChanged(sender As Object, e As System.EventArgs) _
 	Handles TageGr.TextChanged
 If TageGr.Text.Length > 0 Then
-  If TageGr.Text.Length = 2 Or CDbl(TageGr.Text) > 1 Then TageRo.Focus()
+  If TageGr.Text.Length = 2 Or Val(TageGr.Text) > 1 Then TageRo.Focus()
 End If
 End Sub
 '*****************************************************
@@ -635,7 +635,7 @@ End Sub
 Private Sub TageRo_TextChanged(sender As Object, e As System.EventArgs) _
 	Handles TageRo.TextChanged
 If TageRo.Text.Length > 0 Then
-  If TageRo.Text.Length = 2 Or CDbl(TageRo.Text) > 1 Then 
+  If TageRo.Text.Length = 2 Or Val(TageRo.Text) > 1 Then 
     ' After the last history field, the focus goes to the rider's Ändern button, or to Anlegen
     ' when Ändern is disabled.
     If btnUpd.Enabled Then btnUpd.Focus() Else btnNew.Focus()

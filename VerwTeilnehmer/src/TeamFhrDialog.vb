@@ -1156,7 +1156,7 @@ Public Class TeamFhrDialog
       Dim ttDelBsr As Boolean
 
       ' The other-team check, roles, weight and debut below read dbFahrer, so it must hold this rider.
-      dbFahrer.SelAllById(conn, trans, fhrId)
+      dbOK = dbFahrer.SelAllById(conn, trans, fhrId)
       dbFahrer.Abschließen()
 
       ' ContainsValue is needed because the keys of _slTTzu are start numbers and the rider ids
@@ -1220,14 +1220,15 @@ Public Class TeamFhrDialog
                   btnTmVll.Enabled = False
                End If
             End If
+         End If
 
-            If dbOK Then
-               trans.Commit()
-               fillFhr()
-            Else
-               trans.Rollback()
-               MsgBox("Zuordnung nicht ausgeführt")
-            End If
+         ' Reached also when the old assignment could not be found or removed.
+         If dbOK Then
+            trans.Commit()
+            fillFhr()
+         Else
+            trans.Rollback()
+            MsgBox("Zuordnung nicht ausgeführt")
          End If
       End If
 

@@ -186,6 +186,9 @@ Public Class TeilnehmerTests
             Eingeben(dlg, "FhrName", "Claassen")
             Eingeben(dlg, "Jahr", "2025")
             Eingeben(dlg, "PlatzGes", "20")
+            ' Ein getippter Buchstabe wird erst beim Verlassen des Felds geprüft.
+            Feld(Of TextBox)(dlg, "EtpSiege").Text = "x"
+            Feld(Of TextBox)(dlg, "EtpSiege").Text = ""
             Drücken(dlg, "btnHistIns")
             Eingeben(dlg, "Jahr", "2026")
             Eingeben(dlg, "PlatzGes", "12")
@@ -217,6 +220,7 @@ Public Class TeilnehmerTests
         For i = 1 To 9
             NeuerFahrer("Nord" & i, kletterer:=(i = 1))
         Next
+        Zuordnen(NeuesTeam("Team Süd", "SUD", 2026, 2), NeuerFahrer("Süd1"), 2026, 21)
         Using dlg = Zeigen(Of TeamFhrDialog)()
             Wählen(dlg, "Teams", "TmName", "Team Nordwind")
             Drücken(dlg, "btnBearb")
@@ -240,6 +244,17 @@ Public Class TeilnehmerTests
             Assert.Equal("11 12 13 14 15 16 17 18", StartNummern(team))
             Drücken(dlg, "btnTmVll")
             Assert.Equal("kpl", Wert("SELECT Status FROM Team WHERE TeamId = ?", team))
+
+            ' Aus dem anderen Team geholt, wieder entfernt: ein zweites Holen findet keine alte
+            ' Zuordnung mehr, wird zurückgerollt, und der nächste Auftrag läuft.
+            Wählen(dlg, "FahrerAlle", "FName", "Süd1")
+            Drücken(dlg, "btnZuordAll")
+            Wählen(dlg, "FahrerZu", "FName", "Süd1")
+            Drücken(dlg, "btnDel")
+            Wählen(dlg, "FahrerAlle", "FName", "Süd1")
+            Drücken(dlg, "btnZuordAll")
+            Assert.Contains("Zuordnung nicht ausgeführt", meldungen)
+            Drücken(dlg, "btnNumm")
         End Using
     End Sub
 
