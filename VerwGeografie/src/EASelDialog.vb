@@ -251,14 +251,14 @@ Public Class EASelDialog
             EANeutrLg.Text = "0"
         End If
 
-        If CInt(_EANeLg) = CInt(EANeutrLg.Text) Then
+        If CInt(_EANeLg) = Val(EANeutrLg.Text) Then
             updatecheck = False
         Else
             updatecheck = True
         End If
         If (EANeutrLg.Text.Length > 0) Then
             _NeLgOK = True
-            _EANeLg = CSng(EANeutrLg.Text)
+            _EANeLg = Val(EANeutrLg.Text)
             If Not smFunk.CheckStr_NumLim(_EANeLg, 0, 30000) Then
                 _NeLgOK = False
                 EANeutrLg.SelectAll()

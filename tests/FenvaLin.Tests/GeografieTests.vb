@@ -365,6 +365,10 @@ Public Class GeografieTests
                 dlg.Controls.Find("EANeutrLg", True)(0).Focus()
                 Assert.Equal(eingabe(1), Feld(dlg, "_EAPlLg"))
             Next
+            ' Buchstaben in der Neutralisation ergeben wie ein leeres Feld die Länge 0.
+            Dim neutrLg = dlg.Controls.Find("EANeutrLg", True)(0)
+            neutrLg.Focus() : neutrLg.Text = "abc" : planLg.Focus()
+            Assert.Equal(0.0F, Feld(dlg, "_EANeLg"))
         End Using
         RemoveHandler Application.Idle, MeldungenSchließen
     End Sub
