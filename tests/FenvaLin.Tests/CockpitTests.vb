@@ -215,9 +215,10 @@ Public Class CockpitTests
     ''' Dialoge werden von einem zweiten Zeitgeber gesammelt und geschlossen.
     ''' </summary>
     Private Function ImCockpit(ParamArray schritte As Action(Of CpRahmen)()) As List(Of String)
-        ' Trikotbilder der Testteams, wie sie die Helikoptersicht je Kurzform lädt
-        For Each datei In {"AAAob", "AAAobG", "BBBob", "BBBobG"}
+        ' Trikotbilder des ersten Testteams, wie sie die Helikoptersicht je Kurzform lädt; dem zweiten fehlen sie.
+        For Each datei In {"AAAob", "AAAobG"}
             IO.File.Copy("Controls/trkGelb" & datei.Substring(3) & ".JPG", "Controls/trk" & datei & ".JPG", True)
+            IO.File.Delete("Controls/trkBBB" & datei.Substring(3) & ".JPG")
         Next
         Dim conn = TestDb.Neu()
         SimDaten.Anlegen(conn)
