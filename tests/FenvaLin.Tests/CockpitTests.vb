@@ -350,6 +350,8 @@ Public Class CockpitTests
             Sub(cp)
                 Dim groß = K(Of Panel)(cp, "FahrbahnAkt").Controls.OfType(Of PictureBox).Where(Function(p) p.Visible And p.Width = 20)
                 Assert.Equal(18, groß.Count())
+                ' Die Straße ist überall gleich breit: in der großen Spur kein Engpass.
+                Assert.False(K(Of PictureBox)(cp, "Engpass").Visible)
                 K(Of Button)(cp, "BtnProfEtp").PerformClick()
                 Assert.EndsWith("Etappe", K(Of GroupBox)(cp, "gpProfil").Text)
                 K(Of Button)(cp, "BtnProfEtAb").PerformClick()
