@@ -484,7 +484,7 @@ Public Class GeografieTests
     End Function
 
     <Fact>
-    Public Sub KarteZeichnetOrteUndGibtGrößteHöhe()
+    Public Sub KarteZeichnetOrteGibtGrößteHöheUndFolgtDerMaus()
         EtappeAnlegen()
         Using bild As New Bitmap(1000, 700), karte = KarteA(bild)
             Dim orte As New SortedList
@@ -506,6 +506,18 @@ Public Class GeografieTests
             Aufruf(karte, "PicKarte_Click", pic, New MouseEventArgs(MouseButtons.Left, 1, 300, 200, 0))
             Aufruf(karte, "PicKarte_MouseUp", pic, New MouseEventArgs(MouseButtons.Left, 1, 300, 200, 0))
             Assert.Equal(breite, CSng(Feld(karte, "_AbstLgLiRe")))
+            ' Der erste einfache Klick wählt den Abschnitt, danach zieht die Maus den Rand des Profils 50 px hoch.
+            pic.Cursor = Cursors.Default
+            Aufruf(karte, "PicKarte_Click", pic, New MouseEventArgs(MouseButtons.Left, 1, 300, 200, 0))
+            Aufruf(karte, "PicKarte_MouseUp", pic, New MouseEventArgs(MouseButtons.Left, 1, 300, 200, 0))
+            Aufruf(karte, "ChangeSizeKarte")
+            Dim höhe = karte.Controls.Find("GpProfil", True)(0).Height
+            pic.Cursor = Cursors.SizeNS
+            Aufruf(karte, "PicKarte_Click", pic, New MouseEventArgs(MouseButtons.Left, 1, 300, 600, 0))
+            Aufruf(karte, "PicKarte_MouseUp", pic, New MouseEventArgs(MouseButtons.Left, 1, 300, 550, 0))
+            Assert.Equal(höhe + 50, karte.Controls.Find("GpProfil", True)(0).Height)
+            ' Ohne Abschnitte findet die Suche keinen.
+            Assert.Equal(0L, karte.SearchEtAb(300, 200, New SortedList))
         End Using
         ' Die größte Höhe einer Etappe zählt auch den Zielort ihres letzten modellierten Abschnitts.
         SimDaten.Sql(conn, "UPDATE EtAbschnitt SET EAStatus = 'mod'")
