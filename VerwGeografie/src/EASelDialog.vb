@@ -259,7 +259,7 @@ Public Class EASelDialog
         If (EANeutrLg.Text.Length > 0) Then
             _NeLgOK = True
             _EANeLg = Val(EANeutrLg.Text)
-            If Not smFunk.CheckStr_NumLim(_EANeLg, 0, 30000) Then
+            If Not smFunk.CheckStr_NumLim(EANeutrLg.Text, 0, 30000) Then
                 _NeLgOK = False
                 EANeutrLg.SelectAll()
             Else

@@ -365,10 +365,10 @@ Public Class GeografieTests
                 dlg.Controls.Find("EANeutrLg", True)(0).Focus()
                 Assert.Equal(eingabe(1), Feld(dlg, "_EAPlLg"))
             Next
-            ' Buchstaben in der Neutralisation ergeben wie ein leeres Feld die Länge 0.
+            ' Buchstaben in der Neutralisation werden gemeldet und nicht übernommen.
             Dim neutrLg = dlg.Controls.Find("EANeutrLg", True)(0)
             neutrLg.Focus() : neutrLg.Text = "abc" : planLg.Focus()
-            Assert.Equal(0.0F, Feld(dlg, "_EANeLg"))
+            Assert.False(CBool(Feld(dlg, "_NeLgOK")))
         End Using
         RemoveHandler Application.Idle, MeldungenSchließen
     End Sub
