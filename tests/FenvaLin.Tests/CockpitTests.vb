@@ -125,7 +125,7 @@ Public Class CockpitTests
         Using dlg As New SimModJFDialog(sim, etp, 0)
             dlg.Show()
             CType(dlg.Controls.Find("plus1", True)(0), Button).PerformClick()
-            Assert.Equal(121.2F, CSng(CType(CType(dlg.Controls.Find("Fahrer", True)(0), DataGrid).DataSource, DataTable).Rows(1)("LNeu")))
+            Assert.Equal(121.2F, CSng(Tabelle(dlg, "Fahrer").Rows(1)("LNeu")))
         End Using
         uhr.Dispose()
     End Sub
