@@ -452,11 +452,10 @@ Public Class TeamFhrDialog
          End If
       Next
 
-      ' After a full loop i is slCnt + 1. After a commit fillTT recomputes _StNrFrei, so this
-      ' value only remains after a rollback.
-      _StNrFrei = (_TeamStNr * 10) + i + 1
-
       If dbOK Then
+         ' fillTT below recomputes _StNrFrei from the new numbers. After a rollback the old
+         ' numbers stand, and so does the free number found for them.
+         _StNrFrei = (_TeamStNr * 10) + i + 1
          trans.Commit()
          fillTT(_dsTableTT, _TeamIdB, _slTTzu, True)    'reread fahrerzu
       Else
@@ -612,10 +611,9 @@ Public Class TeamFhrDialog
       dbTeam.SelNamenByNamSortNam(conn, trans, "")
       _dsTableTm.BeginLoadData()
       Do While dbTeam.ReadNextNamen
-         ' Leaves _TeamId at the id of the last team read until the next click in Teams.
-         _TeamId = dbTeam.TeamId
+         ' _TeamId stays at the team last clicked in Teams.
          _dsRow = _dsTableTm.NewRow()
-         _dsRow("TmId") = _TeamId
+         _dsRow("TmId") = dbTeam.TeamId
          _dsRow("TmName") = dbTeam.TeamName
          _dsRow("Jahr") = dbTeam.TourJahr
          _dsRow("Stat") = slSta.Item(dbTeam.Status)
