@@ -190,7 +190,7 @@ Private Sub AktJahr_Leaved(sender As Object, e As System.EventArgs) _
 	Handles AktJahr.Leave
 ' Only a four-digit year is taken; anything else sends the focus back. _JahrAktuell limits the
 ' Debut and Jahr checks.
-If AktJahr.Text.Length = 4 Then
+If AktJahr.Text.Length = 4 And IsNumeric(AktJahr.Text) Then
   _JahrAktuell = AktJahr.Text
   _Tourjahr = AktJahr.text
   Else  

@@ -152,6 +152,7 @@ Public Class TeilnehmerTests
     <Fact>
     Public Sub Fahrer_anlegen_ändern_mit_Historie_und_löschen()
         Using dlg = Zeigen(Of FahrerDialog)()
+            Eingeben(dlg, "AktJahr", "20x6")
             Eingeben(dlg, "AktJahr", "2026")
             Eingeben(dlg, "FhrName", "Claassen")
             Wählen(dlg, "Nation", "Kurz", "NED")
@@ -244,6 +245,9 @@ Public Class TeilnehmerTests
             Assert.Equal("11 12 13 14 15 16 17 18", StartNummern(team))
             Drücken(dlg, "btnTmVll")
             Assert.Equal("kpl", Wert("SELECT Status FROM Team WHERE TeamId = ?", team))
+            ' Nach dem Neulesen der Teams bearbeitet Bearbeiten weiter das gewählte Team.
+            Drücken(dlg, "btnBearb")
+            Assert.Equal("Team Nordwind", Feld(Of TextBox)(dlg, "TeamNameB").Text)
 
             ' Aus dem anderen Team geholt, wieder entfernt: ein zweites Holen findet keine alte
             ' Zuordnung mehr, wird zurückgerollt, und der nächste Auftrag läuft.
@@ -255,6 +259,21 @@ Public Class TeilnehmerTests
             Drücken(dlg, "btnZuordAll")
             Assert.Contains("Zuordnung nicht ausgeführt", meldungen)
             Drücken(dlg, "btnNumm")
+
+            ' Scheitert die Neu-Nummerierung an einer Zuordnung eines anderen Jahres, bekommt der
+            ' nächste Fahrer die freie Nummer von vorher.
+            For Each name In {"Nord8", "Nord9"}
+                Wählen(dlg, "FahrerZu", "FName", name)
+                Drücken(dlg, "btnDel")
+            Next
+            Zuordnen(team, NeuerFahrer("Alt"), 2025, 10)
+            Wählen(dlg, "Teams", "TmName", "Team Nordwind")
+            Drücken(dlg, "btnBearb")
+            Drücken(dlg, "btnNumm")
+            Assert.Contains("Neu-Nummerierung nicht ausgeführt", meldungen)
+            Wählen(dlg, "FahrerAlle", "FName", "Nord5")
+            Drücken(dlg, "btnZuordAll")
+            Assert.Equal("10 11 12 13 14 15 16 17", StartNummern(team))
         End Using
     End Sub
 
