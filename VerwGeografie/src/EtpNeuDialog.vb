@@ -430,7 +430,7 @@ Public Class EtpNeuDialog
     End Sub
     '---------------------------------------------------------------------
     Private Sub Rundkurs_Changed(ByVal sender As Object, _
-                                 ByVal e As System.EventArgs) Handles Rundkurs.TextChanged
+                                 ByVal e As System.EventArgs) Handles Rundkurs.CheckedChanged
         If Rundkurs.Checked Then
             MessageBox.Show("keine ausreichende Planlänge für Schleifen", _
                             "Prüfung Etappe", MessageBoxButtons.OK, _
