@@ -578,15 +578,15 @@ Public Class Karte
     End Sub
 
     ''' <summary>
-    ''' Returns True only when the entered number already exists. An empty field shows a message and
-    ''' returns the current flag.
+    ''' Returns True only when the entered number already exists. An empty field or one that holds no
+    ''' number shows a message and returns the current flag.
     ''' </summary>
     Private Function CheckFolgeNr() As Boolean
         Dim nCheckResult As DialogResult
 
         DBUmriss.Abschließen(False)
 
-        If Folge.Text.Length = 0 Then
+        If Not IsNumeric(Folge.Text) Then
             nCheckResult = MessageBox.Show("Folge-Nr vergeben !", "Umriss-Punkt einfügen", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Folge.Focus()
 
@@ -597,7 +597,6 @@ Public Class Karte
             Folge.Focus()
             _FoundFolgeNr = True
         Else
-            ' Implicit conversion to Single. Text that is not a number makes it throw.
             _FolgeNr = Folge.Text
             BtnNeu.Enabled = True
         End If

@@ -245,6 +245,19 @@ Public Class GeografieTests
             Assert.Equal(447598, CInt(Feld(dlg, "_SOAbstLg0")))
             Assert.Equal(3L, CLng(Feld(dlg, "_SOId")))
             Assert.Equal("Grenoble", dlg.Controls.Find("SOrtName", True)(0).Text)
+
+            ' Ein angehakter Rundkurs sperrt das Anlegen, ohne Haken ist es wieder frei.
+            SetzeFeld(dlg, "_EtpPlanLg", 60000)
+            dlg.Controls.Find("EtpBeschr", True)(0).Text = "Flachetappe"
+            Aufruf(dlg, "EtpBeschr_Leaved", Nothing, EventArgs.Empty)
+            Dim neu = dlg.Controls.Find("btnNeu", True)(0)
+            Dim rundkurs = CType(dlg.Controls.Find("Rundkurs", True)(0), CheckBox)
+            AddHandler Application.Idle, MeldungenSchließen
+            rundkurs.Checked = True
+            Assert.False(neu.Enabled)
+            rundkurs.Checked = False
+            Assert.True(neu.Enabled)
+            RemoveHandler Application.Idle, MeldungenSchließen
         End Using
     End Sub
 
@@ -470,6 +483,15 @@ Public Class GeografieTests
         pkt.Abschließen(False)
         Assert.True(pkt.delPunktByFoNr(conn, Nothing, 1))
         Assert.Equal(0L, SimDaten.Wert(conn, "SELECT COUNT(*) FROM Karte"))
+
+        ' Eine Folge-Nr ohne Zahl wird wie eine leere gemeldet.
+        AddHandler Application.Idle, MeldungenSchließen
+        Using karte As New SubGeografie.Karte("U")
+            karte.SetKarte(Nothing, 453790, -513930, 50000, 0, 0, 0, False)
+            karte.Controls.Find("Folge", True)(0).Text = "abc"
+            Assert.False(CBool(Aufruf(karte, "CheckFolgeNr")))
+        End Using
+        RemoveHandler Application.Idle, MeldungenSchließen
     End Sub
 
     ''' <summary>Die Karte im Modus A, gezeichnet in ein Bild statt auf den Bildschirm.</summary>
