@@ -621,7 +621,7 @@ Public Class CpHeliSicht
                 MsgBox(ex.ToString)
             End If
         End Try
-        gCpr.Dispose() : gCprFb.Dispose()
+        gCpr.Dispose() : gCprFb.Dispose() : bgBrushSw.Dispose()
 
     End Sub
 
